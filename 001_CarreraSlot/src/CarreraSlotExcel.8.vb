@@ -1,0 +1,230 @@
+Imports System.Windows.Forms.DataVisualization.Charting
+Imports System.Drawing
+Imports clCarreraSlot
+
+Partial Public Class CarreraSlotExcel
+
+
+    ''' <summary>
+    ''' Muestra los mejores resultados 
+    ''' </summary>
+    Private Sub mostrarVRPole(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet)
+
+        Dim fila, formatFila, colIni, numTiempos As Integer
+        Dim xRange As Microsoft.Office.Interop.Excel.Range
+
+        formatFila = 4 'HOJA_CLASIFICACION_FILA
+        ' The table starts to the right of 3 + nKedadas + 4 columns. For example, with nKedadas =
+        ' 5 it starts at column 12.
+        colIni = 3 + competición.nKedadas + 4
+
+        Dim lResultado As List(Of clCarreraSlot.logica.Detalle) = competición.listaPilotosPole
+        numTiempos = lResultado.Count
+        ' An empty list writes nothing at all, not even the headers.
+        If numTiempos = 0 Then Exit Sub
+
+        oSheet.Cells(formatFila, colIni) = "V.R.P."
+        oSheet.Cells(formatFila, colIni + 1) = "PILOTO"
+        oSheet.Cells(formatFila, colIni + 2) = "TIEMPO"
+
+        If conCoches Then oSheet.Cells(formatFila, colIni + 3) = "COCHE"
+
+        fila = 1
+
+        For Each r As clCarreraSlot.logica.Detalle In lResultado
+            oSheet.Cells(formatFila + fila, colIni + 1) = r.corredor.piloto
+            oSheet.Cells(formatFila + fila, colIni + 2) = r.tiempo
+            oSheet.Cells(formatFila + fila, colIni + 2).NumberFormat = "0.00"
+
+            ' A car stored as "." is shown as an empty cell.
+            If conCoches Then oSheet.Cells(formatFila + fila, colIni + 3) = IIf(r.corredor.coche.CompareTo(".") = 0, "", r.corredor.coche)
+            fila = fila + 1
+        Next
+
+        ' marco y fondos 
+        xRange = oSheet.Range(Columna(colIni + 1) & formatFila.ToString & ":" & Columna(colIni + 3) & (formatFila + numTiempos).ToString)
+        ' Sorts by the second column of the range (TIEMPO), ascending by default. The position
+        ' column colIni is outside the range, so the "1º", "2º"… written afterwards by
+        ' coloresDatos follow the sorted order.
+        xRange.Sort(xRange.Columns(2))
+
+        ' The last column is colIni + 3 when cars are shown and colIni + 2 when they are not. Data
+        ' rows run from formatFila + 1 to formatFila + numTiempos.
+        coloresDatos(numTiempos, formatFila + 1, oSheet, Columna(colIni), Columna(colIni + 2 + IIf(conCoches, 1, 0)))
+        bordesMarco(oSheet, Columna(colIni) & formatFila.ToString & ":" & Columna(colIni + 2 + IIf(conCoches, 1, 0)) & formatFila.ToString, Columna(colIni) & (formatFila + 1).ToString & ":" & Columna(colIni + 2 + IIf(conCoches, 1, 0)) & (formatFila + numTiempos).ToString())
+
+    End Sub
+
+    ''' <summary>
+    ''' Muestra los VRC de la Competición
+    ''' </summary>
+    Private Sub mostrarVRCarrera(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal filaCom As Integer, ByVal colCom As Integer)
+
+        Dim fila As Integer
+        Dim r As clCarreraSlot.logica.Detalle
+        Dim xRange As Microsoft.Office.Interop.Excel.Range
+
+        oSheet.Cells(filaCom, colCom) = "V.R.C."
+        oSheet.Cells(filaCom, colCom + 1) = "PILOTO"
+        oSheet.Cells(filaCom, colCom + 2) = "TIEMPO"
+
+        If conCoches Then oSheet.Cells(filaCom, colCom + 3) = "COCHE"
+
+        Dim lResultado As List(Of clCarreraSlot.logica.Detalle) = competición.listaVRCarrera
+        Dim numTiempos As Integer = lResultado.Count
+        ' The headers are already written here, so an empty list leaves them without colours or
+        ' borders.
+        If numTiempos = 0 Then Exit Sub
+
+        fila = 1
+        For Each r In lResultado
+            oSheet.Cells(filaCom + fila, colCom + 1) = r.corredor.piloto
+            oSheet.Cells(filaCom + fila, colCom + 2) = r.tiempo
+            oSheet.Cells(filaCom + fila, colCom + 2).NumberFormat = "0.00"
+            If conCoches Then oSheet.Cells(filaCom + fila, colCom + 3) = IIf(r.corredor.coche.CompareTo(".") = 0, "", r.corredor.coche)
+            fila = fila + 1
+        Next
+
+        ' Ordenar. Debe estar después de rellenar 
+        xRange = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 3) & (filaCom + numTiempos).ToString)
+        ' Same sort as in mostrarVRPole. It has to run after the rows are filled, and it leaves
+        ' the position column colCom out of the range.
+        xRange.Sort(xRange.Columns(2))
+
+        coloresDatos(numTiempos, filaCom + 1, oSheet, Columna(colCom), Columna(colCom + 2 + IIf(conCoches, 1, 0)))
+        bordesMarco(oSheet, Columna(colCom) & filaCom.ToString & ":" & Columna(colCom + 2 + IIf(conCoches, 1, 0)) & filaCom.ToString, Columna(colCom) & (filaCom + 1).ToString & ":" & Columna(colCom + 2 + IIf(conCoches, 1, 0)) & (filaCom + numTiempos).ToString())
+
+    End Sub
+
+    Private Sub bordesMarco(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal sCab As String, ByVal sDat As String)
+
+        Dim cabecera As Microsoft.Office.Interop.Excel.Range
+        cabecera = oSheet.Range(sCab)
+        cabecera.Font.Bold = True
+        cabecera.Font.Size = 10
+        cabecera.Interior.Color = colorE.resaltado
+        cabecera.Borders.LineStyle = 1 ' xlContinuous
+        cabecera.Borders.Weight = 2
+        ' Inner borders are continuous and thin (weight 2). BorderAround(1, 4) draws a thick
+        ' outline around the whole range.
+        cabecera.BorderAround(1, 4)
+        cabecera = Nothing
+
+        Dim xr As Microsoft.Office.Interop.Excel.Range
+        xr = oSheet.Range(sDat)
+        xr.Font.Bold = True
+        xr.Font.Size = 10
+        xr.Borders.LineStyle = 1 ' xlContinuous
+        xr.Borders.Weight = 2
+        xr.BorderAround(1, 4)
+        xr = Nothing
+
+    End Sub
+
+    ''' <summary>
+    ''' Paints nFilas rows starting at filaOri. Rows at even offsets get linea1 and odd ones get
+    ''' linea2, so the first row is always linea1. When pos is set, it writes "1º", "2º"… in oCol.
+    ''' An nFilas of 0 does nothing.
+    ''' </summary>
+    Private Sub coloresDatos(ByVal nFilas As Integer, ByVal filaOri As Integer, ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal oCol As String, ByVal dCol As String, Optional ByVal pos As Boolean = True)
+        Dim i As Integer
+
+        For i = 0 To nFilas - 1
+            If pos Then
+                oSheet.Cells(filaOri + i, oCol) = Format(i + 1, "0") & "º"
+            End If
+            oSheet.Cells(filaOri + i, oCol).HorizontalAlignment = -4108 ' xlCenter
+
+            Dim xr As Microsoft.Office.Interop.Excel.Range
+            xr = oSheet.Range(oCol & (filaOri + i).ToString & ":" & dCol & (filaOri + i).ToString)
+            If i Mod 2 = 0 Then
+                xr.Interior.Color = colorE.linea1
+            Else
+                xr.Interior.Color = colorE.linea2
+            End If
+            xr = Nothing
+        Next i
+
+    End Sub
+
+    ''' <summary>
+    ''' The title sits at filaCom - 1 and the data starts at filaCom. The colour legend uses column
+    ''' colCom + 5 for the swatch and colCom + 6 to colCom + 9, merged, for the label, on rows
+    ''' filaCom - 1 to filaCom + 3.
+    ''' </summary>
+    Private Sub mostrarVictorias(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal filaCom As Integer)
+
+        Dim filaVic As Integer
+        Dim x As Object
+        Dim xRange As Microsoft.Office.Interop.Excel.Range
+
+        ' Nothing is written in finals mode or discontinuous endurance mode.
+        If modoFinales Then Exit Sub
+        If competición.modoResitenciaDiscont Then Exit Sub
+
+        Dim colCom As Integer = 2
+        oSheet.Cells(filaCom - 1, colCom) = "VICTORIAS"
+        With oSheet.Range(Columna(colCom) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom - 1).ToString)
+            .Merge()
+            .Font.Bold = True
+            .HorizontalAlignment = -4108 ' xlCenter
+            .Interior.Color = colorE.resaltado
+            .BorderAround(1, 4)
+        End With
+
+        oSheet.Cells(filaCom + 1, colCom + 5).Interior.Color = colorE.victoria
+        oSheet.Cells(filaCom + 1, colCom + 6) = "Victoria"
+        oSheet.Cells(filaCom + 1, colCom + 6).Font.Bold = True
+        oSheet.Range(Columna(colCom + 6) & (filaCom + 1).ToString & ":" & Columna(colCom + 9) & (filaCom + 1).ToString).Merge()
+
+        ' In summary-only mode, the legend shows only the "Victoria" row.
+        If Not mcSoloResumen Then
+            oSheet.Cells(filaCom - 1, colCom + 5).Interior.Color = colorE.granChelem
+            oSheet.Cells(filaCom - 1, colCom + 6) = "Gran Chelem"
+            oSheet.Cells(filaCom - 1, colCom + 6).Font.Bold = True
+            oSheet.Range(Columna(colCom + 6) & (filaCom - 1).ToString & ":" & Columna(colCom + 9) & (filaCom - 1).ToString).Merge()
+
+            oSheet.Cells(filaCom, colCom + 5).Interior.Color = colorE.victoriaYSuperPole
+            oSheet.Cells(filaCom, colCom + 6) = "Victoria y Superpole"
+            oSheet.Cells(filaCom, colCom + 6).Font.Bold = True
+            oSheet.Range(Columna(colCom + 6) & filaCom.ToString & ":" & Columna(colCom + 9) & (filaCom).ToString).Merge()
+
+            oSheet.Cells(filaCom + 2, colCom + 5).Interior.Color = colorE.superPole
+            oSheet.Cells(filaCom + 2, colCom + 6) = "Superpole"
+            oSheet.Cells(filaCom + 2, colCom + 6).Font.Bold = True
+            oSheet.Range(Columna(colCom + 6) & (filaCom + 2).ToString & ":" & Columna(colCom + 9) & (filaCom + 2).ToString).Merge()
+
+            oSheet.Cells(filaCom + 3, colCom + 5).Interior.Color = colorE.peorResultado
+            oSheet.Cells(filaCom + 3, colCom + 6) = "Resultado descontado"
+            oSheet.Cells(filaCom + 3, colCom + 6).Font.Bold = True
+            oSheet.Range(Columna(colCom + 6) & (filaCom + 3).ToString & ":" & Columna(colCom + 9) & (filaCom + 3).ToString).Merge()
+
+            xRange = oSheet.Range(Columna(colCom + 5) & (filaCom - 1).ToString & ":" & Columna(colCom + 5) & (filaCom + 3).ToString)
+            xRange.Borders.LineStyle = 1
+            xRange.Borders.Weight = 2
+        End If
+
+        Dim lResultado As List(Of Object) = competición.listaVictorias
+        Dim numVictorias As Integer = lResultado.Count
+        filaVic = 0
+        For Each x In lResultado
+            ' Each element is indexed late-bound as x(0) and x(1), and x(1) is the sort key.
+            oSheet.Cells(filaCom + filaVic, colCom + 1) = x(0)
+            oSheet.Cells(filaCom + filaVic, colCom + 2) = x(1)
+            filaVic = filaVic + 1
+        Next
+
+        ' The 2 sorts descending by the second column (the count in x(1)), so the most wins come
+        ' first. The range starts at the title row filaCom - 1 and ends one row past the last data
+        ' row.
+        xRange = oSheet.Range(Columna(colCom + 1) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom + numVictorias).ToString)
+        xRange.Sort(xRange.Columns(2), 2)
+
+        coloresDatos(numVictorias, filaCom, oSheet, Columna(colCom), Columna(colCom + 2))
+        ' marco y fondos
+        bordesMarco(oSheet, Columna(colCom) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom - 1).ToString,
+                    Columna(colCom) & filaCom.ToString & ":" & Columna(colCom + 2) & (filaCom + numVictorias - 1).ToString)
+
+    End Sub
+
+End Class

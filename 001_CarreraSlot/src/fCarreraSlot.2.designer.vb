@@ -1,0 +1,65 @@
+Partial Class fCarreraSlot
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CambiarFechaToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BorrarToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SalvarComoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CargarPilotosDeOtraCompeticiónToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MetaCompeticiónToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ListasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PilotosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CochesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PuntuaciónToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lPilotos As System.Windows.Forms.Label
+    Friend WithEvents bRellenarSemis As System.Windows.Forms.Button
+    Friend WithEvents gTodasPoles As System.Windows.Forms.DataGridView
+    Friend WithEvents OrdenTP As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PilotoTP As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents VRCTP As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CargarfinalesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bRellenarFinales As System.Windows.Forms.Button
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AleatorioToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LocalizarBaseDeDatosDelUltimateRacingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MostrarestadísticasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsCarrSemis As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsCarFinales As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LocalizarArchivoParaExportarAlPCLAPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PantallaImportaciónPCLAPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents panelPoles As System.Windows.Forms.Panel
+    Friend WithEvents panelPilotos As System.Windows.Forms.Panel
+    Friend WithEvents panelFinales As System.Windows.Forms.Panel
+    Friend WithEvents gFinales As System.Windows.Forms.DataGridView
+    Friend WithEvents panelSemis As System.Windows.Forms.Panel
+    Friend WithEvents AnalizadorDeCarrerasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents bFinalesGrafico As System.Windows.Forms.Button
+    Friend WithEvents bSemisGrafico As System.Windows.Forms.Button
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SalvarGráficosDeLaKedadaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PilotoFinal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents VueltasFinal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents VRCFinal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PromedioFinal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PenalizacionFinal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Gasolina As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PilotoSemi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents VueltasSemi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents VRCSemi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PromedioSemi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PenalizacionSemi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GasolinaSemi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cmsPilotos As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CambiarNombreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CambiarCocheToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CambiarDorsalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents PruebasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bSimpleIGU As System.Windows.Forms.Button
+    Friend WithEvents CargartodaLaListaDePilotosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class
