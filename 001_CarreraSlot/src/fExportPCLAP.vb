@@ -82,7 +82,7 @@ Public Class fExportPCLAP
             sw = New System.IO.StreamWriter(ruta)
 
             sw.WriteLine("Segment" & vbTab & "Piste" & vbTab & "Pilote" & vbTab & "Team" & vbTab & "car" & vbTab & "endlap" & vbTab & "fuel" & vbTab & "fuelmax")
-            For Each x In pares
+            For Each x In pares2
                 d = x(0)
                 i = x(1)
                 ' Segment is always 1, endlap 0, fuelmax 100 and team (none).
