@@ -849,3 +849,10 @@ Public Class CarreraSlotEvoluciónExcel
 #End Region
 
 End Class
+
+''' <summary>
+''' Chart types passed as ChartWizard's Gallery; the values are Excel's.
+''' </summary>
+Public Enum ExcelGráficos
+    Lineas = 4 ' xlLine
+End Enum

@@ -45,7 +45,7 @@ Partial Public Class CarreraSlotExcel
     ''' Converts a 1-based column number to its letter name: 1 gives "A", 26 gives "Z", 27 gives
     ''' "AA", 53 gives "BA". Only one prefix letter is built, so it holds for 1 to 702 ("ZZ").
     ''' </summary>
-    Private Function Columna(ByVal c As Integer) As String
+    Private Shared Function Columna(ByVal c As Integer) As String
         Dim restoLetra As String = ""
         c = c - 1
         Dim residuo = c Mod 26

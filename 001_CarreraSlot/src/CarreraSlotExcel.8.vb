@@ -227,4 +227,54 @@ Partial Public Class CarreraSlotExcel
 
     End Sub
 
+    ''' <summary>
+    ''' The poles table: title at filaCom - 1, then one row per item of listaPoles (pilot, count),
+    ''' laid out like mostrarVictorias without its colour legend.
+    ''' </summary>
+    Private Sub mostrarPoles(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal filaCom As Integer)
+        mostrarTablaCuenta(oSheet, filaCom, "POLES", competición.listaPoles)
+    End Sub
+
+    ''' <summary>
+    ''' The fastest laps table: title at filaCom - 1, then one row per item of listaVRKedadas
+    ''' (pilot, count of kedadas with the fastest lap).
+    ''' </summary>
+    Private Sub mostrarVRKedadas(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal filaCom As Integer)
+        mostrarTablaCuenta(oSheet, filaCom, "VUELTAS RÁPIDAS", competición.listaVRKedadas)
+    End Sub
+
+    Private Sub mostrarTablaCuenta(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal filaCom As Integer, ByVal titulo As String, ByVal lResultado As List(Of Object))
+
+        ' Like mostrarVictorias, nothing is written in finals mode or discontinuous endurance mode.
+        If modoFinales Then Exit Sub
+        If competición.modoResitenciaDiscont Then Exit Sub
+
+        Dim colCom As Integer = 2
+        oSheet.Cells(filaCom - 1, colCom) = titulo
+        With oSheet.Range(Columna(colCom) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom - 1).ToString)
+            .Merge()
+            .Font.Bold = True
+            .HorizontalAlignment = -4108 ' xlCenter
+            .Interior.Color = colorE.resaltado
+            .BorderAround(1, 4)
+        End With
+
+        Dim numFilas As Integer = lResultado.Count
+        Dim fila As Integer = 0
+        For Each x In lResultado
+            oSheet.Cells(filaCom + fila, colCom + 1) = x(0)
+            oSheet.Cells(filaCom + fila, colCom + 2) = x(1)
+            fila = fila + 1
+        Next
+
+        ' Only the data rows are sorted, descending by the count.
+        Dim xRange As Microsoft.Office.Interop.Excel.Range = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 2) & (filaCom + numFilas - 1).ToString)
+        xRange.Sort(xRange.Columns(2), 2)
+
+        coloresDatos(numFilas, filaCom, oSheet, Columna(colCom), Columna(colCom + 2))
+        bordesMarco(oSheet, Columna(colCom) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom - 1).ToString,
+                    Columna(colCom) & filaCom.ToString & ":" & Columna(colCom + 2) & (filaCom + numFilas - 1).ToString)
+
+    End Sub
+
 End Class
