@@ -480,6 +480,33 @@ Partial Public Class fCarreraSlot
         dlg.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' Loads the competition in archivo, with its configuration and scoring, and the driver and car
+    ''' lists of its folder. It does not refresh the screen: CargarPilotosDeOtraCompetición loads
+    ''' another competition through here and then puts its own back. When the load fails,
+    ''' competición, rutaCompetición and the current directory are left as they were.
+    ''' </summary>
+    Private Sub cargarCompeticiónPilotosCochesYConfiguración(ByVal archivo As String)
+        Dim c As Competicion
+        Dim ruta As FileInfo
+        Dim directorioAnterior As String = My.Computer.FileSystem.CurrentDirectory
+
+        Try
+            ruta = My.Computer.FileSystem.GetFileInfo(archivo)
+            ' The configuration, scoring and list files are read by bare name, so the competition
+            ' folder must be current before anything is loaded.
+            My.Computer.FileSystem.CurrentDirectory = ruta.DirectoryName
+            c = Competicion.cargarCompetición(archivo)
+            competición = c
+            rutaCompetición = ruta
+            CargarListaPilotos()
+            CargarListaCoches()
+        Catch ex As Exception
+            My.Computer.FileSystem.CurrentDirectory = directorioAnterior
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
     Private Sub salvarCompeticion()
         Dim res As DialogResult
         res = DialogResult.OK
@@ -608,6 +635,73 @@ Partial Public Class fCarreraSlot
 
     End Sub
 
+    ''' <summary>
+    ''' Does what its caption says for the mode (actualizarIGUModo): the initial round in
+    ''' championship mode, otherwise the semis (or first races) of the selected day.
+    ''' </summary>
+    Private Sub bPrepararSemis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bPrepararSemis.Click
+        Dim i As Integer
+        Dim k As Kedada
+
+        Try
+            i = lbKedadas.SelectedIndex
+            If i < 0 Then
+                Throw New Exception("Todavía no hay kedadas.")
+            ElseIf competición.modoCampeonato Then
+                prepararRondaInicial()
+                Return
+            ElseIf competición.dias.Item(i).semis.Count > 0 Then
+                Throw New Exception("Las semis ya está preparadas.")
+            ElseIf competición.dias.Item(i).finales.Count > 0 Then
+                Throw New Exception("Las finales ya está preparadas.")
+            ElseIf competición.getConfig() Is Nothing Then
+                Throw New Exception("Debes de configurar el programa primero.")
+            End If
+            k = competición.dias.Item(i)
+            k.preparaSemis(competición.getConfig().pilotosPorCarrera, False, competición.getConfig().ultimosAlParedonSemis, competición.modofinales)
+            actualizaDatosKedada(k)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Does what its caption says for the mode, with the same precedence as actualizarIGUModo:
+    ''' next round, next manga, next endurance manga, Bomilcar results, or the finals of the day.
+    ''' </summary>
+    Private Sub bPrepararFinales_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bPrepararFinales.Click
+        Dim i As Integer
+        Dim k As Kedada
+
+        Try
+            i = lbKedadas.SelectedIndex
+            If i < 0 Then
+                Throw New Exception("Todavía no hay kedadas.")
+            ElseIf competición.modoCampeonato Then
+                pasarRonda()
+            ElseIf competición.modofinales Then
+                pasarManga()
+            ElseIf competición.modoResitenciaDiscont Then
+                pasarMangaResistencia()
+            ElseIf competición.modoBomilcar Then
+                calcularFinalesModoBomilcar()
+            Else
+                If competición.dias.Item(i).semis.Count = 0 Then
+                    Throw New Exception("Todavía no hay semifinales.")
+                ElseIf competición.dias.Item(i).finales.Count > 0 Then
+                    Throw New Exception("Las finales ya está preparadas.")
+                ElseIf competición.getConfig() Is Nothing Then
+                    Throw New Exception("Debes de configurar el programa primero.")
+                End If
+                k = competición.dias.Item(i)
+                k.preparaFinales(competición.getConfig().pilotosPorCarrera, competición.getConfig().pasarPorVueltas, competición.getConfig().ordenarFinalesPorVueltasEnSemi)
+                actualizaDatosKedada(k)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
     Private Sub cbPoles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbPoles.SelectedIndexChanged
 
         'Cuando cambiamos de pole tenemos que actualizar los datos de la pole
@@ -636,6 +730,69 @@ Partial Public Class fCarreraSlot
         For Each d In p.detalles
             ' Times are shown with two digits each side of the point, so 9.5 shows as "09.50".
             gPoles.Rows.Add(d.corredor.piloto, Format(d.tiempo, "00.00"))
+        Next
+    End Sub
+
+    Private Sub cbSemis_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbSemis.SelectedIndexChanged
+        Dim i As Integer
+        Dim j As Integer
+
+        Try
+            i = lbKedadas.SelectedIndex
+            j = cbSemis.SelectedIndex
+            ' Nothing to show while the list is being emptied.
+            If j < 0 Then Return
+            actualizaDatosSemis(competición.dias(i).semis(j))
+            ' The context menu offers the other semis as move targets, so it follows the selection.
+            actualizaMenuContextualSemis()
+        Catch ex As Exception
+            MessageBox.Show("Error al actualizar los datos de la Semi.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    Private Sub cbFinales_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbFinales.SelectedIndexChanged
+        Dim i As Integer
+        Dim j As Integer
+
+        Try
+            i = lbKedadas.SelectedIndex
+            j = cbFinales.SelectedIndex
+            If j < 0 Then Return
+            actualizaDatosFinales(competición.dias(i).finales(j))
+            actualizaMenuContextualFinales()
+        Catch ex As Exception
+            MessageBox.Show("Error al actualizar los datos de la Final.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Rows follow the order of detalles, so a row index is a detalles index until the grid is
+    ''' sorted. The first cell is pilotoyDorsal, which the context menu handlers split again.
+    ''' </summary>
+    Private Sub actualizaDatosSemis(ByVal c As Carrera)
+        Dim d As Detalle
+
+        gSemis.Rows.Clear()
+        For Each d In c.detalles
+            ' Laps get two decimals only when fractional, as in SimpleIGU.
+            gSemis.Rows.Add(d.corredor.pilotoyDorsal(), Format(d.vueltas, IIf(d.vueltas - Math.Truncate(d.vueltas) > 0, "00.00", "00")),
+                            Format(d.tiempo, "00.000"), Format(d.promedio, "00.000"),
+                            d.penalizacion, Format(d.gasolina, "00.00"))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Same as actualizaDatosSemis. importarFinales reads status.Text right after this, so it must
+    ''' not touch the status bar.
+    ''' </summary>
+    Private Sub actualizaDatosFinales(ByVal c As Carrera)
+        Dim d As Detalle
+
+        gFinales.Rows.Clear()
+        For Each d In c.detalles
+            gFinales.Rows.Add(d.corredor.pilotoyDorsal(), Format(d.vueltas, IIf(d.vueltas - Math.Truncate(d.vueltas) > 0, "00.00", "00")),
+                              Format(d.tiempo, "00.000"), Format(d.promedio, "00.000"),
+                              d.penalizacion, Format(d.gasolina, "00.00"))
         Next
     End Sub
 

@@ -26,6 +26,27 @@ Partial Public Class fCarreraSlot
     End Sub
 
     ''' <summary>
+    ''' Deletes the poles of the selected day, with the same locks as their import: not once semis
+    ''' or finals exist.
+    ''' </summary>
+    Private Sub bEliminarPoles_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bEliminarPoles.Click
+        Try
+            Dim indKedada As Integer
+            indKedada = lbKedadas.SelectedIndex
+            If indKedada < 0 Then Throw New Exception("Todavía no hay kedadas.")
+            If competición.dias(indKedada).poles.Count = 0 Then Throw New Exception("Todavía no hay poles.")
+            If competición.dias(indKedada).semis.Count > 0 Then Throw New Exception("Ya se han corrido las semis.")
+            If competición.dias(indKedada).finales.Count > 0 Then Throw New Exception("Ya se han corrido las finales.")
+            If MessageBox.Show("¿Borrar las poles de la kedada?", "PREGUNTA", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                competición.dias(indKedada).borrarPoles()
+                actualizaDatosKedada(competición.dias(indKedada))
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Poles are read from PCLAP or MAARDS only. Unlike semis and finals there is no UR30 branch,
     ''' so a competition with only a UR30 path reaches the exception.
     ''' </summary>
@@ -189,6 +210,22 @@ Partial Public Class fCarreraSlot
         End If
         actualizaDatosSemis(c)
     End Sub
+
+    Private Sub bEliminarSemis_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bEliminarSemis.Click
+        Try
+            Dim indKedada As Integer
+            indKedada = lbKedadas.SelectedIndex
+            If indKedada < 0 Then Throw New Exception("Todavía no hay kedadas.")
+            If competición.dias(indKedada).semis.Count = 0 Then Throw New Exception("Todavía no hay semifinales.")
+            If competición.dias(indKedada).finales.Count > 0 Then Throw New Exception("Ya se han corrido las finales.")
+            If MessageBox.Show("¿Borrar las semifinales de la kedada?", "PREGUNTA", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                competición.dias(indKedada).borrarSemis()
+                actualizaDatosKedada(competición.dias(indKedada))
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
 #End Region
 
 #Region "Finales"
@@ -203,6 +240,21 @@ Partial Public Class fCarreraSlot
                 If MessageBox.Show("Estás importando datos de una kedada/manga que NO es la última.", "¿Es correcto?", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.No Then Exit Sub
             End If
             importarFinales(competición.dias(indKedada).nKedada, competición.dias(indKedada).finales(indFinal), indFinal, competición.dias(indKedada))
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    Private Sub bEliminarFinales_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bEliminarFinales.Click
+        Try
+            Dim indKedada As Integer
+            indKedada = lbKedadas.SelectedIndex
+            If indKedada < 0 Then Throw New Exception("Todavía no hay kedadas.")
+            If competición.dias(indKedada).finales.Count = 0 Then Throw New Exception("Todavía no hay finales.")
+            If MessageBox.Show("¿Borrar las finales de la kedada?", "PREGUNTA", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                competición.dias(indKedada).borrarFinales()
+                actualizaDatosKedada(competición.dias(indKedada))
+            End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -453,9 +505,11 @@ Partial Public Class fCarreraSlot
         indKedada = lbKedadas.SelectedIndex
         ' The combo selections are saved first because actualizaDatosKedada reloads the combos and
         ' resets their selection.
+        Dim indPole As Integer = cbPoles.SelectedIndex
         indSemi = cbSemis.SelectedIndex
         indFinal = cbFinales.SelectedIndex
         actualizaDatosKedada(competición.dias(indKedada))
+        cbPoles.SelectedIndex = indPole
         cbSemis.SelectedIndex = indSemi
         cbFinales.SelectedIndex = indFinal
     End Sub

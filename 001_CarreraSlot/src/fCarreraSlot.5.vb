@@ -505,6 +505,39 @@ Partial Public Class fCarreraSlot
 
         bRellenarFinales.Visible = bRellenarSemis.Visible
     End Sub
+
+    ''' <summary>
+    ''' With a competition open, frmSobre also shows the four mode buttons; each closes the dialog
+    ''' with its own result (frmSobre.vb) and switches that mode on or off.
+    ''' </summary>
+    Private Sub AcercaDeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AcercaDeToolStripMenuItem.Click
+        Dim f As frmSobre
+        Dim r As DialogResult
+
+        If competición Is Nothing Then
+            f = New frmSobre()
+        Else
+            f = New frmSobre(competición)
+        End If
+        r = f.ShowDialog()
+        f.Close()
+
+        If Not competición Is Nothing Then
+            Select Case r
+                Case Windows.Forms.DialogResult.Ignore
+                    competición.modoCampeonato = Not competición.modoCampeonato
+                Case Windows.Forms.DialogResult.Retry
+                    competición.modofinales = Not competición.modofinales
+                Case Windows.Forms.DialogResult.Abort
+                    competición.modoBomilcar = Not competición.modoBomilcar
+                Case Windows.Forms.DialogResult.Yes
+                    competición.modoResitenciaDiscont = Not competición.modoResitenciaDiscont
+                Case Else
+                    Return
+            End Select
+            actualizarDatosPantalla()
+        End If
+    End Sub
     Private Sub LocalizarBaseDeDatosDelUltimateRacingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LocalizarBaseDeDatosDelUltimateRacingToolStripMenuItem.Click
         localizarUR30()
         ActualizarMenuImportar()
@@ -579,6 +612,34 @@ Partial Public Class fCarreraSlot
 
         End Try
 
+    End Sub
+
+    Private Sub ResultadosToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResultadosToolStripMenuItem.Click
+        Try
+            Dim exc As CarreraSlotExcel
+            Dim ruta As String = ""
+
+            If competición Is Nothing Then
+                Throw New Exception("Antes hay que crear una competición.")
+            End If
+
+            If Not rutaCompetición Is Nothing Then
+                ruta = rutaCompetición.DirectoryName
+            End If
+
+            exc = New CarreraSlotExcel
+            status.Text = "Generando el documento Excel con los resultados."
+            If competición.modoCampeonato Then
+                exc.resultadosCAMPEONATO(competición, ruta)
+            Else
+                exc.resultadosCOMPETICIÓN(competición, ruta)
+            End If
+
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            status.Text = ""
+        End Try
     End Sub
 
 #End Region

@@ -251,6 +251,66 @@ Partial Public Class fCarreraSlot
         e.Handled = True
     End Sub
 
+    ''' <summary>
+    ''' Stores an edited pole time in the pole on screen. The first column holds the bare driver
+    ''' name. A point typed as decimal mark is read with the separator of the current culture, the
+    ''' one the grid shows.
+    ''' </summary>
+    Private Sub gPoles_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gPoles.CellEndEdit
+        Try
+            Dim p As Carrera = competición.dias(lbKedadas.SelectedIndex).poles(cbPoles.SelectedIndex)
+            Dim piloto As String = CStr(gPoles.Rows(e.RowIndex).Cells(0).Value)
+            Dim sep As String = Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
+            p.cambiaTiempoEnCarrera(piloto, CDbl(CStr(gPoles.Rows(e.RowIndex).Cells(1).Value).Replace(".", sep)))
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Stores an edited result in the semi or final on screen, finding the driver by name as
+    ''' SimpleIGU does, so a sorted grid still writes to the right driver. Columns: 0 driver, 1 laps,
+    ''' 2 fast lap, 3 average, 4 penalty, 5 fuel.
+    ''' </summary>
+    Private Sub gSemis_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gSemis.CellEndEdit, gFinales.CellEndEdit
+        Dim g As DataGridView = sender
+        Dim p As Carrera
+        Dim piloto As String
+        Dim valor, vueltas, promedio, nuevoPromedio As Double
+        Dim sep As String = Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
+
+        Try
+            If g Is gSemis Then
+                p = competición.dias(lbKedadas.SelectedIndex).semis(cbSemis.SelectedIndex)
+            Else
+                p = competición.dias(lbKedadas.SelectedIndex).finales(cbFinales.SelectedIndex)
+            End If
+            piloto = extraerPilotoDePilotoYDorsal(CStr(g.Rows(e.RowIndex).Cells(0).Value))
+            valor = CDbl(CStr(g.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).Replace(".", sep))
+            Select Case e.ColumnIndex
+                Case 1
+                    ' Read before the laps are overwritten. The average is rescaled so the total
+                    ' time stays the same: 20 laps at 5.000 become 25 laps at 4.000.
+                    vueltas = p.buscarVueltasEnCarrera(piloto)
+                    promedio = p.buscarPromedioEnCarrera(piloto)
+                    p.cambiaVueltasEnCarrera(piloto, valor)
+                    nuevoPromedio = Math.Round(vueltas * promedio / valor, 3)
+                    p.cambiaPromedioEnCarrera(piloto, nuevoPromedio)
+                    g.Rows(e.RowIndex).Cells(3).Value = Format(nuevoPromedio, "00.000")
+                Case 2
+                    p.cambiaTiempoEnCarrera(piloto, valor)
+                Case 3
+                    p.cambiaPromedioEnCarrera(piloto, valor)
+                Case 4
+                    p.cambiaPenalizaciónEnCarrera(piloto, CInt(valor))
+                Case 5
+                    p.cambiaGasolinaEnCarrera(piloto, valor)
+            End Select
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
     Private Sub LocalizarArchivoParaExportarAlPCLAPToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles LocalizarArchivoParaExportarAlPCLAPToolStripMenuItem.Click
         localizarExportPCLAP("")
     End Sub
@@ -363,6 +423,7 @@ Partial Public Class fCarreraSlot
         Dim totalPilotos As Integer = competición.listaPilotos.Count
         Dim pilotosAFinal As Integer = totalPilotos
         Dim competicionAnterior As Competicion = Nothing
+        Dim rutaAnterior As FileInfo = rutaCompetición
 
         Try
             nuevaCompeticionNombre = InputBox("¿Nombre de la competición a crear?", "PREGUNTA", competición.nombre & " - derivada")
@@ -393,7 +454,16 @@ Partial Public Class fCarreraSlot
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            If competicionAnterior IsNot Nothing Then : competición = competicionAnterior : End If
+            If competicionAnterior IsNot Nothing Then
+                ' Saving the derived competition pointed the path, the folder and the lists at it.
+                competición = competicionAnterior
+                rutaCompetición = rutaAnterior
+                If rutaCompetición IsNot Nothing Then
+                    My.Computer.FileSystem.CurrentDirectory = rutaCompetición.DirectoryName
+                    CargarListaCoches()
+                    CargarListaPilotos()
+                End If
+            End If
         End Try
 
     End Sub

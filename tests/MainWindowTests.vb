@@ -1,0 +1,206 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CarreraSlot
+
+''' <summary>
+''' Drives the main window's own rules through its handlers, on a form that is built but not
+''' shown. Handlers are Private, so they are called by reflection. Runs under Xvfb.
+''' </summary>
+Public Class MainWindowTests
+
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Private Shared Function Ventana(ByVal c As Competicion) As fCarreraSlot
+        Dim f As New fCarreraSlot()
+        f.competición = c
+        GetType(fCarreraSlot).GetMethod("actualizarDatosPantalla", Flags).Invoke(f, Nothing)
+        Return f
+    End Function
+
+    Private Shared Function Control(Of T)(ByVal f As fCarreraSlot, ByVal nombre As String) As T
+        Return CType(GetType(fCarreraSlot).GetProperty(nombre, Flags).GetValue(f, Nothing), T)
+    End Function
+
+    Private Shared Sub Pulsar(ByVal f As fCarreraSlot, ByVal manejador As String, ByVal args As EventArgs)
+        GetType(fCarreraSlot).GetMethod(manejador, Flags).Invoke(f, New Object() {Nothing, args})
+    End Sub
+
+    ''' <summary>A competition with one day of six drivers.</summary>
+    Private Shared Function Competición() As Competicion
+        Dim c As New Competicion("COPA", False)
+        c.getConfig().pilotosPorCarrera = 3
+        Dim k As New Kedada(New Date(2024, 3, 2), 1)
+        For Each p As String In {"Rayo", "Cometa", "Turbo", "Nitro", "Pistón", "Bujía"}
+            k.corredores.Add(New CorreCon(p, "Mosler", 0))
+        Next
+        c.dias.Add(k)
+        Return c
+    End Function
+
+    ''' <summary>Poles prepared and timed, so the day is ready for semis.</summary>
+    Private Shared Sub PolesCorridas(ByVal k As Kedada)
+        Dim t As Double = 11.0
+        k.preparaPoles(3, True, False)
+        For Each p As Carrera In k.poles
+            For Each d As Detalle In p.detalles
+                t += 0.1
+                d.tiempo = t
+            Next
+        Next
+    End Sub
+
+    Private Shared Sub SemisCorridas(ByVal k As Kedada)
+        Dim v As Double = 30
+        For Each s As Carrera In k.semis
+            For Each d As Detalle In s.detalles
+                v += 1
+                d.vueltas = v
+                d.tiempo = 10.5
+                d.promedio = 11.0
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PrepararSemisEnModoNormalPreparaLasSemisYLasMuestra()
+        Dim c As Competicion = Competición()
+        PolesCorridas(c.dias(0))
+        Dim f As fCarreraSlot = Ventana(c)
+
+        Pulsar(f, "bPrepararSemis_Click", EventArgs.Empty)
+
+        Assert.NotEmpty(c.dias(0).semis)
+        Assert.Equal(c.dias(0).semis.Count, Control(Of ComboBox)(f, "cbSemis").Items.Count)
+        Assert.Equal(c.dias(0).semis(0).detalles.Count, Control(Of DataGridView)(f, "gSemis").Rows.Count)
+        Assert.Equal(c.dias(0).semis(0).detalles(0).corredor.pilotoyDorsal(), Control(Of DataGridView)(f, "gSemis").Rows(0).Cells(0).Value)
+    End Sub
+
+    <Fact>
+    Public Sub PrepararFinalesEnModoNormalPreparaLasFinales()
+        Dim c As Competicion = Competición()
+        PolesCorridas(c.dias(0))
+        c.dias(0).preparaSemis(3, False, True, False)
+        SemisCorridas(c.dias(0))
+        Dim f As fCarreraSlot = Ventana(c)
+
+        Pulsar(f, "bPrepararFinales_Click", EventArgs.Empty)
+
+        Assert.NotEmpty(c.dias(0).finales)
+        Assert.Equal(c.dias(0).finales.Count, Control(Of ComboBox)(f, "cbFinales").Items.Count)
+        Assert.Equal(1, c.dias.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PrepararFinalesEnModoFinalesPasaDeManga()
+        Dim c As Competicion = Competición()
+        c.modofinales = True
+        c.dias(0).preparaPoles(3, True, True)
+        c.dias(0).preparaSemis(3, False, True, True)
+        c.dias(0).preparaFinales(3, True, False)
+        Dim v As Double = 20
+        For Each fi As Carrera In c.dias(0).finales
+            For Each d As Detalle In fi.detalles
+                v += 1
+                d.vueltas = v
+            Next
+        Next
+        Dim f As fCarreraSlot = Ventana(c)
+
+        Pulsar(f, "bPrepararFinales_Click", EventArgs.Empty)
+
+        Assert.Equal(2, c.dias.Count)
+        Assert.Equal(2, Control(Of ListBox)(f, "lbKedadas").Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub BorrarUnaFilaDePilotosLoQuitaDeLaKedada()
+        Dim c As Competicion = Competición()
+        Dim f As fCarreraSlot = Ventana(c)
+        Dim g As DataGridView = Control(Of DataGridView)(f, "gCorreCon")
+
+        Pulsar(f, "gCorreCon_UserDeletingRow", New DataGridViewRowCancelEventArgs(g.Rows(1)))
+
+        Assert.Equal(5, c.dias(0).corredores.Count)
+        Assert.DoesNotContain(c.dias(0).corredores, Function(cc) cc.piloto = "Cometa")
+        Assert.Equal("Turbo", c.dias(0).corredores(1).piloto)
+    End Sub
+
+    <Fact>
+    Public Sub ElNúmeroEscritoEnLaCajaPasaAlaKedada()
+        Dim c As Competicion = Competición()
+        Dim f As fCarreraSlot = Ventana(c)
+
+        Control(Of TextBox)(f, "tbKedada").Text = "7"
+
+        Assert.Equal(7, c.dias(0).nKedada)
+    End Sub
+
+    <Fact>
+    Public Sub AñadirPilotoConDorsalSeparadoPorComa()
+        Dim c As Competicion = Competición()
+        Dim f As fCarreraSlot = Ventana(c)
+        Control(Of ComboBox)(f, "cbPiloto").Text = "Chasis,8"
+        Control(Of ComboBox)(f, "cbCoche").Text = "Megane"
+
+        Pulsar(f, "bAñadirCorreCon_Click", EventArgs.Empty)
+
+        Dim nuevo As CorreCon = c.dias(0).corredores.Last()
+        Assert.Equal("Chasis", nuevo.piloto)
+        Assert.Equal(8, nuevo.dorsal)
+        Assert.Equal("Megane", nuevo.coche)
+        Assert.Equal(7, Control(Of DataGridView)(f, "gCorreCon").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AnularEsUnInterruptor()
+        Dim c As Competicion = Competición()
+        Dim f As fCarreraSlot = Ventana(c)
+
+        Pulsar(f, "AnularKedadaToolStripMenuItem_Click", EventArgs.Empty)
+        Assert.True(c.dias(0).anulada)
+        Assert.Equal("&Quitar anulación", Control(Of ToolStripMenuItem)(f, "AnularKedadaToolStripMenuItem").Text)
+
+        Pulsar(f, "AnularKedadaToolStripMenuItem_Click", EventArgs.Empty)
+        Assert.False(c.dias(0).anulada)
+    End Sub
+
+    <Fact>
+    Public Sub EditarElTiempoDeUnaPole()
+        Dim c As Competicion = Competición()
+        PolesCorridas(c.dias(0))
+        Dim f As fCarreraSlot = Ventana(c)
+        Dim g As DataGridView = Control(Of DataGridView)(f, "gPoles")
+        Dim piloto As String = CStr(g.Rows(1).Cells(0).Value)
+
+        g.Rows(1).Cells(1).Value = "9.75"
+        Pulsar(f, "gPoles_CellEndEdit", New DataGridViewCellEventArgs(1, 1))
+
+        Assert.Equal(9.75, c.dias(0).poles(0).detalles.First(Function(d) d.corredor.piloto = piloto).tiempo)
+    End Sub
+
+    <Fact>
+    Public Sub EditarLasVueltasDeUnaFinalMantieneElTiempoTotal()
+        Dim c As Competicion = Competición()
+        PolesCorridas(c.dias(0))
+        c.dias(0).preparaSemis(3, False, True, False)
+        SemisCorridas(c.dias(0))
+        c.dias(0).preparaFinales(3, True, False)
+        Dim d As Detalle = c.dias(0).finales(0).detalles(0)
+        d.corredor.dorsal = 5
+        d.vueltas = 20
+        d.promedio = 5.0
+        Dim f As fCarreraSlot = Ventana(c)
+        Dim g As DataGridView = Control(Of DataGridView)(f, "gFinales")
+        ' Sorted by another column, the row no longer matches the detalles index.
+        g.Sort(g.Columns(1), System.ComponentModel.ListSortDirection.Descending)
+        Dim fila As DataGridViewRow = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = d.corredor.pilotoyDorsal())
+
+        fila.Cells(1).Value = "25"
+        Pulsar(f, "gSemis_CellEndEdit", New DataGridViewCellEventArgs(1, fila.Index))
+
+        Assert.Equal(25.0, d.vueltas)
+        Assert.Equal(4.0, d.promedio)
+        Assert.Equal(Format(4.0, "00.000"), fila.Cells(3).Value)
+    End Sub
+
+End Class
