@@ -1,0 +1,80 @@
+Imports System.Data.Common
+Imports System.Windows.Forms
+
+''' <summary>
+''' Import of a heat from the PC Lap Counter database and the race analyser, through the windows'
+''' own Load and button handlers, on the sample database made from stubs/pclc/pclc.sql (needs a
+''' display: run under xvfb-run).
+''' </summary>
+Public Class PCLapTests
+
+    Private Shared ReadOnly scriptPclc As String =
+        Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(PCLapTests).Assembly.Location), "..", "..", "..", "..", "stubs", "pclc", "pclc.sql"))
+
+    ''' <summary>A fresh pclc.mdb made from the sample script with Mono's SQLite provider.</summary>
+    Private Shared Function BasePclc() As String
+        Dim ruta = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "pclc.mdb")
+        Dim tipo = Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756", True)
+        Using cn = CType(Activator.CreateInstance(tipo), DbConnection)
+            cn.ConnectionString = "Data Source=" & ruta
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = File.ReadAllText(scriptPclc)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Return ruta
+    End Function
+
+    Private Shared Function Final1() As Carrera
+        Dim c As New Carrera(3, "Final 1")
+        For Each p In {"Ana", "Berto", "Carla", "Dani", "Eva", "Fede"}
+            c.detalles.Add(New Detalle(New CorreCon(p, ".")))
+        Next
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub ImportarEnModoRapidoPasaLosDatosDeLaUltimaCarrera()
+        Dim c = Final1()
+        Using f As New fPCLAP(BasePclc(), c)
+            f.modoRapido(True)
+            Assert.Equal(DialogResult.OK, f.ShowDialog())
+        End Using
+
+        ' Race 205 of the sample: RaceHistoryClas, RaceHistorySum, and the lap rows of the last
+        ' lap (fuel) and of the best lap (race time).
+        Dim ana = c.detalles(0), fede = c.detalles(5)
+        Assert.Equal({32.0, 6.958, 7.354, 66.36, 115.145}, {ana.vueltas, ana.tiempo, ana.promedio, ana.gasolina, ana.instanteVRC})
+        Assert.Equal({27.0, 8.167, 8.689, 84.64, 163.122}, {fede.vueltas, fede.tiempo, fede.promedio, fede.gasolina, fede.instanteVRC})
+        Assert.Equal({0, 1}, {ana.penalizacion, fede.penalizacion})
+        Assert.Equal("Ana", c.lideroTodasLasVueltas)
+        Assert.Equal(205, c.IDCarreraDelPCLap)
+    End Sub
+
+    <Fact>
+    Public Sub EstadisticasDeLaCarreraSonLasDeSusVueltas()
+        ' By hand from the sample script: the lap times of race 205 (5th value of its lap rows).
+        Dim tiempos = File.ReadAllLines(scriptPclc).
+            Where(Function(l) l.StartsWith("INSERT INTO RaceHistoryLap VALUES (205,")).
+            Select(Function(l) Double.Parse(l.Split(","c)(4), Globalization.CultureInfo.InvariantCulture)).ToList()
+        Dim media = tiempos.Average()
+        Dim varianza = tiempos.Sum(Function(t) (t - media) ^ 2) / (tiempos.Count - 1)
+
+        Dim c = Final1()
+        c.IDCarreraDelPCLap = 205
+        Using f As New fAnalizadorDeCarreras(BasePclc(), c, Nothing)
+            f.Show()
+            CType(f.Controls.Find("bEstadísticas", True)(0), Button).PerformClick()
+            Dim fila = CType(CType(f.Controls.Find("dbgVueltas", True)(0), DataGridView).DataSource, DataTable).Rows(0)
+            Assert.Equal(32, CInt(fila("MaxVueltas")))
+            Assert.Equal(27, CInt(fila("MinVueltas")))
+            Assert.Equal(tiempos.Min(), fila("VRC"))
+            Assert.Equal(tiempos.Max(), fila("VLC"))
+            Assert.Equal(media, CDbl(fila("Promedio")), 9)
+            Assert.Equal(Math.Round(varianza, 3), fila("Varianza"))
+            Assert.Equal(Math.Round(Math.Sqrt(varianza), 3), fila("DesvEst"))
+        End Using
+    End Sub
+
+End Class
