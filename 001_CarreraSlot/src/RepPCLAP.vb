@@ -9,8 +9,8 @@ Public Class RepPCLAP
     Dim datos As DataTable
     Dim carpetaImágenes As String = Nothing
     ''' <summary>
-    ''' System.Timers.Timer raises Elapsed on a thread-pool thread, so label, bar, button and
-    ''' selection changes go through the Invoke helpers below.
+    ''' Elapsed is raised on the form's thread (SynchronizingObject, set in New), as cadaVez
+    ''' changes the grid cells directly; the Invoke helpers below then act at once.
     ''' </summary>
     Dim t As New System.Timers.Timer
     Dim filas As DataRowCollection
@@ -33,6 +33,7 @@ Public Class RepPCLAP
         InitializeComponent()
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
+        t.SynchronizingObject = Me
         coloresCarriles.Add(New Color() {Color.Black, Color.White})
         coloresCarriles.Add(New Color() {Color.Red, Color.Black})
         coloresCarriles.Add(New Color() {Color.Orange, Color.Black})
