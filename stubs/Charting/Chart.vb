@@ -106,7 +106,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 Dim tamDib As Integer = 80 + 40 + bits.Length
                 Using w As New BinaryWriter(File.Create(archivo))
                     ' EMR_HEADER: bounds in pixels, frame in 0.01 mm at 96 dpi, reference device 1920x1080 px = 508x286 mm.
-                    For Each v As Integer In {1, 88, 0, 0, ancho - 1, alto - 1, 0, 0, ancho * 2540 \ 96, alto * 2540 \ 96,
+                    For Each v As Integer In {1, 88, 0, 0, ancho - 1, alto - 1, 0, 0, ancho * 2540 \ 96 - 1, alto * 2540 \ 96 - 1,
                                               &H464D4520, &H10000, 88 + tamDib + 20, 3}
                         w.Write(v)
                     Next
