@@ -53,6 +53,20 @@ Public Class PCLapTests
     End Sub
 
     <Fact>
+    Public Sub ImportarConCambioDeNombreLeeLaBaseConElNombreDeLaBase()
+        Dim c = Final1()
+        c.detalles(3).corredor = New CorreCon("Daniel", ".")
+        Using f As New fPCLAP(BasePclc(), c, "Daniel", "Dani")
+            f.modoRapido(True)
+            Assert.Equal(DialogResult.OK, f.ShowDialog())
+        End Using
+
+        ' Dani's row of race 205, fuel on his last lap and race time of his best lap included.
+        Dim daniel = c.detalles(3)
+        Assert.Equal({28.0, 7.651, 77.61, 23.779}, {daniel.vueltas, daniel.tiempo, daniel.gasolina, daniel.instanteVRC})
+    End Sub
+
+    <Fact>
     Public Sub EstadisticasDeLaCarreraSonLasDeSusVueltas()
         ' By hand from the sample script: the lap times of race 205 (5th value of its lap rows).
         Dim tiempos = File.ReadAllLines(scriptPclc).

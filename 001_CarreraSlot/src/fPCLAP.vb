@@ -151,12 +151,13 @@ Public Partial Class fPCLAP
             carreraAImportar.cambiaPromedioEnCarrera(tmpPil, promedio)
             penalizacion = renglon.Cells(5).Value()
             carreraAImportar.cambiaPenalizaciónEnCarrera(tmpPil, penalizacion)
-            carreraAImportar.cambiaGasolinaEnCarrera(tmpPil, Me.obtenerGasolinaDe(CStr(renglon.Cells(0).Value), tmpPil, CInt(renglon.Cells(2).Value)))
-            Me.carreraAImportar.cambiaInstanteVRCEnCarrera(tmpPil, obtenerInstanteVRCDe(renglon.Cells(0).Value(), tmpPil, renglon.Cells(3).Value()))
-            ' Once a leader is recorded, later rows skip the lookup.
+            carreraAImportar.cambiaGasolinaEnCarrera(tmpPil, Me.obtenerGasolinaDe(CStr(renglon.Cells(0).Value), CStr(renglon.Cells(1).Value), CInt(renglon.Cells(2).Value)))
+            Me.carreraAImportar.cambiaInstanteVRCEnCarrera(tmpPil, obtenerInstanteVRCDe(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value), renglon.Cells(3).Value()))
+            ' Once a leader is recorded, later rows skip the lookup. The database is asked by
+            ' the driver's name there; the race records the (possibly renamed) tmpPil.
             If Me.carreraAImportar.lideroTodasLasVueltas = "" Then
-                tmpRace = Me.pilotoQueLideroTodasLasVueltas(renglon.Cells(0).Value(), tmpPil)
-                Me.carreraAImportar.lideroTodasLasVueltas = tmpRace
+                tmpRace = Me.pilotoQueLideroTodasLasVueltas(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value))
+                Me.carreraAImportar.lideroTodasLasVueltas = IIf(tmpRace = "", "", tmpPil)
             End If
             cantidad += 1
         Next
