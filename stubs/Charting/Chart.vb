@@ -78,8 +78,9 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 Return
             End If
             Dim formatos As ImageFormat() = {ImageFormat.Jpeg, ImageFormat.Png, ImageFormat.Bmp, ImageFormat.Tiff, ImageFormat.Gif}
-            Using imagen As Bitmap = Dibujo()
-                imagen.Save(imageFileName, formatos(format))
+            ' Through a FileStream, so the program's backslash paths are mapped as for any other file.
+            Using imagen As Bitmap = Dibujo(), archivo As New FileStream(imageFileName, FileMode.Create)
+                imagen.Save(archivo, formatos(format))
             End Using
         End Sub
 
