@@ -13,6 +13,8 @@ Public Class MainWindowTests
     Private Shared Function Ventana(ByVal c As Competicion) As fCarreraSlot
         Dim f As New fCarreraSlot()
         f.competición = c
+        ' Form1_Load sets this for the title; the form is not shown here.
+        GetType(fCarreraSlot).GetField("rutaEjecutable", Flags).SetValue(f, GetType(fCarreraSlot).Assembly.Location)
         GetType(fCarreraSlot).GetMethod("actualizarDatosPantalla", Flags).Invoke(f, Nothing)
         Return f
     End Function
@@ -21,8 +23,8 @@ Public Class MainWindowTests
         Return CType(GetType(fCarreraSlot).GetProperty(nombre, Flags).GetValue(f, Nothing), T)
     End Function
 
-    Private Shared Sub Pulsar(ByVal f As fCarreraSlot, ByVal manejador As String, ByVal args As EventArgs)
-        GetType(fCarreraSlot).GetMethod(manejador, Flags).Invoke(f, New Object() {Nothing, args})
+    Private Shared Sub Pulsar(ByVal f As fCarreraSlot, ByVal manejador As String, ByVal args As EventArgs, Optional ByVal origen As Object = Nothing)
+        GetType(fCarreraSlot).GetMethod(manejador, Flags).Invoke(f, New Object() {origen, args})
     End Sub
 
     ''' <summary>A competition with one day of six drivers.</summary>
@@ -191,12 +193,14 @@ Public Class MainWindowTests
         d.promedio = 5.0
         Dim f As fCarreraSlot = Ventana(c)
         Dim g As DataGridView = Control(Of DataGridView)(f, "gFinales")
-        ' Sorted by another column, the row no longer matches the detalles index.
-        g.Sort(g.Columns(1), System.ComponentModel.ListSortDirection.Descending)
+        ' Sorted by laps, the driver with 20 laps goes last, so the row no longer matches the
+        ' detalles index.
+        g.Sort(g.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
         Dim fila As DataGridViewRow = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = d.corredor.pilotoyDorsal())
 
+        Assert.NotEqual(0, fila.Index)
         fila.Cells(1).Value = "25"
-        Pulsar(f, "gSemis_CellEndEdit", New DataGridViewCellEventArgs(1, fila.Index))
+        Pulsar(f, "gSemis_CellEndEdit", New DataGridViewCellEventArgs(1, fila.Index), g)
 
         Assert.Equal(25.0, d.vueltas)
         Assert.Equal(4.0, d.promedio)
