@@ -120,11 +120,13 @@ Public Class MainWindowTests
         Dim f As fCarreraSlot = Ventana(c)
         Dim g As DataGridView = Control(Of DataGridView)(f, "gCorreCon")
 
-        Pulsar(f, "gCorreCon_UserDeletingRow", New DataGridViewRowCancelEventArgs(g.Rows(1)))
+        g.Rows(1).Selected = True
+        Pulsar(f, "gCorreCon_KeyDown", New KeyEventArgs(Keys.Delete))
 
         Assert.Equal(5, c.dias(0).corredores.Count)
         Assert.DoesNotContain(c.dias(0).corredores, Function(cc) cc.piloto = "Cometa")
         Assert.Equal("Turbo", c.dias(0).corredores(1).piloto)
+        Assert.Equal(5, g.Rows.Count)
     End Sub
 
     <Fact>

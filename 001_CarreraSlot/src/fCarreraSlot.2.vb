@@ -93,18 +93,21 @@ Partial Public Class fCarreraSlot
     End Sub
 
     ''' <summary>
-    ''' The Del key removes a row while the list can still be edited. The driver leaves the day
-    ''' too, so grid rows and corredores keep the same indexes.
+    ''' The Del key on a selected row, while the list can still be edited, removes the driver from
+    ''' the day and the grid is rebuilt from it, so grid rows and corredores keep the same indexes.
+    ''' The deletion is done here rather than in UserDeletingRow, which Mono's grid never raises.
     ''' </summary>
-    Private Sub gCorreCon_UserDeletingRow(ByVal sender As Object, ByVal e As DataGridViewRowCancelEventArgs) Handles gCorreCon.UserDeletingRow
-        Try
-            Dim indKedada As Integer = lbKedadas.SelectedIndex
-            competición.dias(indKedada).corredores.RemoveAt(e.Row.Index)
-            lPilotos.Text = competición.dias(indKedada).corredores.Count & " pilotos"
-        Catch ex As Exception
-            e.Cancel = True
-            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        End Try
+    Private Sub gCorreCon_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles gCorreCon.KeyDown
+        If e.KeyCode = Keys.Delete And gCorreCon.AllowUserToDeleteRows And gCorreCon.SelectedRows.Count > 0 Then
+            Try
+                Dim indKedada As Integer = lbKedadas.SelectedIndex
+                competición.dias(indKedada).corredores.RemoveAt(gCorreCon.SelectedRows(0).Index)
+                e.Handled = True
+                actualizaDatosKedada(competición.dias(indKedada))
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+        End If
     End Sub
 #End Region
 
