@@ -352,12 +352,6 @@ Namespace Microsoft.Office.Interop.Excel
             Return New Range(hoja, f1, c1, f1 + filas - 1, c1 + cols - 1, Tipo.Celdas)
         End Function
 
-        Public ReadOnly Property Rows As Range
-            Get
-                Return New Range(hoja, f1, c1, f2, c2, Tipo.Filas)
-            End Get
-        End Property
-
         Public ReadOnly Property Columns As Range
             Get
                 Return New Range(hoja, f1, c1, f2, c2, Tipo.Columnas)
@@ -486,12 +480,9 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Public Function Item(Index As Object) As Shape
-            If TypeOf Index Is String Then
-                Dim s = lista.FirstOrDefault(Function(x) String.Equals(x.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
-                If s Is Nothing Then Throw New COMException("No se encontró el elemento con el nombre especificado: " & CStr(Index))
-                Return s
-            End If
-            Return lista(CInt(Index) - 1)
+            Dim s = lista.FirstOrDefault(Function(x) String.Equals(x.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
+            If s Is Nothing Then Throw New COMException("No se encontró el elemento con el nombre especificado: " & CStr(Index))
+            Return s
         End Function
     End Class
 
