@@ -71,6 +71,25 @@ Public Class RutaRelativaTests
     End Sub
 
     <Fact>
+    Public Sub UnaMetacompeticionGuardadaEncuentraSusCompeticionesAlAbrirla()
+        Dim anterior = Environment.CurrentDirectory
+        Dim carpeta = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Try
+            Dim comp = Path.Combine(carpeta, "liga.comp")
+            File.WriteAllText(comp, "")
+            Dim meta = Path.Combine(Directory.CreateDirectory(Path.Combine(carpeta, "meta")).FullName, "t.metaComp")
+            Dim m As New MetaCompeticion("T")
+            m.añadirCompetición(comp)
+            Environment.CurrentDirectory = Path.GetDirectoryName(meta)
+            MetaCompeticion.salvarMetaCompetición(m, meta)
+            Dim cargada = MetaCompeticion.cargarMetaCompetición(meta)
+            Assert.Equal(comp, cargada.competiciones.Single())
+        Finally
+            Environment.CurrentDirectory = anterior
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MismaCarpetaQuedaEnElPunto()
         Assert.Equal(".\comp", MetaCompeticion.calculoRutaRelativa("C:\a\", "C:\a\comp"))
     End Sub

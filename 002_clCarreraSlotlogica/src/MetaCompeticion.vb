@@ -341,11 +341,11 @@ Public Class MetaCompeticion
     Private Sub calcularRutasRelativasParaLasCompeticiones()
         Dim fi As New FileInfo(rutaMetaComp)
         ' The trailing backslash lets the common-prefix scan count the last folder of the
-        ' metacompetition path.
-        Dim rutaMeta As String = fi.DirectoryName & "\"
+        ' metacompetition path. The scan only knows backslashes, so other separators become one.
+        Dim rutaMeta As String = fi.DirectoryName.Replace("/", "\") & "\"
         competiciones.Clear()
         For Each fi In competicionesFI
-            competiciones.Add(calculoRutaRelativa(rutaMeta, fi.DirectoryName) & "\" & fi.Name)
+            competiciones.Add(calculoRutaRelativa(rutaMeta, fi.DirectoryName.Replace("/", "\")) & "\" & fi.Name)
         Next
     End Sub
 
