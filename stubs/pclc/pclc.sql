@@ -1,7 +1,11 @@
--- Sample PC Lap Counter race history for the OleDb stand-in (an SQLite file in place of the
--- Access database). Make it with:  sqlite3 pclc.mdb < pclc.sql
--- Types as the program reads them: INT ids and counters (Int32 as Jet's Long), DOUBLE times and
--- fuel, DATETIME dates; DriverID compares without case, as in Jet.
+-- Stand-in for PC Lap Counter's Access database pclc.mdb (the lap counter is a host program, and
+-- there is no Jet engine here): an SQLite file with the same tables and columns, read through the
+-- OleDb stand-in (stubs/OleDb). Sample history of one club day: two poles, a semi and two finals
+-- of 3 to 6 drivers, with positions, pit stops, fuel, a stop-and-go, best-lap marks (1 = new
+-- best, 3 = suspicious), a suspicious lap and an uncounted one. Make it with:
+--     sqlite3 pclc.mdb < pclc.sql
+-- Types as the program reads them: INT ids and counters (Int32, as Jet's Long), DOUBLE times and
+-- fuel, DATETIME dates; DriverID compares without regard to case, as in Jet.
 DROP TABLE IF EXISTS RaceHistory; DROP TABLE IF EXISTS RaceHistorySum; DROP TABLE IF EXISTS RaceHistoryClas; DROP TABLE IF EXISTS RaceHistoryLap;
 CREATE TABLE RaceHistory (RaceID INT PRIMARY KEY, RaceName TEXT, RaceDate DATETIME);
 CREATE TABLE RaceHistorySum (RaceID INT, DriverID TEXT COLLATE NOCASE, LapTimeMin DOUBLE, LapTimeAvg DOUBLE, PenaltyTot INT);
