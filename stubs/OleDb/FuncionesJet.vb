@@ -1,6 +1,7 @@
 ' Part of the stand-in for System.Data.OleDb with the Jet provider (Mono has no OleDb, and there is
 ' no Jet engine here): what Jet SQL accepts and SQLite doesn't. StDev and Var are registered as
-' SQLite aggregates; the statement text is rewritten before SQLite sees it.
+' SQLite aggregates and Round as Jet rounds (half to even); the statement text is rewritten before
+' SQLite sees it.
 Imports System.Text
 Imports Mono.Data.Sqlite
 
@@ -13,6 +14,7 @@ Namespace Global.System.Data.OleDb
             If _registradas Then Return
             SqliteFunction.RegisterFunction(GetType(DesviacionJet))
             SqliteFunction.RegisterFunction(GetType(VarianzaJet))
+            SqliteFunction.RegisterFunction(GetType(RedondeoJet))
             _registradas = True
         End Sub
 
@@ -107,6 +109,20 @@ Namespace Global.System.Data.OleDb
         Public Overrides Function Final(contextData As Object) As Object
             If contextData Is Nothing Then Return DBNull.Value
             Return DirectCast(contextData, FuncionesJet.Acumulado).Varianza()
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' Round(x[, decimales]) in place of SQLite's, which rounds halves away from zero.
+    ''' </summary>
+    <SqliteFunction(Name:="Round", Arguments:=-1, FuncType:=FunctionType.Scalar)>
+    Friend Class RedondeoJet
+        Inherits SqliteFunction
+
+        Public Overrides Function Invoke(args() As Object) As Object
+            If args(0) Is Nothing OrElse IsDBNull(args(0)) Then Return DBNull.Value
+            Dim decimales As Integer = If(args.Length > 1, Convert.ToInt32(args(1)), 0)
+            Return Math.Round(Convert.ToDouble(args(0), Globalization.CultureInfo.InvariantCulture), decimales, MidpointRounding.ToEven)
         End Function
     End Class
 
