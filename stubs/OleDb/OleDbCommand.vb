@@ -11,9 +11,7 @@ Namespace Global.System.Data.OleDb
     End Enum
 
     Public Class OleDbParameter
-        Public Property ParameterName As String
-        Public Property OleDbType As OleDbType
-        Public Property Size As Integer
+        Friend ParameterName As String
         Public Property Value As Object
     End Class
 
@@ -24,8 +22,11 @@ Namespace Global.System.Data.OleDb
             Return Add(nombre, tipo, 0)
         End Function
 
+        ''' <summary>
+        ''' The type and size are not kept: SQLite takes each value with its own type.
+        ''' </summary>
         Public Function Add(nombre As String, tipo As OleDbType, tamaño As Integer) As OleDbParameter
-            Dim p As New OleDbParameter With {.ParameterName = nombre, .OleDbType = tipo, .Size = tamaño}
+            Dim p As New OleDbParameter With {.ParameterName = nombre}
             _lista.Add(p)
             Return p
         End Function
