@@ -76,7 +76,7 @@ Partial Public Class fAnalizadorDeCarreras
     End Sub
 
     'Gráfica de Tiempos Totales
-    Private Sub DifTiempos_Click(sender As System.Object, e As System.EventArgs) Handles DifTiempos.Click, Button1.Click
+    Private Sub DifTiempos_Click(sender As System.Object, e As System.EventArgs) Handles DifTiempos.Click
 
         Dim comandoVía As New OleDbCommand
         Dim daVueltas As New OleDbDataAdapter
