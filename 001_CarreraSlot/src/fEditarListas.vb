@@ -51,9 +51,10 @@ Public Class fEditarListas
     Private Sub salvarArchivo()
         Dim sw As System.IO.StreamWriter
         Try
-            ' Overwrites the whole file with the box contents.
+            ' Overwrites the whole file with the box contents. The box already ends each loaded
+            ' line with a line break, so nothing is added, or every Ok would add a blank line.
             sw = New System.IO.StreamWriter(ruta)
-            sw.WriteLine(tbLista.Text)
+            sw.Write(tbLista.Text)
             sw.Close()
         Catch ex As Exception
             MessageBox.Show("Problemas al salvar el archivo " & ruta & ". " & ex.Message, "ERROR", MessageBoxButtons.OK)
