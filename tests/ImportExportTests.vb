@@ -1,5 +1,4 @@
 Imports System.Data.Common
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Import from Ultimate Racing 3.0 and MAARDS and export to PC Lap Counter, through the windows'

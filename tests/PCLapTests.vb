@@ -1,5 +1,4 @@
 Imports System.Data.Common
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Import of a heat from the PC Lap Counter database and the race analyser, through the windows'
