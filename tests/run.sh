@@ -3,7 +3,7 @@
 set -o pipefail
 cd "$(dirname "$0")/.."
 dotnet build CarreraSlot.slnx -nologo -v q || exit 1
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=es_ES.UTF-8
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/bin/Debug/net48/CarreraSlot.Tests.dll -noshadow -parallel none -verbose "$@" | tee /tmp/carreraslot-tests.log
 status=$?

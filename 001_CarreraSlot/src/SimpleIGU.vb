@@ -235,22 +235,21 @@ Public Class SimpleIGU
         p = listaDeCarreras(carreraQueToca)
         Dim dorsal As String
         Dim nuevoTiempo, nuevaVuelta, vueltas, nuevoPromedio, promedio, tiempo, nuevaPenalización, nuevaGasolina As Double
-        Dim sep As String = Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
 
         Try
             dorsal = fPrinc.extraerPilotoDePilotoYDorsal(gCarrera.Rows(e.RowIndex).Cells(0).Value)
             ' Columns: 0 driver, 1 laps, 2 fast lap, 3 average, 4 penalty, 5 fuel.
             Select Case e.ColumnIndex
                 Case 2
-                    ' The dot is replaced by the decimal separator of the current culture, which
-                    ' the implicit conversion to Double follows.
-                    nuevoTiempo = gCarrera.Rows(e.RowIndex).Cells(2).Value.Replace(".", sep)
+                    ' The dot is replaced by a comma before the implicit conversion to Double,
+                    ' which follows the current culture.
+                    nuevoTiempo = gCarrera.Rows(e.RowIndex).Cells(2).Value.Replace(".", ",")
                     p.cambiaTiempoEnCarrera(dorsal, nuevoTiempo)
                 Case 1
                     ' Read before cambiaVueltasEnCarrera overwrites the lap count.
                     tiempo = p.buscarVueltasEnCarrera(dorsal)
                     promedio = p.buscarPromedioEnCarrera(dorsal)
-                    nuevaVuelta = gCarrera.Rows(e.RowIndex).Cells(1).Value.Replace(".", sep)
+                    nuevaVuelta = gCarrera.Rows(e.RowIndex).Cells(1).Value.Replace(".", ",")
                     p.cambiaVueltasEnCarrera(dorsal, nuevaVuelta)
 
                     ' Keeps total time constant: 20 laps at 5.000 is 100 s, so 25 laps gives
@@ -260,14 +259,14 @@ Public Class SimpleIGU
                     p.cambiaPromedioEnCarrera(dorsal, nuevoPromedio)
                     gCarrera.Rows(e.RowIndex).Cells(3).Value = Format(nuevoPromedio, "00.000")
                 Case 4
-                    nuevaPenalización = gCarrera.Rows(e.RowIndex).Cells(4).Value.Replace(".", sep)
+                    nuevaPenalización = gCarrera.Rows(e.RowIndex).Cells(4).Value.Replace(".", ",")
                     ' CInt rounds halves to even, so 2.5 becomes 2.
                     p.cambiaPenalizaciónEnCarrera(dorsal, CInt(nuevaPenalización))
                 Case 3
-                    vueltas = gCarrera.Rows(e.RowIndex).Cells(3).Value.Replace(".", sep)
+                    vueltas = gCarrera.Rows(e.RowIndex).Cells(3).Value.Replace(".", ",")
                     p.cambiaPromedioEnCarrera(dorsal, vueltas)
                 Case 5
-                    nuevaGasolina = gCarrera.Rows(e.RowIndex).Cells(5).Value.Replace(".", sep)
+                    nuevaGasolina = gCarrera.Rows(e.RowIndex).Cells(5).Value.Replace(".", ",")
                     p.cambiaGasolinaEnCarrera(dorsal, nuevaGasolina)
             End Select
 
