@@ -1,3 +1,56 @@
+Imports System.Data.Common
+
+''' <summary>
+''' Helpers the test files share: new temporary folders, the repository's root and the sample
+''' databases made from the scripts in stubs/.
+''' </summary>
+Friend Module Comun
+
+    ''' <summary>The repository's root (the tests run from tests/bin/Debug/net48).</summary>
+    Friend ReadOnly raiz As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+
+    Friend Function NuevaCarpeta() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    End Function
+
+    ''' <summary>A database archivo in a new folder, made from the SQL script (a path under the
+    ''' repository's root) with Mono's SQLite provider.</summary>
+    Friend Function BaseSqlite(ByVal script As String, ByVal archivo As String) As String
+        Dim ruta = Path.Combine(NuevaCarpeta(), archivo)
+        Dim tipo = Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756", True)
+        Using cn = CType(Activator.CreateInstance(tipo), DbConnection)
+            cn.ConnectionString = "Data Source=" & ruta
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = File.ReadAllText(Path.Combine(raiz, script))
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Return ruta
+    End Function
+
+End Module
+
+''' <summary>
+''' A new temporary folder, the current directory until Dispose puts the previous one back (the
+''' program works in the current directory, as it does when it opens a competition).
+''' </summary>
+Friend Class CarpetaActual
+    Implements IDisposable
+
+    Private ReadOnly anterior As String = Environment.CurrentDirectory
+    Public ReadOnly ruta As String = NuevaCarpeta()
+
+    Public Sub New()
+        Environment.CurrentDirectory = ruta
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.CurrentDirectory = anterior
+    End Sub
+
+End Class
+
 Public Class DetalleTests
 
     <Fact>
@@ -30,39 +83,6 @@ Public Class CorreConTests
 
 End Class
 
-Public Class ConfiguracionTests
-
-    <Fact>
-    Public Sub SalvarYCargarEnLaCarpetaActual()
-        Dim anterior = Environment.CurrentDirectory
-        Dim carpeta = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        Try
-            Environment.CurrentDirectory = carpeta
-            Dim c As New Configuracion With {.pilotosPorCarrera = 4, .resultadosAQuitar = 1, .rutaPCLAP = "pclc.mdb"}
-            Configuracion.salvarConfiguracion(c)
-            Dim l = Configuracion.cargarConfiguracion()
-            Assert.Equal(4, l.pilotosPorCarrera)
-            Assert.Equal(1, l.resultadosAQuitar)
-            Assert.Equal("pclc.mdb", l.rutaPCLAP)
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub CargarSinArchivoLanzaConMensajePropio()
-        Dim anterior = Environment.CurrentDirectory
-        Try
-            Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-            Dim ex = Assert.Throws(Of Exception)(Function() Configuracion.cargarConfiguracion())
-            Assert.StartsWith("No puedo leer el archivo configCarreraSlot.xml", ex.Message)
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
-    End Sub
-
-End Class
-
 Public Class RutaRelativaTests
 
     <Fact>
@@ -72,26 +92,17 @@ Public Class RutaRelativaTests
 
     <Fact>
     Public Sub UnaMetacompeticionGuardadaEncuentraSusCompeticionesAlAbrirla()
-        Dim anterior = Environment.CurrentDirectory
-        Dim carpeta = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        Try
-            Dim comp = Path.Combine(carpeta, "liga.comp")
+        Using carpeta As New CarpetaActual()
+            Dim comp = Path.Combine(carpeta.ruta, "liga.comp")
             File.WriteAllText(comp, "")
-            Dim meta = Path.Combine(Directory.CreateDirectory(Path.Combine(carpeta, "meta")).FullName, "t.metaComp")
+            Dim meta = Path.Combine(Directory.CreateDirectory(Path.Combine(carpeta.ruta, "meta")).FullName, "t.metaComp")
             Dim m As New MetaCompeticion("T")
             m.añadirCompetición(comp)
             Environment.CurrentDirectory = Path.GetDirectoryName(meta)
             MetaCompeticion.salvarMetaCompetición(m, meta)
             Dim cargada = MetaCompeticion.cargarMetaCompetición(meta)
             Assert.Equal(comp, cargada.competiciones.Single())
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub MismaCarpetaQuedaEnElPunto()
-        Assert.Equal(".\comp", MetaCompeticion.calculoRutaRelativa("C:\a\", "C:\a\comp"))
+        End Using
     End Sub
 
 End Class

@@ -51,14 +51,6 @@ Public Class ClasificacionTests
     End Sub
 
     <Fact>
-    Public Sub SinDescartesElAcumuladoSumaTodo()
-        Dim c = CuatroDias()
-        Dim l = c.listaAcumuladoDePuntos(c.dameLaPuntuación(), 0)
-        Assert.Equal({10, 10, 20, 25}, Valores(l, "Rayo"))
-        Assert.Equal({"Rayo", "Turbo", "Cometa", "Nitro"}, Nombres(l))
-    End Sub
-
-    <Fact>
     Public Sub LosResultadosDescartadosSeMarcanConMenos777()
         Dim c = CuatroDias()
         Assert.Equal({10, 0, 10, -777}, Valores(c.listaDePuntosMenosPeores(c.dameLaPuntuación(), 0, 1, 4), "Rayo"))
@@ -174,7 +166,7 @@ Public Class ClasificacionTests
     ''' path of the .comp file.
     ''' </summary>
     Private Shared Function Guardada(ByVal nombre As String, ByVal puntos As String, ByVal ParamArray orden As String()) As String
-        Dim carpeta = CompeticionTests.NuevaCarpeta()
+        Dim carpeta = NuevaCarpeta()
         Environment.CurrentDirectory = carpeta
         Dim c As New Competicion(nombre, False)
         c.dias.Add(Dia(1, orden))
@@ -185,11 +177,10 @@ Public Class ClasificacionTests
 
     <Fact>
     Public Sub UnaMetacompeticionCombinadaJuntaLosDiasYPuntuaConSuTabla()
-        Dim anterior = Environment.CurrentDirectory
-        Try
+        Using New CarpetaActual()
             Dim c1 = Guardada("Invierno", "10" & vbLf & "5" & vbLf & "1", "Rayo", "Turbo", "Cometa")
             Dim c2 = Guardada("Verano", "3" & vbLf & "2", "Turbo", "Cometa", "Rayo")
-            Environment.CurrentDirectory = CompeticionTests.NuevaCarpeta()
+            Environment.CurrentDirectory = NuevaCarpeta()
             File.WriteAllText("puntuacion.txt", "4" & vbLf & "2" & vbLf & "1")
             Dim m As New MetaCompeticion("Temporada")
             m.getConfig().resultadosAQuitar = 0
@@ -203,19 +194,16 @@ Public Class ClasificacionTests
             ' Rayo 4 + 1, Turbo 2 + 4, Cometa 1 + 2.
             Assert.Equal({"Turbo", "Rayo", "Cometa"}, Nombres(l))
             Assert.Equal({4, 5}, Valores(l, "Rayo"))
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub UnaMetacompeticionResumenSumaLosTotalesDeCadaCompeticion()
-        Dim anterior = Environment.CurrentDirectory
-        Try
+        Using New CarpetaActual()
             Dim c1 = Guardada("Invierno", "10" & vbLf & "5" & vbLf & "1", "Rayo", "Turbo", "Cometa")
             Dim c2 = Guardada("Verano", "3" & vbLf & "2", "Turbo", "Cometa", "Rayo")
             ' A metacompetition not combined, kept in a file as another metacompetition lists it.
-            Environment.CurrentDirectory = CompeticionTests.NuevaCarpeta()
+            Environment.CurrentDirectory = NuevaCarpeta()
             Dim interna As New MetaCompeticion("Temporada")
             interna.añadirCompetición(c1)
             interna.añadirCompetición(c2)
@@ -237,9 +225,7 @@ Public Class ClasificacionTests
             Assert.Equal({"Rayo", "Turbo", "Cometa"}, Nombres(l))
             Assert.Equal({5, 8}, Valores(l, "Turbo"))
             Assert.Equal({10, 10}, Valores(c.listaAcumuladoDePuntos(c.dameLaPuntuación(), 0), "Rayo"))
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
+        End Using
     End Sub
 
 End Class

@@ -5,10 +5,6 @@
 <Collection("CarpetaActual")>
 Public Class CompeticionTests
 
-    Friend Shared Function NuevaCarpeta() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-    End Function
-
     ''' <summary>
     ''' A day whose Final A has run: the pilots finish in the order given, each with its car.
     ''' </summary>
@@ -27,10 +23,7 @@ Public Class CompeticionTests
 
     <Fact>
     Public Sub SalvarYCargarConservaDiasPilotosYCarreras()
-        Dim anterior = Environment.CurrentDirectory
-        Try
-            Dim carpeta = NuevaCarpeta()
-            Environment.CurrentDirectory = carpeta
+        Using carpeta As New CarpetaActual()
             Dim c As New Competicion("Liga", False)
             c.modofinales = True
             c.getConfig().pilotosPorCarrera = 4
@@ -42,12 +35,12 @@ Public Class CompeticionTests
             c.dias.Add(DiaCorrido(2, "Ford", "Cometa", "Rayo"))
             c.dias(1).anulada = True
             c.dias(1).finales(0).detalles(1).penalizacion = -1001
-            Competicion.salvarCompetición(c, Path.Combine(carpeta, "Liga.comp"))
+            Competicion.salvarCompetición(c, Path.Combine(carpeta.ruta, "Liga.comp"))
 
             Environment.CurrentDirectory = NuevaCarpeta()
-            Dim l As Competicion = Competicion.cargarCompetición(Path.Combine(carpeta, "Liga.comp"))
+            Dim l As Competicion = Competicion.cargarCompetición(Path.Combine(carpeta.ruta, "Liga.comp"))
 
-            Assert.Equal(carpeta, Environment.CurrentDirectory)
+            Assert.Equal(carpeta.ruta, Environment.CurrentDirectory)
             Assert.Equal("Liga", l.nombre)
             Assert.True(l.modofinales)
             Assert.Equal(4, l.getConfig().pilotosPorCarrera)
@@ -59,66 +52,34 @@ Public Class CompeticionTests
             Assert.Equal({"Cometa", "Rayo"}, l.dias(1).finales(0).detalles.Select(Function(d) d.corredor.piloto).ToArray())
             Assert.Equal({40.0, 39.0}, l.dias(1).finales(0).detalles.Select(Function(d) d.vueltas).ToArray())
             Assert.Equal(-1001, l.dias(1).finales(0).detalles(1).penalizacion)
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub CargarSinConfiguracionLanzaConElNombreDelArchivo()
-        Dim anterior = Environment.CurrentDirectory
-        Try
-            Dim carpeta = NuevaCarpeta()
-            Dim archivo = Path.Combine(carpeta, "Liga.comp")
-            Environment.CurrentDirectory = carpeta
+        Using carpeta As New CarpetaActual()
+            Dim archivo = Path.Combine(carpeta.ruta, "Liga.comp")
             Competicion.salvarCompetición(New Competicion("Liga", False), archivo)
-            File.Delete(Path.Combine(carpeta, "configCarreraSlot.xml"))
+            File.Delete("configCarreraSlot.xml")
             Dim ex = Assert.Throws(Of Exception)(Function() Competicion.cargarCompetición(archivo))
             Assert.StartsWith("No puedo leer el archivo " & archivo, ex.Message)
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
+            Assert.Contains("No puedo leer el archivo configCarreraSlot.xml", ex.Message)
+        End Using
     End Sub
 
     <Fact>
-    Public Sub LaPuntuacionSeLeeDeLaCarpetaActualSaltandoLineasEnBlanco()
-        Dim anterior = Environment.CurrentDirectory
-        Try
-            Environment.CurrentDirectory = NuevaCarpeta()
-            File.WriteAllText("puntuacion.txt", "25" & vbCrLf & vbCrLf & " 18 " & vbCrLf & "15" & vbCrLf & vbCrLf)
-            Dim c As New Competicion("Liga", False)
-            c.cargarPuntuacion()
-            Assert.Equal({25, 18, 15}, c.dameLaPuntuación().ToArray())
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub SinArchivoDePuntuacionLaTablaQuedaVacia()
-        Dim anterior = Environment.CurrentDirectory
-        Try
-            Environment.CurrentDirectory = NuevaCarpeta()
+    Public Sub LaPuntuacionSaltaLineasEnBlancoSinArchivoQuedaVaciaYNoNumeroLanza()
+        Using New CarpetaActual()
             Dim c As New Competicion("Liga", False)
             c.cargarPuntuacion()
             Assert.Empty(c.dameLaPuntuación())
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub UnaLineaQueNoEsNumeroLanza()
-        Dim anterior = Environment.CurrentDirectory
-        Try
-            Environment.CurrentDirectory = NuevaCarpeta()
+            File.WriteAllText("puntuacion.txt", "25" & vbCrLf & vbCrLf & " 18 " & vbCrLf & "15" & vbCrLf & vbCrLf)
+            c.cargarPuntuacion()
+            Assert.Equal({25, 18, 15}, c.dameLaPuntuación().ToArray())
             File.WriteAllText("puntuacion.txt", "25" & vbCrLf & "diez" & vbCrLf)
-            Dim c As New Competicion("Liga", False)
             Dim ex = Assert.Throws(Of Exception)(Sub() c.cargarPuntuacion())
             Assert.Contains("diez", ex.Message)
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
+        End Using
     End Sub
 
     <Fact>

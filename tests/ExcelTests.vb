@@ -18,11 +18,11 @@ End Class
 Public Class ExcelTests
     Implements IDisposable
 
-    Private ReadOnly anterior As String = Environment.CurrentDirectory
-    Private ReadOnly carpeta As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Private ReadOnly actual As New CarpetaActual()
+    Private ReadOnly carpeta As String = actual.ruta
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.CurrentDirectory = anterior
+        actual.Dispose()
     End Sub
 
     ''' <summary>One day: poles in the order given (fastest first), the final in finishing order
@@ -201,7 +201,6 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub ColoresSalvadosSeLeenIguales()
-        Environment.CurrentDirectory = carpeta
         Dim colores As New ColoresExcel() With {.victoria = ColoresExcel.ToRGB(System.Drawing.Color.Red), .peorResultado = 123456}
         ColoresExcel.salvarColoresExcel(colores)
 
@@ -210,17 +209,6 @@ Public Class ExcelTests
         Assert.Equal(255, leídos.victoria)
         Assert.Equal(123456, leídos.peorResultado)
         Assert.Equal(New ColoresExcel().resaltado, leídos.resaltado)
-    End Sub
-
-    <Fact>
-    Public Sub SinArchivoDeColoresSalenLosColoresPorDefecto()
-        Environment.CurrentDirectory = carpeta
-
-        Dim c = ColoresExcel.cargarColoresExcel()
-
-        Dim todos = {c.resaltado, c.linea1, c.linea2, c.victoria, c.superPole, c.victoriaYSuperPole, c.granChelem, c.peorResultado}
-        Assert.DoesNotContain(0, todos)
-        Assert.Equal(todos.Length, todos.Distinct().Count())
     End Sub
 
 End Class

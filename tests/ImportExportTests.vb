@@ -1,13 +1,8 @@
-Imports System.Data.Common
-
 ''' <summary>
 ''' Import from Ultimate Racing 3.0 and MAARDS and export to PC Lap Counter, through the windows'
 ''' own Load and button handlers (needs a display: run under xvfb-run).
 ''' </summary>
 Public Class ImportExportTests
-
-    Private Shared ReadOnly carpetaTests As String =
-        Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", ".."))
 
     Private Shared Function Manga(ParamArray corredores As CorreCon()) As Carrera
         Dim c As New Carrera(3, "Final A")
@@ -25,25 +20,10 @@ Public Class ImportExportTests
         CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
     End Sub
 
-    ''' <summary>The UR30 sample database, made from stubs/ur30/ur30.sql with Mono's SQLite provider.</summary>
-    Private Shared Function BaseUR30() As String
-        Dim ruta = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".db")
-        Dim tipo = Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756", True)
-        Using cn = CType(Activator.CreateInstance(tipo), DbConnection)
-            cn.ConnectionString = "Data Source=" & ruta
-            cn.Open()
-            Using cmd = cn.CreateCommand()
-                cmd.CommandText = File.ReadAllText(Path.Combine(carpetaTests, "..", "stubs", "ur30", "ur30.sql"))
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        Return ruta
-    End Function
-
     <Fact>
     Public Sub ImportarDelUR30PasaVueltasVRCYPromedioDeLaUltimaCarrera()
         Dim c = Manga(New CorreCon("ANA", "Audi", 1), New CorreCon("BRUNO", "Seat", 2), New CorreCon("CARLOS", "Ford", 3))
-        Using f As New fUR30(BaseUR30(), c)
+        Using f As New fUR30(BaseSqlite(Path.Combine("stubs", "ur30", "ur30.sql"), "ur30.db"), c)
             f.Show()
             Pulsar(f, "bPasarDatos")
         End Using
@@ -59,7 +39,7 @@ Public Class ImportExportTests
     <Fact>
     Public Sub ImportarDelMAARDSPasaVueltasYVRCDeLaUltimaCarreraDelArchivo()
         Dim c = Manga(New CorreCon("ANA", "Audi", 1), New CorreCon("BRUNO", "Seat", 2), New CorreCon("CARLOS", "Ford", 3))
-        Using f As New fMAARDS(Path.Combine(carpetaTests, "data", "maards.txt"), c)
+        Using f As New fMAARDS(Path.Combine(raiz, "tests", "data", "maards.txt"), c)
             f.Show()
             Pulsar(f, "bPasarDatos")
         End Using
@@ -72,9 +52,10 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
-    Public Sub ExportarAlPCLAPEscribeCarrilYPilotoPorDorsalEnOrdenDeCarril()
-        Dim ruta = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".txt")
-        Dim c = Manga(New CorreCon("ANA", "Audi", 3), New CorreCon("NOPILOTO", "", 0), New CorreCon("BRUNO", "Seat", 1), New CorreCon("CARLOS", "Ford", 2))
+    Public Sub ExportarAlPCLAPEscribeCarrilYPilotoPorDorsalOPosicionEnOrdenDeCarril()
+        Dim ruta = Path.Combine(NuevaCarpeta(), "carrera.txt")
+        ' DANI has no dorsal: his lane is his place in the heat, NOPILOTO counted.
+        Dim c = Manga(New CorreCon("ANA", "Audi", 3), New CorreCon("NOPILOTO", "", 0), New CorreCon("BRUNO", "Seat", 1), New CorreCon("DANI", "Ford"))
         Using f As New fExportPCLAP(ruta, c)
             f.Show()
             Pulsar(f, "bExportar")
@@ -82,24 +63,10 @@ Public Class ImportExportTests
 
         Assert.Equal({"Segment" & vbTab & "Piste" & vbTab & "Pilote" & vbTab & "Team" & vbTab & "car" & vbTab & "endlap" & vbTab & "fuel" & vbTab & "fuelmax",
                       "1" & vbTab & "1" & vbTab & "BRUNO" & vbTab & "(none)" & vbTab & "Seat" & vbTab & "0" & vbTab & "100" & vbTab & "100",
-                      "1" & vbTab & "2" & vbTab & "CARLOS" & vbTab & "(none)" & vbTab & "Ford" & vbTab & "0" & vbTab & "100" & vbTab & "100",
-                      "1" & vbTab & "3" & vbTab & "ANA" & vbTab & "(none)" & vbTab & "Audi" & vbTab & "0" & vbTab & "100" & vbTab & "100"},
+                      "1" & vbTab & "3" & vbTab & "ANA" & vbTab & "(none)" & vbTab & "Audi" & vbTab & "0" & vbTab & "100" & vbTab & "100",
+                      "1" & vbTab & "4" & vbTab & "DANI" & vbTab & "(none)" & vbTab & "Ford" & vbTab & "0" & vbTab & "100" & vbTab & "100"},
                      File.ReadAllLines(ruta))
         Assert.Equal(3, c.detalles.Count)
-    End Sub
-
-    <Fact>
-    Public Sub ExportarAlPCLAPSinDorsalUsaLaPosicionEnLaMangaContandoNOPILOTO()
-        Dim ruta = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".txt")
-        Dim c = Manga(New CorreCon("ANA", "Audi"), New CorreCon("NOPILOTO", ""), New CorreCon("BRUNO", "Seat"))
-        Using f As New fExportPCLAP(ruta, c)
-            f.Show()
-            Pulsar(f, "bExportar")
-        End Using
-
-        Dim lineas = File.ReadAllLines(ruta)
-        Assert.Equal({"1", "3"}, lineas.Skip(1).Select(Function(l) l.Split(vbTab)(1)))
-        Assert.Equal({"ANA", "BRUNO"}, lineas.Skip(1).Select(Function(l) l.Split(vbTab)(2)))
     End Sub
 
     <Fact>

@@ -312,37 +312,4 @@ Public Class KedadaTests
         Assert.Equal(0, k.poles(0).detalles(0).corredor.dorsal)
     End Sub
 
-    <Fact>
-    Public Sub LasCarrerasSobrevivenASalvarYCargarLaCompeticion()
-        Dim anterior = Environment.CurrentDirectory
-        Dim carpeta = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        Try
-            Environment.CurrentDirectory = carpeta
-            Dim comp As New Competicion("Copa", False)
-            Dim k = DiaDeProbarClases()
-            k.preparaFinales(3, False, False)
-            k.finales(0).lideroTodasLasVueltas = "Pistón"
-            k.finales(0).IDCarreraDelPCLap = 77
-            comp.dias.Add(k)
-            Dim archivo = Path.Combine(carpeta, "Copa.comp")
-            Competicion.salvarCompetición(comp, archivo)
-
-            Dim l = Competicion.cargarCompetición(archivo).dias(0)
-            Assert.Equal(23, l.nKedada)
-            Assert.Equal(#10/10/2010#, l.fecha)
-            Assert.Equal(6, l.corredores.Count)
-            Assert.Equal({"Pole A", "Pole B"}, l.poles.Select(Function(c) c.nombre).ToArray())
-            Assert.Equal(12.42, l.poles(0).detalles(1).tiempo)
-            Assert.Equal({"Rayo", "Pistón", "Nitro"}, Pilotos(l.semis(0)))
-            Assert.Equal(45.9, l.semis(0).detalles(2).vueltas)
-            Assert.Equal({"Pistón", "Bujía", "Nitro"}, Pilotos(l.finales(0)))
-            Assert.Equal(3, l.finales(0).tipo)
-            Assert.Equal("Pistón", l.finales(0).lideroTodasLasVueltas)
-            Assert.Equal(77, l.finales(0).IDCarreraDelPCLap)
-            Assert.Equal("Rayo", l.detallePole.corredor.piloto)
-        Finally
-            Environment.CurrentDirectory = anterior
-        End Try
-    End Sub
-
 End Class

@@ -1,5 +1,3 @@
-Imports System.Data.Common
-
 ''' <summary>
 ''' Import of a heat from the PC Lap Counter database and the race analyser, through the windows'
 ''' own Load and button handlers, on the sample database made from stubs/pclc/pclc.sql (needs a
@@ -7,22 +5,10 @@ Imports System.Data.Common
 ''' </summary>
 Public Class PCLapTests
 
-    Private Shared ReadOnly scriptPclc As String =
-        Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(PCLapTests).Assembly.Location), "..", "..", "..", "..", "stubs", "pclc", "pclc.sql"))
+    Private Shared ReadOnly scriptPclc As String = Path.Combine("stubs", "pclc", "pclc.sql")
 
-    ''' <summary>A fresh pclc.mdb made from the sample script with Mono's SQLite provider.</summary>
     Private Shared Function BasePclc() As String
-        Dim ruta = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "pclc.mdb")
-        Dim tipo = Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756", True)
-        Using cn = CType(Activator.CreateInstance(tipo), DbConnection)
-            cn.ConnectionString = "Data Source=" & ruta
-            cn.Open()
-            Using cmd = cn.CreateCommand()
-                cmd.CommandText = File.ReadAllText(scriptPclc)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        Return ruta
+        Return BaseSqlite(scriptPclc, "pclc.mdb")
     End Function
 
     Private Shared Function Final1() As Carrera
@@ -68,7 +54,7 @@ Public Class PCLapTests
     <Fact>
     Public Sub EstadisticasDeLaCarreraSonLasDeSusVueltas()
         ' By hand from the sample script: the lap times of race 205 (5th value of its lap rows).
-        Dim tiempos = File.ReadAllLines(scriptPclc).
+        Dim tiempos = File.ReadAllLines(Path.Combine(raiz, scriptPclc)).
             Where(Function(l) l.StartsWith("INSERT INTO RaceHistoryLap VALUES (205,")).
             Select(Function(l) Double.Parse(l.Split(","c)(4), Globalization.CultureInfo.InvariantCulture)).ToList()
         Dim media = tiempos.Average()
