@@ -124,7 +124,7 @@ Public Class Competicion
 
     Private Sub añadirPiloto(ByVal lista As List(Of String), ByVal piloto As String)
         ' NOPILOTO marks an empty lane.
-        If piloto Is Nothing OrElse piloto = "NOPILOTO" Then Exit Sub
+        If piloto = "NOPILOTO" Then Exit Sub
         For Each p As String In lista
             If p.CompareTo(piloto) = 0 Then Exit Sub
         Next
@@ -238,7 +238,7 @@ Public Class Competicion
         Dim lista As New List(Of CorreCon)(k.corredores)
         For Each c As Carrera In k.poles.Concat(k.semis).Concat(k.finales)
             For Each d As Detalle In c.detalles
-                If d.corredor IsNot Nothing Then lista.Add(d.corredor)
+                lista.Add(d.corredor)
             Next
         Next
         Return lista

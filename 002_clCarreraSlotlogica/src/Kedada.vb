@@ -238,9 +238,6 @@ Public Class Kedada
     ''' order of that day's pole times, and drivers without a time follow in their list order.
     ''' </summary>
     Public Sub cargarPilotosKedadaAnterior(ByVal kedadaAnterior As Kedada, ByVal porPoles As Boolean)
-        If kedadaAnterior Is Nothing Then
-            Throw New Exception("No hay kedada de la que copiar los pilotos.")
-        End If
         Dim orden As New List(Of CorreCon)
         If porPoles Then
             For Each d As Detalle In kedadaAnterior.polesOrdenadas()
@@ -264,7 +261,7 @@ Public Class Kedada
     ''' </summary>
     Public Sub cargarTodosLosPilotosDeLaLista(ByVal lista As List(Of String), ByVal kedadaAnterior As Kedada)
         For Each piloto As String In lista
-            If piloto Is Nothing OrElse piloto.Trim() = "" Then Continue For
+            If piloto.Trim() = "" Then Continue For
             If buscarCorreCon(piloto) IsNot Nothing Then Continue For
             Dim anterior As CorreCon = Nothing
             If kedadaAnterior IsNot Nothing Then
@@ -712,7 +709,7 @@ Public Class Kedada
     ''' running on from one final to the next. Points from the table by position (0 past its end)
     ''' plus the pole and fastest-race-lap bonuses. Empty until Final A has run.
     ''' </summary>
-    Public Function puntuarFinales(ByVal puntuacion As List(Of Integer), ByVal puntosPorPole As Integer, Optional ByVal puntosPorVRC As Integer = 0) As List(Of Object)
+    Public Function puntuarFinales(ByVal puntuacion As List(Of Integer), ByVal puntosPorPole As Integer, ByVal puntosPorVRC As Integer) As List(Of Object)
         Dim l As New List(Of Object)
         If finales.Count = 0 OrElse Not finales(0).yaCorrida Then Return l
         Dim noClasificados As New List(Of Detalle)
@@ -727,7 +724,7 @@ Public Class Kedada
     ''' <summary>
     ''' Finals mode: every final that has run is ranked on its own, positions from 1 in each.
     ''' </summary>
-    Public Function puntuarFinalesIndividuales(ByVal puntuacion As List(Of Integer), ByVal puntosPorPole As Integer, Optional ByVal puntosPorVRC As Integer = 0) As List(Of Object)
+    Public Function puntuarFinalesIndividuales(ByVal puntuacion As List(Of Integer), ByVal puntosPorPole As Integer, ByVal puntosPorVRC As Integer) As List(Of Object)
         Dim l As New List(Of Object)
         For Each f As Carrera In finales
             If f.yaCorrida Then
@@ -839,7 +836,7 @@ Public Class Kedada
     ''' </summary>
     Public Function granChelem() As String
         If compResistencia IsNot Nothing Then
-            Return IIf(lideroTodasLasVueltasDeKedada Is Nothing, "", lideroTodasLasVueltasDeKedada)
+            Return lideroTodasLasVueltasDeKedada
         End If
         Dim dc As Detalle = detalleCarrera
         Dim dp As Detalle = detallePole
@@ -878,19 +875,5 @@ Public Class Kedada
         Return l
     End Function
 #End Region
-
-    Public Overrides Function ToString() As String
-        Dim s As String = "Kedada " & nKedada & " - " & CStr(fecha) & vbCrLf
-        For Each c As CorreCon In corredores
-            s &= "  " & c.pilotoyDorsal() & " (" & c.coche & ")" & vbCrLf
-        Next
-        For Each c As Carrera In poles.Concat(semis).Concat(finales)
-            s &= c.nombre & vbCrLf
-            For Each d As Detalle In c.detalles
-                s &= "  " & d.corredor.piloto & vbTab & d.tiempo & vbTab & d.vueltas & vbCrLf
-            Next
-        Next
-        Return s
-    End Function
 
 End Class

@@ -52,10 +52,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Sub DataBind()
             enlazado = True
             If _dataSource Is Nothing Then Return
-            Dim tabla As DataTable = TryCast(_dataSource, DataTable)
-            If tabla Is Nothing Then
-                Throw New NotSupportedException("This chart binds only a DataTable, not " & _dataSource.GetType().Name & ".")
-            End If
+            Dim tabla As DataTable = DirectCast(_dataSource, DataTable)
             For Each serie As Series In Series
                 If serie.YValueMembers <> "" Then
                     Dim miembros() As String = serie.YValueMembers.Split(","c).Select(Function(m) m.Trim()).ToArray()

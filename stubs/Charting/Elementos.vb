@@ -113,10 +113,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     Public Class ToolTipEventArgs
         Inherits EventArgs
 
-        Public Sub New(ByVal resultado As HitTestResult)
-            HitTestResult = resultado
-        End Sub
-
         Public ReadOnly Property HitTestResult As HitTestResult
         Public Property Text As String = ""
     End Class

@@ -50,7 +50,6 @@ Namespace Microsoft.Office.Interop.Excel
     End Enum
 
     Public Enum XlYesNoGuess
-        xlGuess = 0
         xlYes = 1
         xlNo = 2
     End Enum
