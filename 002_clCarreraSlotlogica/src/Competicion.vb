@@ -419,19 +419,7 @@ Public Class Competicion
     ''' by the total.
     ''' </summary>
     Public Function listaDePuntos(ByVal puntuación As List(Of Integer), ByVal puntosPorPole As Integer, ByVal n As Integer) As List(Of Object)
-        Dim pilotos As List(Of String) = Nothing, puntos As Integer(,) = Nothing, posiciones As Integer(,) = Nothing, conResultado As Boolean(,) = Nothing
-        resultados(puntuación, puntosPorPole, getConfig().puntosPorVRC, n, pilotos, puntos, posiciones, conResultado)
-        Dim filas As New List(Of Object)
-        Dim claves As New List(Of Integer)
-        For p As Integer = 0 To pilotos.Count - 1
-            Dim l As New List(Of Integer)
-            For i As Integer = 0 To n - 1
-                l.Add(puntos(p, i))
-            Next
-            filas.Add({pilotos(p), l})
-            claves.Add(totalFila(puntos, p, n))
-        Next
-        Return ordenar(filas, claves)
+        Return listaDePuntosMenosPeores(puntuación, puntosPorPole, 0, n)
     End Function
 
     ''' <summary>
@@ -505,22 +493,7 @@ Public Class Competicion
     ''' sum.
     ''' </summary>
     Public Function listaAcumuladoDePuntos(ByVal puntuación As List(Of Integer), ByVal puntosPorPole As Integer) As List(Of Object)
-        Dim n As Integer = nKedadas()
-        Dim pilotos As List(Of String) = Nothing, puntos As Integer(,) = Nothing, posiciones As Integer(,) = Nothing, conResultado As Boolean(,) = Nothing
-        resultados(puntuación, puntosPorPole, getConfig().puntosPorVRC, n, pilotos, puntos, posiciones, conResultado)
-        Dim filas As New List(Of Object)
-        Dim claves As New List(Of Integer)
-        For p As Integer = 0 To pilotos.Count - 1
-            Dim l As New List(Of Integer)
-            Dim suma As Integer = 0
-            For i As Integer = 0 To n - 1
-                suma += puntos(p, i)
-                l.Add(suma)
-            Next
-            filas.Add({pilotos(p), l})
-            claves.Add(suma)
-        Next
-        Return ordenar(filas, claves)
+        Return listaAcumuladoDePuntosMenosPeores(puntuación, puntosPorPole, 0)
     End Function
 
     ''' <summary>
