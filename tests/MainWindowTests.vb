@@ -159,11 +159,12 @@ Public Class MainWindowTests
         Dim c As Competicion = Competición()
         Dim f As fCarreraSlot = Ventana(c)
 
-        Pulsar(f, "AnularKedadaToolStripMenuItem_Click", EventArgs.Empty)
+        Dim anular As ToolStripMenuItem = Control(Of ToolStripMenuItem)(f, "AnularKedadaToolStripMenuItem")
+        anular.PerformClick()
         Assert.True(c.dias(0).anulada)
-        Assert.Equal("&Quitar anulación", Control(Of ToolStripMenuItem)(f, "AnularKedadaToolStripMenuItem").Text)
+        Assert.Equal("&Quitar anulación", anular.Text)
 
-        Pulsar(f, "AnularKedadaToolStripMenuItem_Click", EventArgs.Empty)
+        anular.PerformClick()
         Assert.False(c.dias(0).anulada)
     End Sub
 

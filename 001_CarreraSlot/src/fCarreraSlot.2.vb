@@ -40,9 +40,6 @@ Partial Public Class fCarreraSlot
         End Try
     End Sub
 
-    Private Sub AnularKedadaToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AnularKedadaToolStripMenuItem.Click
-        anularKedada()
-    End Sub
 
     Private Sub lbKedadas_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lbKedadas.KeyUp
         If e.KeyCode = Keys.Back Or e.KeyCode = Keys.Delete Then

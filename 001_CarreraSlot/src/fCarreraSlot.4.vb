@@ -627,7 +627,7 @@ Partial Public Class fCarreraSlot
         borrarKedada()
     End Sub
 
-    Private Sub AnularKedadaToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AnularKedadaToolStripMenuItem1.Click
+    Private Sub AnularKedadaToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AnularKedadaToolStripMenuItem1.Click, AnularKedadaToolStripMenuItem.Click
         anularKedada()
     End Sub
 
