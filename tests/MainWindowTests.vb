@@ -209,4 +209,16 @@ Public Class MainWindowTests
         Assert.Equal(Format(4.0, "00.000"), fila.Cells(3).Value)
     End Sub
 
+    ''' <summary>Started as the user starts it: the window's update check must give up, not end the
+    ''' program, where the server's name does not resolve (this machine has no entry for it).</summary>
+    <Fact>
+    Public Sub SinNombreDelServidorDeVersionesElProgramaSigueAbierto()
+        Dim inicio As New ProcessStartInfo("mono", """" & GetType(fCarreraSlot).Assembly.Location & """") With {.UseShellExecute = False, .WorkingDirectory = NuevaCarpeta()}
+        Using p As Process = Process.Start(inicio)
+            Dim terminado As Boolean = p.WaitForExit(8000)
+            If Not terminado Then p.Kill()
+            Assert.False(terminado)
+        End Using
+    End Sub
+
 End Class

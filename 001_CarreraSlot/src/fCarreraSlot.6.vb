@@ -563,6 +563,8 @@ Partial Public Class fCarreraSlot
                 End If
             Catch ex As PingException
                 ' sin problema, me be hacer el ping, me rindo 
+            Catch ex As Sockets.SocketException
+                ' Mono da así el nombre que no se resuelve: también me rindo
             End Try
         End If
     End Sub
