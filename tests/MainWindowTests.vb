@@ -155,6 +155,31 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AñadirPilotoSinCocheLeDaElCochePunto()
+        Dim c As Competicion = Competición()
+        Dim f As fCarreraSlot = Ventana(c)
+        Control(Of ComboBox)(f, "cbPiloto").Text = "Carlos"
+
+        Pulsar(f, "bAñadirCorreCon_Click", EventArgs.Empty)
+
+        Assert.Equal(".", c.dias(0).corredores.Last().coche)
+    End Sub
+
+    <Fact>
+    Public Sub ElCocheSeEscribeEnLaRejillaDePilotos()
+        Dim c As Competicion = Competición()
+        Dim f As fCarreraSlot = Ventana(c)
+        Dim g As DataGridView = Control(Of DataGridView)(f, "gCorreCon")
+
+        g.CurrentCell = g.Rows(2).Cells(1)
+        Assert.True(g.BeginEdit(True))
+        g.EditingControl.Text = "Megane"
+        g.EndEdit()
+
+        Assert.Equal("Megane", c.dias(0).corredores(2).coche)
+    End Sub
+
+    <Fact>
     Public Sub AnularEsUnInterruptor()
         Dim c As Competicion = Competición()
         Dim f As fCarreraSlot = Ventana(c)

@@ -64,7 +64,7 @@ Partial Public Class fCarreraSlot
 
 #Region "Crear las tablas de Pilotos con Coche de cada kedada"
     ''' <summary>
-    ''' Adds the driver in cbPiloto with the car in cbCoche to the selected day. "RAYO,8" gives the
+    ''' Adds the driver in cbPiloto with the car in cbCoche ("." when empty) to the selected day. "RAYO,8" gives the
     ''' driver RAYO with dorsal 8. The button is the form's AcceptButton, so Enter does the same.
     ''' </summary>
     Private Sub bAñadirCorreCon_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bAñadirCorreCon.Click
@@ -80,7 +80,7 @@ Partial Public Class fCarreraSlot
                 dorsal = CInt(piloto.Substring(piloto.IndexOf(",") + 1))
                 piloto = piloto.Substring(0, piloto.IndexOf(","))
             End If
-            competición.dias(indKedada).añadirCorreCon(piloto, cbCoche.Text, dorsal)
+            competición.dias(indKedada).añadirCorreCon(piloto, IIf(cbCoche.Text.Trim() = "", ".", cbCoche.Text), dorsal)
             actualizaDatosKedada(competición.dias(indKedada))
             cbPiloto.Text = ""
             cbPiloto.Focus()

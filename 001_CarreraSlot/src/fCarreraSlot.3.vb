@@ -282,8 +282,9 @@ Partial Public Class fCarreraSlot
             'No hay ni poles y se puden añadirán corredores
             gCorreCon.ReadOnly = False
             ' Even when drivers can be edited, the Piloto column stays read-only and only the car
-            ' can change.
+            ' can change (Mono keeps the column's own ReadOnly, which the designer sets).
             Piloto.ReadOnly = True
+            Coche.ReadOnly = False
             gCorreCon.AllowUserToDeleteRows = True
             bAñadirCorreCon.Enabled = True
         End If
