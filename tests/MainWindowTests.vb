@@ -91,26 +91,53 @@ Public Class MainWindowTests
         Assert.Equal(1, c.dias.Count)
     End Sub
 
-    <Fact>
-    Public Sub PrepararFinalesEnModoFinalesPasaDeManga()
-        Dim c As Competicion = Competición()
-        c.modofinales = True
-        c.dias(0).preparaPoles(3, True, True)
-        c.dias(0).preparaSemis(3, False, True, True)
-        c.dias(0).preparaFinales(3, True, False)
-        Dim v As Double = 20
-        For Each fi As Carrera In c.dias(0).finales
-            For Each d As Detalle In fi.detalles
+    ''' <summary>Preparar Manga Inicial, laps typed into every final of the manga (the best driver
+    ''' of each final last), then Pasar de Manga.</summary>
+    Private Shared Function PrimeraMangaYPasarDeManga(ByVal c As Competicion) As fCarreraSlot
+        Dim f As fCarreraSlot = Ventana(c)
+        Pulsar(f, "bPrepararSemis_Click", EventArgs.Empty)
+        Assert.Empty(c.dias(0).semis)
+        Assert.Equal({"Final A", "Final B"}, c.dias(0).finales.Select(Function(x) x.nombre).ToArray())
+        Dim cb As ComboBox = Control(Of ComboBox)(f, "cbFinales")
+        Dim g As DataGridView = Control(Of DataGridView)(f, "gFinales")
+        Dim v As Integer = 20
+        For i As Integer = 0 To cb.Items.Count - 1
+            cb.SelectedIndex = i
+            For Each fila As DataGridViewRow In g.Rows
                 v += 1
-                d.vueltas = v
+                fila.Cells(1).Value = CStr(v)
+                Pulsar(f, "gSemis_CellEndEdit", New DataGridViewCellEventArgs(1, fila.Index), g)
             Next
         Next
-        Dim f As fCarreraSlot = Ventana(c)
-
         Pulsar(f, "bPrepararFinales_Click", EventArgs.Empty)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ModoFinalesPrimeraMangaEnFinalesYPasarDeManga()
+        Dim c As Competicion = Competición()
+        c.modofinales = True
+
+        PrimeraMangaYPasarDeManga(c)
+
+        ' Rayo, Turbo, Pistón in Final A with 21-23 laps; Cometa, Nitro, Bujía in B with 24-26.
+        Assert.Equal(2, c.dias.Count)
+        Assert.Equal({"Bujía", "Nitro", "Cometa"}, c.dias(1).finales(0).detalles.Select(Function(d) d.corredor.piloto).ToArray())
+        Assert.Equal({"Pistón", "Turbo", "Rayo"}, c.dias(1).finales(1).detalles.Select(Function(d) d.corredor.piloto).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ModoResistenciaPrimeraMangaEnFinalesYPasarDeMangaConLaTablaGeneral()
+        Dim c As Competicion = Competición()
+        c.modoResitenciaDiscont = True
+
+        Dim f As fCarreraSlot = PrimeraMangaYPasarDeManga(c)
 
         Assert.Equal(2, c.dias.Count)
-        Assert.Equal(2, Control(Of ListBox)(f, "lbKedadas").Items.Count)
+        Assert.Equal("Bujía", c.dias(1).finales(0).detalles(0).corredor.piloto)
+        Control(Of ListBox)(f, "lbKedadas").SelectedIndex = 0
+        Dim tabla As DataGridView = Control(Of DataGridView)(f, "gTodasPoles")
+        Assert.Equal({"Bujía", "Nitro", "Cometa", "Pistón", "Turbo", "Rayo"}, tabla.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
     End Sub
 
     <Fact>

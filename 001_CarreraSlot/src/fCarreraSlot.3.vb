@@ -659,7 +659,7 @@ Partial Public Class fCarreraSlot
                 Throw New Exception("Debes de configurar el programa primero.")
             End If
             k = competición.dias.Item(i)
-            k.preparaSemis(competición.getConfig().pilotosPorCarrera, False, competición.getConfig().ultimosAlParedonSemis, competición.modofinales)
+            k.preparaSemis(competición.getConfig().pilotosPorCarrera, False, competición.getConfig().ultimosAlParedonSemis, competición.modofinales Or competición.modoResitenciaDiscont)
             actualizaDatosKedada(k)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)

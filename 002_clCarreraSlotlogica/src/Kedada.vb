@@ -349,7 +349,9 @@ Public Class Kedada
     ''' Semis from the pole ranking (without poles, from the driver list). Alternating deals the
     ''' ranking in turn (1st to Semi A, 2nd to Semi B…), directo in blocks. With
     ''' ultimosAlParedon ("Beneficios del Poleman") the drivers left over go to the last semis,
-    ''' not to the first ones, so the poleman's semi is not the crowded one.
+    ''' not to the first ones, so the poleman's semi is not the crowded one. With modofinales (finals
+    ''' and endurance modes, "Preparar Manga Inicial") they are dealt into the finals instead: the
+    ''' day's first manga.
     ''' </summary>
     Public Sub preparaSemis(ByVal pilotosPorCarrera As Integer, ByVal directo As Boolean, ByVal ultimosAlParedon As Boolean, ByVal modofinales As Boolean)
         Dim orden As New List(Of CorreCon)
@@ -365,16 +367,19 @@ Public Class Kedada
         If orden.Count = 0 Then
             Throw New Exception("No hay corredores en la kedada.")
         End If
-        semis.Clear()
+        Dim destino As List(Of Carrera) = IIf(modofinales, finales, semis)
+        Dim tipo As Integer = IIf(modofinales, 3, 2)
+        Dim prefijo As String = IIf(modofinales, "Final ", "Semi ")
+        destino.Clear()
         Dim t As List(Of Integer) = tamaños(orden.Count, pilotosPorCarrera, ultimosAlParedon)
         If directo Then
             Dim lista As New List(Of Detalle)
             For Each c As CorreCon In orden
                 lista.Add(nuevoDetalle(c))
             Next
-            semis.AddRange(cortarEnCarreras(lista, t, 2, "Semi "))
+            destino.AddRange(cortarEnCarreras(lista, t, tipo, prefijo))
         Else
-            semis.AddRange(repartirAlternando(orden, t.Count, ultimosAlParedon, 2, "Semi "))
+            destino.AddRange(repartirAlternando(orden, t.Count, ultimosAlParedon, tipo, prefijo))
         End If
     End Sub
 
@@ -422,10 +427,11 @@ Public Class Kedada
     End Function
 
     ''' <summary>
-    ''' Every semi row, most laps first, then the lower average. Never throws.
+    ''' Every semi row, most laps first, then the lower average. Never throws. A day without semis
+    ''' (a manga, whose heats are finals) ranks its finals.
     ''' </summary>
     Public Function semisOrdenadas() As List(Of Detalle)
-        Return detallesDe(semis).OrderByDescending(Function(d) d.vueltas).ThenBy(Function(d) d.promedio <= 0).ThenBy(Function(d) d.promedio).ToList()
+        Return detallesDe(IIf(semis.Count > 0, semis, finales)).OrderByDescending(Function(d) d.vueltas).ThenBy(Function(d) d.promedio <= 0).ThenBy(Function(d) d.promedio).ToList()
     End Function
 
     Public Sub borrarPoles()
