@@ -16,6 +16,11 @@ Public Class KedadaTests
         Return c.detalles.Select(Function(d) d.corredor.piloto).ToArray()
     End Function
 
+    ''' <summary>The day's laps per driver as "name laps", from calcularTotalVueltas.</summary>
+    Private Shared Function Vueltas(k As Kedada, comp As Competicion) As String()
+        Return k.calcularTotalVueltas(comp).Select(Function(f) CStr(f(0) & " " & f(1))).ToArray()
+    End Function
+
     Private Shared Function Heat(nombre As String, ParamArray filas As Object()) As Carrera
         ' filas: pairs of driver name and laps.
         Dim c As New Carrera(3, nombre)
@@ -121,7 +126,7 @@ Public Class KedadaTests
 
     <Fact>
     Public Sub CampeonatoRondaInicialYPasarDeRondaHastaLaFinal()
-        Dim comp As New Competicion("Copa", False)
+        Dim comp As New Competicion("Copa", False) With {.modoCampeonato = True}
         Dim k = Dia("A", "B", "C", "D", "E", "F")
         k.nKedada = 1
         comp.dias.Add(k)
@@ -146,6 +151,11 @@ Public Class KedadaTests
         ronda2.pasarRonda(3, True, comp)
         Assert.Equal(3, comp.dias.Count)
         Assert.Equal({"C", "A", "B"}, Pilotos(ronda2.finales(0)))
+        ' Each race's laps count once, in its round; the finals only rank them.
+        Assert.Equal({"A 50", "B 49", "C 48", "D 47", "E 46", "F 45"}, Vueltas(k, comp))
+        Assert.Empty(Vueltas(comp.dias(1), comp))
+        Assert.Equal({"C 52", "A 51", "B 50"}, Vueltas(ronda2, comp))
+        Assert.Equal(101.0, comp.calculaTotalVueltas("A"))
     End Sub
 
     <Fact>
@@ -197,6 +207,7 @@ Public Class KedadaTests
         Dim filas = k.puntuarFinales(New List(Of Integer) From {10, 8, 6, 4}, 0, 0)
         Assert.Equal({"P3", "P2", "P1", "P4"}, filas.Select(Function(f) CType(f(0), Detalle).corredor.piloto).ToArray())
         Assert.Equal("P3", k.Ganador)
+        Assert.Equal({"P3 33", "P2 31", "P1 30", "P4 29"}, Vueltas(k, New Competicion("Bomilcar", False) With {.modoBomilcar = True}))
     End Sub
 
     <Fact>

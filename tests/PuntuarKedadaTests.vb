@@ -88,7 +88,7 @@ Public Class PuntuarKedadaTests
         Assert.Equal(91.0, CType(filas(0)(0), Detalle).vueltas)
         Assert.Equal("A", comp.dias(0).detalleCarrera.corredor.piloto)
         Assert.Equal("A", comp.dias(0).granChelem())
-        Assert.Equal({"A 31", "B 30", "C 28"}, comp.dias(1).calcularTotalVueltas().Select(Function(f) CStr(f(0) & " " & f(1))).ToArray())
+        Assert.Equal({"A 31", "B 30", "C 28"}, comp.dias(1).calcularTotalVueltas(comp).Select(Function(f) CStr(f(0) & " " & f(1))).ToArray())
     End Sub
 
     <Fact>

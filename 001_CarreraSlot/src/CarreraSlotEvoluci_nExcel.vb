@@ -408,7 +408,7 @@ Public Class CarreraSlotEvoluciónExcel
         For Each diaKedada In competición.dias
 
             ' Items are (name, laps) pairs, as read by buscaVueltasDelPiloto.
-            lVueltas = diaKedada.calcularTotalVueltas
+            lVueltas = diaKedada.calcularTotalVueltas(competición)
 
             For i = 1 To cPilotos
 

@@ -90,7 +90,7 @@ Partial Public Class CarreraSlotExcel
         Dim col As Integer = colCom + 1
         For Each k As Kedada In competición.dias
             ' obtenemos tabla de vueltas anterior
-            Dim lVueltas As List(Of Object) = k.calcularTotalVueltas()
+            Dim lVueltas As List(Of Object) = k.calcularTotalVueltas(competición)
             ' bucle filas de pilotos
             For i = 1 To npilotos
                 ' "X" is text, so SUM and COUNT ignore annulled days.

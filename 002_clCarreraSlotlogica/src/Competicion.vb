@@ -187,7 +187,7 @@ Public Class Competicion
     End Function
 
     Private Function vueltasEn(ByVal k As Kedada, ByVal piloto As String) As Double
-        For Each fila In k.calcularTotalVueltas()
+        For Each fila In k.calcularTotalVueltas(Me)
             Dim p As String = fila(0)
             If p.CompareTo(piloto) = 0 Then
                 Return fila(1)

@@ -549,13 +549,13 @@ Public Class Kedada
     ''' <summary>
     ''' One row per driver, new Detalle whose vueltas is his total over the days given, most laps
     ''' first (equal totals keep the order of first appearance). Annulled days count only when
-    ''' conAnuladas.
+    ''' conAnuladas; the finals only when conFinales.
     ''' </summary>
-    Private Shared Function totalesDeVueltas(ByVal dias As IEnumerable(Of Kedada), Optional ByVal conAnuladas As Boolean = False) As List(Of Detalle)
+    Private Shared Function totalesDeVueltas(ByVal dias As IEnumerable(Of Kedada), Optional ByVal conAnuladas As Boolean = False, Optional ByVal conFinales As Boolean = True) As List(Of Detalle)
         Dim totales As New List(Of Detalle)
         For Each k As Kedada In dias
             If k.anulada And Not conAnuladas Then Continue For
-            For Each d As Detalle In detallesDe(k.semis).Concat(detallesDe(k.finales))
+            For Each d As Detalle In detallesDe(k.semis).Concat(detallesDe(k.finales).Where(Function(x) conFinales))
                 Dim t As Detalle = totales.Find(Function(x) x.corredor.piloto.CompareTo(d.corredor.piloto) = 0)
                 If t Is Nothing Then
                     t = New Detalle(New CorreCon(d.corredor.piloto, d.corredor.coche, d.corredor.dorsal))
@@ -871,11 +871,13 @@ Public Class Kedada
     End Property
 
     ''' <summary>
-    ''' Rows {piloto, vueltas} with each driver's laps in the day's races (semis and finals).
+    ''' Rows {piloto, vueltas} with each driver's laps in the day's races: the semis, and the finals
+    ''' but in championship and Bomilcar mode, whose finals rank the races (pasarRonda,
+    ''' calcularResultadosModoBomilcar) and are not raced.
     ''' </summary>
-    Public Function calcularTotalVueltas() As List(Of Object)
+    Public Function calcularTotalVueltas(ByVal comp As Competicion) As List(Of Object)
         Dim l As New List(Of Object)
-        For Each d As Detalle In totalesDeVueltas({Me}, True)
+        For Each d As Detalle In totalesDeVueltas({Me}, True, Not (comp.modoCampeonato Or comp.modoBomilcar))
             l.Add(New Object() {d.corredor.piloto, d.vueltas})
         Next
         Return l
