@@ -80,7 +80,6 @@ Public Class PuntuarKedadaTests
         comp.dias(2).finales.Add(Heat("Final A", "A", 30.0, 10.5, "B", 28.5, 10.5, "C", 33.0, 8.5))
         Assert.Equal("B", comp.dias(0).Ganador)
 
-        comp.dias(0).esDeResistencia(comp)
         comp.dias(0).lideroTodasLasVueltasDeKedada = "A"
         ' Laps A 91, B 90.5, C 90; A has the pole, C the fastest lap of all three days.
         Dim filas = comp.dias(0).puntuarResistencia(comp)

@@ -756,9 +756,10 @@ Public Class Kedada
     ''' <summary>
     ''' Discontinuous endurance: drivers ranked by their laps over every day of comp, points from
     ''' comp's table plus its pole and fastest-lap bonuses. Row item 0 is a new Detalle whose
-    ''' vueltas is the total.
+    ''' vueltas is the total. This day then stands for comp (esDeResistencia).
     ''' </summary>
     Public Function puntuarResistencia(ByVal comp As Competicion) As List(Of Object)
+        esDeResistencia(comp)
         Dim l As New List(Of Object)
         filas(l, totalesDeVueltas(comp.dias), 1, comp.dameLaPuntuación(), comp.getConfig().puntosPorPole, comp.getConfig().puntosPorVRC)
         Return l
