@@ -42,10 +42,10 @@ Partial Public Class CarreraSlotExcel
         Next
 
         ' marco y fondos 
-        xRange = oSheet.Range(Columna(colIni + 1) & formatFila.ToString & ":" & Columna(colIni + 3) & (formatFila + numTiempos).ToString)
-        ' Sorts by the second column of the range (TIEMPO), ascending by default. The position
-        ' column colIni is outside the range, so the "1º", "2º"… written afterwards by
-        ' coloresDatos follow the sorted order.
+        xRange = oSheet.Range(Columna(colIni + 1) & (formatFila + 1).ToString & ":" & Columna(colIni + 3) & (formatFila + numTiempos).ToString)
+        ' Sorts only the data rows, below the header row, by the second column of the range
+        ' (TIEMPO), ascending by default. The position column colIni is outside the range, so the
+        ' "1º", "2º"… written afterwards by coloresDatos follow the sorted order.
         xRange.Sort(xRange.Columns(2))
 
         ' The last column is colIni + 3 when cars are shown and colIni + 2 when they are not. Data
@@ -86,9 +86,9 @@ Partial Public Class CarreraSlotExcel
         Next
 
         ' Ordenar. Debe estar después de rellenar 
-        xRange = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 3) & (filaCom + numTiempos).ToString)
-        ' Same sort as in mostrarVRPole. It has to run after the rows are filled, and it leaves
-        ' the position column colCom out of the range.
+        xRange = oSheet.Range(Columna(colCom + 1) & (filaCom + 1).ToString & ":" & Columna(colCom + 3) & (filaCom + numTiempos).ToString)
+        ' Same sort as in mostrarVRPole, of the data rows only. It has to run after the rows are
+        ' filled, and it leaves the header row and the position column colCom out of the range.
         xRange.Sort(xRange.Columns(2))
 
         coloresDatos(numTiempos, filaCom + 1, oSheet, Columna(colCom), Columna(colCom + 2 + IIf(conCoches, 1, 0)))
@@ -215,9 +215,8 @@ Partial Public Class CarreraSlotExcel
         Next
 
         ' The 2 sorts descending by the second column (the count in x(1)), so the most wins come
-        ' first. The range starts at the title row filaCom - 1 and ends one row past the last data
-        ' row.
-        xRange = oSheet.Range(Columna(colCom + 1) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom + numVictorias).ToString)
+        ' first. Only the data rows are sorted, from filaCom to the last one, not the merged title.
+        xRange = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 2) & (filaCom + numVictorias - 1).ToString)
         xRange.Sort(xRange.Columns(2), 2)
 
         coloresDatos(numVictorias, filaCom, oSheet, Columna(colCom), Columna(colCom + 2))
