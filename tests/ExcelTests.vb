@@ -200,6 +200,25 @@ Public Class ExcelTests
     End Sub
 
     <Fact>
+    Public Sub PalmarésDeMetaCompeticiónConMenosDeTresClasificados()
+        Dim duo As New Competicion("DUO", False)
+        duo.getConfig().resultadosAQuitar = 0
+        duo.dias.Add(Dia(1, Nothing, {"Bea", "Ana"}))
+        Guardada(duo, "duo")
+        Environment.CurrentDirectory = carpeta
+        File.WriteAllLines("puntuacion.txt", {"10", "8", "6", "5"})
+        Dim mc As New MetaCompeticion("PAREJAS")
+        mc.getConfig().metaCompComoCompCombinada = False
+        mc.añadirCompetición(Path.Combine(carpeta, "duo", "DUO.comp"))
+
+        Dim x = Informe(Sub() Call New CarreraSlotExcel().resultadosMETACOMPETICIÓN(mc, carpeta))
+
+        ' Two classified: the summary row and the competition's row leave the third place empty.
+        Assert.Equal({"PAREJAS", "Bea (10)", "Ana (8)", ""}, FilaDe(x, "Palmarés", 5, "C", "F", "G", "H"))
+        Assert.Equal({"DUO", "Bea (10)", "Ana (8)", ""}, FilaDe(x, "Palmarés", 8, "C", "F", "G", "H"))
+    End Sub
+
+    <Fact>
     Public Sub ColoresSalvadosSeLeenIguales()
         Dim colores As New ColoresExcel() With {.victoria = ColoresExcel.ToRGB(System.Drawing.Color.Red), .peorResultado = 123456}
         ColoresExcel.salvarColoresExcel(colores)

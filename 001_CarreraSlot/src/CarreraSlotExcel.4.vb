@@ -197,10 +197,10 @@ Partial Public Class CarreraSlotExcel
             nKedadas += IIf(co.modoResitenciaDiscont, 1, (co.nKedadas - co.nKedadasAnuladas))
         Next
         oSheet.Cells(filaCom + lin, colCom + 2) = nKedadas
-        ' palm must hold at least three entries of (name, points); fewer raises an exception.
-        oSheet.Cells(filaCom + lin, colCom + 3) = palm(0)(0) & " (" & palm(0)(1).ToString & ")"
-        oSheet.Cells(filaCom + lin, colCom + 4) = palm(1)(0) & " (" & palm(1)(1).ToString & ")"
-        oSheet.Cells(filaCom + lin, colCom + 5) = palm(2)(0) & " (" & palm(2)(1).ToString & ")"
+        ' palm holds entries of (name, points); with fewer than three the missing places stay empty.
+        If palm.Count > 0 Then oSheet.Cells(filaCom + lin, colCom + 3) = palm(0)(0) & " (" & palm(0)(1).ToString & ")"
+        If palm.Count > 1 Then oSheet.Cells(filaCom + lin, colCom + 4) = palm(1)(0) & " (" & palm(1)(1).ToString & ")"
+        If palm.Count > 2 Then oSheet.Cells(filaCom + lin, colCom + 5) = palm(2)(0) & " (" & palm(2)(1).ToString & ")"
 
         'formatos
         coloresDatos(n, filaCom + 1, oSheet, Columna(colCom - 1), Columna(colCom + 5), True)

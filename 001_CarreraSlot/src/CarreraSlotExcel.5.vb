@@ -40,11 +40,10 @@ Partial Public Class CarreraSlotExcel
                     mcTableroClasi = com.listaAcumuladoDePuntosMenosPeoresVersion2(com.dameLaPuntuación, com.getConfig.puntosPorPole, com.getConfig.resultadosAQuitar)
                 End If
                 ' Each entry holds the name at index 0 and a list at index 1 whose last item is
-                ' shown as the total. The top three rows are read without a check, so at least
-                ' three entries are required.
-                oSheet.Cells(filaCom + linea, colCom + 3) = mcTableroClasi(0)(0) & " (" & mcTableroClasi(0)(1).item(mcTableroClasi(0)(1).count - 1).ToString & ")"
-                oSheet.Cells(filaCom + linea, colCom + 4) = mcTableroClasi(1)(0) & " (" & mcTableroClasi(1)(1).item(mcTableroClasi(1)(1).count - 1).ToString & ")"
-                oSheet.Cells(filaCom + linea, colCom + 5) = mcTableroClasi(2)(0) & " (" & mcTableroClasi(2)(1).item(mcTableroClasi(2)(1).count - 1).ToString & ")"
+                ' shown as the total. With fewer than three entries the missing places stay empty.
+                If mcTableroClasi.Count > 0 Then oSheet.Cells(filaCom + linea, colCom + 3) = mcTableroClasi(0)(0) & " (" & mcTableroClasi(0)(1).item(mcTableroClasi(0)(1).count - 1).ToString & ")"
+                If mcTableroClasi.Count > 1 Then oSheet.Cells(filaCom + linea, colCom + 4) = mcTableroClasi(1)(0) & " (" & mcTableroClasi(1)(1).item(mcTableroClasi(1)(1).count - 1).ToString & ")"
+                If mcTableroClasi.Count > 2 Then oSheet.Cells(filaCom + linea, colCom + 5) = mcTableroClasi(2)(0) & " (" & mcTableroClasi(2)(1).item(mcTableroClasi(2)(1).count - 1).ToString & ")"
                 linea += 1
             End If
         Next
