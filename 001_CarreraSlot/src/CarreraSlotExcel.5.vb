@@ -47,7 +47,9 @@ Partial Public Class CarreraSlotExcel
                 linea += 1
             End If
         Next
-        ' Colours and borders start one column to the left of colCom.
+        ' From here, cuenta counts the rows written, not the listed competitions. Colours and
+        ' borders start one column to the left of colCom.
+        cuenta = linea - 1
         coloresDatos(cuenta, filaCom + 1, oSheet, CarreraSlotExcel.Columna(colCom - 1), CarreraSlotExcel.Columna(colCom + 5), True)
         bordesMarco(oSheet, CarreraSlotExcel.Columna(colCom - 1) & filaCom.ToString & ":" & CarreraSlotExcel.Columna(colCom + 5) & filaCom.ToString, CarreraSlotExcel.Columna(colCom - 1) & (filaCom + 1).ToString & ":" & CarreraSlotExcel.Columna(colCom + 5) & (filaCom + cuenta).ToString)
         rg = oSheet.Range(CarreraSlotExcel.Columna(colCom) & filaCom.ToString & ":" & CarreraSlotExcel.Columna(colCom + 5) & (filaCom + cuenta).ToString)
