@@ -230,7 +230,7 @@ Public Class CarreraSlotEvoluciónExcel
 
             ' En el libro me pide leyendas, en uno no
             s = chart.SeriesCollection(1)
-            s.XValues = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 1 + cuantasKedadas) & filaCom.ToString)
+            s.XValues = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + cuantasKedadas) & filaCom.ToString)
 
             For i = 1 To cuantosPilotos
                 chart.SeriesCollection(i).Name = oSheet.Cells(filaCom + i, colCom).value

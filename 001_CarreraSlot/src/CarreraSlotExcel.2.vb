@@ -146,7 +146,7 @@ Partial Public Class CarreraSlotExcel
                         oSheet.Cells(f, 6).NumberFormat = "0.00"
                         oSheet.Cells(f, 7).Value = dt.vueltas
                         oSheet.Cells(f, 7).NumberFormat = "0.0"
-                        oSheet.Cells(f, 8).Value = dt.penalizacion
+                        oSheet.Cells(f, 8).Value = mostrarPenalización(dt.penalizacion)
                         f += 1
                     Next dt
                 Next c
