@@ -152,3 +152,47 @@ Public Class CompeticionTests
     End Sub
 
 End Class
+
+''' <summary>
+''' Metacompetitions made of competitions and metacompetitions saved in their own folders.
+''' </summary>
+<Collection("CarpetaActual")>
+Public Class MetaCompeticionTests
+
+    ''' <summary>A competition of one day (points 10, 5, 1) saved in a new folder; its path.</summary>
+    Private Shared Function Comp(ByVal nombre As String, ByVal ParamArray orden As String()) As String
+        Environment.CurrentDirectory = NuevaCarpeta()
+        Dim c As New Competicion(nombre, False)
+        c.dias.Add(CompeticionTests.DiaCorrido(1, ".", orden))
+        Competicion.salvarCompetición(c, nombre & ".comp")
+        File.WriteAllText("puntuacion.txt", "10" & vbLf & "5" & vbLf & "1")
+        Return Path.GetFullPath(nombre & ".comp")
+    End Function
+
+    ''' <summary>A metacompetition of the files saved in a new folder; its path.</summary>
+    Private Shared Function Meta(ByVal nombre As String, ByVal combinada As Boolean, ByVal ParamArray archivos As String()) As String
+        Environment.CurrentDirectory = NuevaCarpeta()
+        Dim m As New MetaCompeticion(nombre)
+        m.getConfig().metaCompComoCompCombinada = combinada
+        For Each a In archivos
+            m.añadirCompetición(a)
+        Next
+        MetaCompeticion.salvarMetaCompetición(m, Path.GetFullPath(nombre & ".metaComp"))
+        Return Path.GetFullPath(nombre & ".metaComp")
+    End Function
+
+    <Fact>
+    Public Sub UnaCombinadaJuntoAUnaQueNoLoEsSeResumeEnCadaLlamada()
+        Using New CarpetaActual()
+            Dim invierno = Comp("Invierno", "Rayo", "Turbo")
+            Dim verano = Comp("Verano", "Turbo", "Rayo")
+            Dim m As New MetaCompeticion("Historia")
+            m.añadirCompetición(Meta("Temporada", True, invierno, verano))
+            m.añadirCompetición(Meta("Resumen", False, invierno, verano))
+            ' One summary day for Temporada, one for each competition of Resumen.
+            Assert.Equal(3, m.prepararParaResultados().Count)
+            Assert.Equal(3, m.prepararParaResultados().Count)
+        End Using
+    End Sub
+
+End Class

@@ -76,6 +76,7 @@ Public Class MetaCompeticion
         Dim listaComp As New List(Of Object)
         Dim nOrden As Integer = 1
         Dim e As System.Collections.Generic.IEnumerable(Of Object)
+        soloResumen = hayMetaCompNoCombinada()
         For Each compTxt In competiciones
             ' cargarMetaCompetición changes the current directory to the metacompetition's folder.
             ' The directory is saved here and restored at the end of each pass so that the next
@@ -91,9 +92,8 @@ Public Class MetaCompeticion
                 Dim metaComp = MetaCompeticion.cargarMetaCompetición(compTxt)
                 'metacompeticion --> una competicion
                 If Not metaComp.getConfig().metaCompComoCompCombinada Then
-                    ' soloResumen is never set back to False. Once a non-combined metacompetition
-                    ' has been met, combined ones that come later in the list are also reduced to
-                    ' summaries, so the order of competiciones changes the result.
+                    ' soloResumen was set before the loop, so the combined metacompetitions of the
+                    ' list are also reduced to summaries, wherever they stand in it.
                     soloResumen = True
                     comp = New Competicion(metaComp.nombre, True)
                     For Each c As Competicion In metaComp.listaDeCompeticiones
@@ -159,6 +159,18 @@ Public Class MetaCompeticion
     End Function
 
     ''' <summary>
+    ''' True when the list holds a metacompetition that is not combined; then every
+    ''' metacompetition of the list is reduced to summaries.
+    ''' </summary>
+    Private Function hayMetaCompNoCombinada() As Boolean
+        For Each compTxt As String In competiciones
+            Dim dir As String = My.Computer.FileSystem.CurrentDirectory
+            If compTxt.LastIndexOf(".comp") <= 0 AndAlso Not MetaCompeticion.cargarMetaCompetición(compTxt).getConfig().metaCompComoCompCombinada Then hayMetaCompNoCombinada = True
+            My.Computer.FileSystem.CurrentDirectory = dir
+        Next
+    End Function
+
+    ''' <summary>
     ''' Example: {5, 12, 0} gives 12. An empty list or a list of all zeros gives 0.
     ''' </summary>
     Private Function ultimoNoCero(ByVal lP As List(Of Integer)) As Integer
@@ -175,6 +187,7 @@ Public Class MetaCompeticion
 
         Dim listaComp As New List(Of Competicion)
         Dim nOrden As Integer = 1
+        soloResumen = hayMetaCompNoCombinada()
         For Each compTxt As String In competiciones
             Dim dir As String = My.Computer.FileSystem.CurrentDirectory
             Dim comp As Competicion
@@ -224,6 +237,7 @@ Public Class MetaCompeticion
                 End If
             End If
 
+            nOrden += 1
             My.Computer.FileSystem.CurrentDirectory = dir
         Next
 
@@ -501,8 +515,8 @@ Public Class MetaCompeticion
 #End Region
 
     ''' <summary>
-    ''' True after prepararParaResultados or listaDeCompeticiones has met a non-combined
-    ''' metacompetition.
+    ''' True after prepararParaResultados or listaDeCompeticiones, when that call's list held a
+    ''' non-combined metacompetition.
     ''' </summary>
     Public Function mostrarResumen() As Boolean
         Return soloResumen
