@@ -91,15 +91,17 @@ Public Class RutaRelativaTests
     End Sub
 
     <Fact>
-    Public Sub UnaMetacompeticionGuardadaEncuentraSusCompeticionesAlAbrirla()
+    Public Sub UnaMetacompeticionGuardadaEncuentraSusCompeticionesAlAbrirlaYSinCerrarla()
         Using carpeta As New CarpetaActual()
             Dim comp = Path.Combine(carpeta.ruta, "liga.comp")
-            File.WriteAllText(comp, "")
+            Competicion.salvarCompetición(New Competicion("Liga", False), comp)
             Dim meta = Path.Combine(Directory.CreateDirectory(Path.Combine(carpeta.ruta, "meta")).FullName, "t.metaComp")
             Dim m As New MetaCompeticion("T")
             m.añadirCompetición(comp)
             Environment.CurrentDirectory = Path.GetDirectoryName(meta)
             MetaCompeticion.salvarMetaCompetición(m, meta)
+            Environment.CurrentDirectory = carpeta.ruta
+            Assert.Equal({"Liga"}, m.listaDeCompeticionesIndependientes().Select(Function(c) c.nombre))
             Dim cargada = MetaCompeticion.cargarMetaCompetición(meta)
             Assert.Equal(comp, cargada.competiciones.Single())
         End Using

@@ -337,9 +337,11 @@ Public Class MetaCompeticion
             serializer = New XmlSerializer(GetType(MetaCompeticion))
             write = New StreamWriter(archivo)
             ' Runs after rutaMetaComp is set and before Serialize, so the file stores paths
-            ' relative to its own folder. competiciones stays relative in memory afterwards.
+            ' relative to its own folder. competiciones is then made absolute again, as after
+            ' loading, so it still resolves wherever the current directory goes.
             metaComp.calcularRutasRelativasParaLasCompeticiones()
             serializer.Serialize(write, metaComp)
+            metaComp.competiciones = metaComp.competicionesFI.ConvertAll(Function(fi) fi.FullName)
 
             Configuracion.salvarConfiguracion(metaComp.getConfig())
         Catch ex As Exception
