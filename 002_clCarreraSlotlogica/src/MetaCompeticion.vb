@@ -406,7 +406,7 @@ Public Class MetaCompeticion
 
         Try
             Dim xml As New XmlSerializer(GetType(MetaCompeticion))
-            fsGC = New FileStream(archivo, FileMode.Open)
+            fsGC = New FileStream(archivo, FileMode.Open, FileAccess.Read)
             mComp = DirectCast(xml.Deserialize(fsGC), MetaCompeticion)
             Dim fi As FileInfo = My.Computer.FileSystem.GetFileInfo(archivo)
             ' Relative entries read from the XML only resolve against the file's own folder, so
