@@ -154,10 +154,14 @@ Public Class CompeticionTests
 End Class
 
 ''' <summary>
-''' Metacompetitions made of competitions and metacompetitions saved in their own folders.
+''' Metacompetitions made of competitions and metacompetitions saved in their own folders, and the
+''' metacompetition window driven through its handlers (a form built but not shown) while a timer
+''' answers its dialogs.
 ''' </summary>
 <Collection("CarpetaActual")>
 Public Class MetaCompeticionTests
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ''' <summary>A competition of one day (points 10, 5, 1) saved in a new folder; its path.</summary>
     Private Shared Function Comp(ByVal nombre As String, ByVal ParamArray orden As String()) As String
@@ -181,6 +185,29 @@ Public Class MetaCompeticionTests
         Return Path.GetFullPath(nombre & ".metaComp")
     End Function
 
+    ''' <summary>Runs acción while a timer answers the dialogs that open, in turn, with the button of
+    ''' each text given; answers left when acción ends are dropped.</summary>
+    Private Shared Sub Respondiendo(ByVal acción As Action, ByVal ParamArray respuestas As String())
+        Dim pendientes As New Queue(Of String)(respuestas)
+        Using t As New Timer() With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       Dim b = d.Controls.OfType(Of Button)().FirstOrDefault(Function(x) pendientes.Count > 0 AndAlso x.Text = pendientes.Peek())
+                                       If b IsNot Nothing Then
+                                           pendientes.Dequeue()
+                                           b.PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            acción()
+        End Using
+    End Sub
+
+    Private Shared Sub Pulsar(ByVal f As CarreraSlot.fMetaComp, ByVal manejador As String, ByVal args As EventArgs)
+        GetType(CarreraSlot.fMetaComp).GetMethod(manejador, Flags).Invoke(f, New Object() {Nothing, args})
+    End Sub
+
     <Fact>
     Public Sub UnaCombinadaJuntoAUnaQueNoLoEsSeResumeEnCadaLlamada()
         Using New CarpetaActual()
@@ -192,6 +219,43 @@ Public Class MetaCompeticionTests
             ' One summary day for Temporada, one for each competition of Resumen.
             Assert.Equal(3, m.prepararParaResultados().Count)
             Assert.Equal(3, m.prepararParaResultados().Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GuardarComoSinMetacompeticionNoHaceNada()
+        Using f As New CarreraSlot.fMetaComp()
+            Pulsar(f, "GuardarcomoToolStripMenuItem_Click", EventArgs.Empty)
+            Assert.Equal("MetaCompetición", f.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SiYCancelarDondeGuardarNoPierdeLaMetacompeticion()
+        Using carpeta As New CarpetaActual(), f As New CarreraSlot.fMetaComp()
+            Respondiendo(Sub() Pulsar(f, "NuevaToolStripMenuItem_Click", EventArgs.Empty), "OK")
+            Dim campo = GetType(CarreraSlot.fMetaComp).GetField("metaComp", Flags)
+            Dim m = campo.GetValue(f)
+            Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
+            Respondiendo(Sub() Pulsar(f, "fMetaComp_FormClosing", e), "Yes", "Cancel")
+            Assert.True(e.Cancel)
+            ' Nor is a new one asked for ("OK" would name it).
+            Respondiendo(Sub() Pulsar(f, "NuevaToolStripMenuItem_Click", EventArgs.Empty), "Yes", "Cancel", "OK")
+            Assert.Same(m, campo.GetValue(f))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AbrirUnArchivoQueFallaNoCambiaDondeSeGuarda()
+        Using carpeta As New CarpetaActual(), f As New CarreraSlot.fMetaComp()
+            Dim copa = Comp("Copa", "Rayo")
+            Dim rota = Meta("Rota", True, copa)
+            File.Delete(copa)
+            Dim antes = File.ReadAllText(rota)
+            f.cargarMetaCompeticiónYConfiguración(Meta("Buena", True, Comp("Liga", "Rayo")))
+            Respondiendo(Sub() f.cargarMetaCompeticiónYConfiguración(rota), "OK")
+            Pulsar(f, "GuardarToolStripMenuItem_Click", EventArgs.Empty)
+            Assert.Equal(antes, File.ReadAllText(rota))
         End Using
     End Sub
 

@@ -46,13 +46,14 @@ Public Class fMetaComp
         Dim salir As DialogResult
 
         ' Only a championship with unsaved changes prompts: Cancel keeps the window open, Yes
-        ' saves before closing, No closes without saving.
+        ' saves before closing (and keeps it open if nothing was saved), No closes without saving.
         If metaComp IsNot Nothing And cambios Then
             salir = MessageBox.Show("¿Quieres salvar los datos?", "Cerrando MetaCompetición", MessageBoxButtons.YesNoCancel)
             If salir = Windows.Forms.DialogResult.Cancel Then
                 e.Cancel = True
             ElseIf salir = Windows.Forms.DialogResult.Yes Then
                 salvarMetaCompeticion()
+                e.Cancel = cambios
             End If
         End If
     End Sub
@@ -129,12 +130,13 @@ Public Class fMetaComp
         If metaComp IsNot Nothing Then
             salvarMC = MessageBox.Show("¿Deseas salvar la " & metaComp.nombre & "?", "Ya hay una metaCompetición", MessageBoxButtons.YesNoCancel)
 
-            ' Cancel aborts the new championship. With Yes, creation goes on even when the save
-            ' dialog was cancelled.
+            ' Cancel aborts the new championship. With Yes, creation goes on only once the
+            ' championship has been saved (not when the save dialog was cancelled or the save failed).
             If salvarMC = DialogResult.Cancel Then
                 continuar = False
             ElseIf salvarMC = DialogResult.Yes Then
                 salvarMetaCompeticion()
+                continuar = Not cambios
             End If
         End If
 
@@ -184,8 +186,9 @@ Public Class fMetaComp
     End Sub
 
     Private Sub GuardarcomoToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GuardarcomoToolStripMenuItem.Click
-        ' Primero la pregunta para nombrar el archivo y directorio.
-        If preguntarDondeSalvarMetaCompeticion() = DialogResult.OK Then
+        ' Primero la pregunta para nombrar el archivo y directorio. Without a championship there is
+        ' nothing to save, as with Guardar.
+        If metaComp IsNot Nothing AndAlso preguntarDondeSalvarMetaCompeticion() = DialogResult.OK Then
             salvarMetaCompeticion()
         End If
         actualizarDatosPantalla()
@@ -212,9 +215,10 @@ Public Class fMetaComp
 
     Public Sub cargarMetaCompeticiónYConfiguración(ByVal archivo As String)
         Try
-            rutaMetaComp = My.Computer.FileSystem.GetFileInfo(archivo)
-            ' Carga los datos de la metaCompeticion.
+            ' Carga los datos de la metaCompeticion. The path follows only once it has loaded, so a
+            ' file that fails leaves the open championship and its path together.
             metaComp = MetaCompeticion.cargarMetaCompetición(archivo)
+            rutaMetaComp = My.Computer.FileSystem.GetFileInfo(archivo)
             ' Posiciona el directorio de ejecución en el de la competición.
             Dim px As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(archivo)
             ' Competition files are stored with relative paths, so they resolve against the
