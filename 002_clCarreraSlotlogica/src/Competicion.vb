@@ -305,7 +305,7 @@ Public Class Competicion
 
         Try
             Dim xml As New XmlSerializer(GetType(Competicion))
-            fsGC = New FileStream(archivo, FileMode.Open)
+            fsGC = New FileStream(archivo, FileMode.Open, FileAccess.Read)
             comp = DirectCast(xml.Deserialize(fsGC), Competicion)
             Dim fi As FileInfo = My.Computer.FileSystem.GetFileInfo(archivo)
             My.Computer.FileSystem.CurrentDirectory = fi.DirectoryName

@@ -55,7 +55,7 @@ Public Class Configuracion
             xmls = New XmlSerializer(GetType(Configuracion))
             ' FileMode.Open fails if the file does not exist, so a run before any save ends in the
             ' exception below.
-            fread = New FileStream("configCarreraSlot.xml", FileMode.Open)
+            fread = New FileStream("configCarreraSlot.xml", FileMode.Open, FileAccess.Read)
             Conf = xmls.Deserialize(fread)
         Catch ex As Exception
             Throw New Exception("No puedo leer el archivo configCarreraSlot.xml. Error original: " & ex.Message)
