@@ -53,7 +53,7 @@ Module LlamadasAPI32
         Dim Right As Integer
         Dim Bottom As Integer
     End Structure
-    Declare Function FillRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT, ByRef color As Integer) As Integer
+    Declare Function FillRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT, ByVal color As Integer) As Integer
     Declare Function GetWindowRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
     Declare Function TextOut Lib "gdi32" (ByVal hwnd As Integer, ByVal nXStrat As Integer, ByVal nYStart As Integer, ByVal lpString As StringBuilder, ByVal lenght As Integer) As Integer
     Declare Function SetBkColor Lib "gdi32" (ByVal hwnd As Integer, ByVal color As Integer) As Integer
@@ -130,7 +130,7 @@ Module LlamadasAPI32
         ' When the key is missing, the API copies defecto itself and returns its length, so the
         ' result is defecto either way. An existing empty value also returns zero and falls back
         ' to defecto.
-        Tamaño = GetPrivateProfileString(seccion, etiqueta, defecto, buffer, buffer.MaxCapacity, Path_INI)
+        Tamaño = GetPrivateProfileString(seccion, etiqueta, defecto, buffer, buffer.Capacity, Path_INI)
         If Tamaño = 0 Then
             Leer_Ini = defecto
         Else
