@@ -127,48 +127,56 @@ Public Partial Class fPCLAP
         cantidad = 0
 		
         ' The snapshot is taken before any change so that a rollback can put the original details
-        ' back.
+        ' and leader back.
         Dim seguro As New List(Of Detalle)
         For Each det As Detalle In carreraAImportar.detalles
             seguro.Add(det.clone)
         Next
+        Dim liderSeguro As String = carreraAImportar.lideroTodasLasVueltas
 		
-        ' The queries below reuse comando and this connection, which Load closed.
+        ' The queries below reuse comando and this connection, which Load closed. A row that fails
+        ' to convert or to be read is reported and ends the loop, leaving cantidad short, and the
+        ' connection is closed either way.
         conexión.Open()
-        For Each renglon As DataGridViewRow In dbgDetalles.Rows
-            tmpPil = CStr(renglon.Cells(1).Value)
-            If pilotoenBD.CompareTo(tmpPil) = 0 Then
-                tmpPil = Me.piloto
-            End If
-            ' The first driver whose best lap cannot be set stops the loop. That leaves cantidad
-            ' short, so the import counts as failed.
-            importado = carreraAImportar.cambiaTiempoEnCarrera(tmpPil, CDbl(renglon.Cells(3).Value))
-            If Not importado Then
-                Exit For
-            End If
-            carreraAImportar.cambiaVueltasEnCarrera(tmpPil, CDbl(renglon.Cells(2).Value))
-            promedio = renglon.Cells(4).Value()
-            carreraAImportar.cambiaPromedioEnCarrera(tmpPil, promedio)
-            penalizacion = renglon.Cells(5).Value()
-            carreraAImportar.cambiaPenalizaciónEnCarrera(tmpPil, penalizacion)
-            carreraAImportar.cambiaGasolinaEnCarrera(tmpPil, Me.obtenerGasolinaDe(CStr(renglon.Cells(0).Value), CStr(renglon.Cells(1).Value), CInt(renglon.Cells(2).Value)))
-            Me.carreraAImportar.cambiaInstanteVRCEnCarrera(tmpPil, obtenerInstanteVRCDe(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value), renglon.Cells(3).Value()))
-            ' Once a leader is recorded, later rows skip the lookup. The database is asked by
-            ' the driver's name there; the race records the (possibly renamed) tmpPil.
-            If Me.carreraAImportar.lideroTodasLasVueltas = "" Then
-                tmpRace = Me.pilotoQueLideroTodasLasVueltas(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value))
-                Me.carreraAImportar.lideroTodasLasVueltas = IIf(tmpRace = "", "", tmpPil)
-            End If
-            cantidad += 1
-        Next
-        conexión.Close()
+        Try
+            For Each renglon As DataGridViewRow In dbgDetalles.Rows
+                tmpPil = CStr(renglon.Cells(1).Value)
+                If pilotoenBD.CompareTo(tmpPil) = 0 Then
+                    tmpPil = Me.piloto
+                End If
+                ' The first driver whose best lap cannot be set stops the loop. That leaves cantidad
+                ' short, so the import counts as failed.
+                importado = carreraAImportar.cambiaTiempoEnCarrera(tmpPil, CDbl(renglon.Cells(3).Value))
+                If Not importado Then
+                    Exit For
+                End If
+                carreraAImportar.cambiaVueltasEnCarrera(tmpPil, CDbl(renglon.Cells(2).Value))
+                promedio = renglon.Cells(4).Value()
+                carreraAImportar.cambiaPromedioEnCarrera(tmpPil, promedio)
+                penalizacion = renglon.Cells(5).Value()
+                carreraAImportar.cambiaPenalizaciónEnCarrera(tmpPil, penalizacion)
+                carreraAImportar.cambiaGasolinaEnCarrera(tmpPil, Me.obtenerGasolinaDe(CStr(renglon.Cells(0).Value), CStr(renglon.Cells(1).Value), CInt(renglon.Cells(2).Value)))
+                Me.carreraAImportar.cambiaInstanteVRCEnCarrera(tmpPil, obtenerInstanteVRCDe(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value), renglon.Cells(3).Value()))
+                ' Once a leader is recorded, later rows skip the lookup. The database is asked by
+                ' the driver's name there; the race records the (possibly renamed) tmpPil.
+                If Me.carreraAImportar.lideroTodasLasVueltas = "" Then
+                    tmpRace = Me.pilotoQueLideroTodasLasVueltas(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value))
+                    Me.carreraAImportar.lideroTodasLasVueltas = IIf(tmpRace = "", "", tmpPil)
+                End If
+                cantidad += 1
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            conexión.Close()
+        End Try
         If cantidad = Me.carreraAImportar.detalles.Count() Then
             Me.carreraAImportar.IDCarreraDelPCLap = dbgDetalles.Rows(0).Cells(0).Value
             Return True
         Else
             If deshacer Then
                 Me.carreraAImportar.detalles = seguro
-                Me.carreraAImportar.lideroTodasLasVueltas = ""
+                Me.carreraAImportar.lideroTodasLasVueltas = liderSeguro
             End If
             Return False
         End If
