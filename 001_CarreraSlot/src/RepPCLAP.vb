@@ -553,7 +553,10 @@ Public Class RepPCLAP
             End If
 
         Catch ex As Exception
-
+            ' An interval the timer refuses (non-numeric or 0) leaves it stopped, so the button
+            ' goes back to play and says why.
+            bPlay.Text = ">"
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
