@@ -27,6 +27,8 @@ Public Partial Class fPresentación
     End Sub
 	
     Private Sub TimerOnTick(ByVal sender As Object, ByVal e As EventArgs)
+        ' One tick is all it is for: the timer is released before the splash closes.
+        CType(sender, Timer).Dispose()
         Me.Close()
     End Sub
 	
