@@ -161,45 +161,49 @@ Public Class fGenWeb
         Dim rutaPCLAP As String = Path.Combine(Path.GetDirectoryName(directorio), competición.getConfig().rutaPCLAP)
         If My.Computer.FileSystem.FileExists(rutaPCLAP) Then
             frm = New fAnalizadorDeCarreras(rutaPCLAP, c, Nothing)
-            frm.setDirectorio(directorio)
-            ' The form is never shown, so its Load handler is called directly to prepare the data
-            ' before the charts are produced.
-            frm.fAnalizadorDeCarreras_Load(Nothing, Nothing)
-            ' A grid of a form never shown has no current row on Windows, so each chart takes every
-            ' driver of the race; Mono makes the first row current again whenever the data set
-            ' changes, so it is undone before each chart.
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.posiciones()
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            ' The same check runs with two thresholds, giving two separate charts. CDbl uses the
-            ' current culture, so the default "12,5" needs a comma decimal separator.
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.demasiadoRápidas(CDbl(tbImposible.Text))
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.demasiadoRápidas(CDbl(tbMuyBueno.Text))
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.vueltasRápidas()
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.noContadas(CDbl(tbMuyLento.Text))
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.tiemposSinPit()
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.tiemposConPit()
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.fuel()
-            salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
-            ' This returns the base name of the XML file. The grid's div id and its XML path are
-            ' both built from it.
-            frm.dbgDetalles.CurrentCell = Nothing
-            comando = frm.datosCarreraXml(CDbl(tbImposible.Text))
-            salida.WriteLine(HtmlDatos(carpetaRelativa, comando))
-            frm.Close()
+            ' Closed (and so disposed) on an error too, or each failed race keeps a hidden form.
+            Try
+                frm.setDirectorio(directorio)
+                ' The form is never shown, so its Load handler is called directly to prepare the data
+                ' before the charts are produced.
+                frm.fAnalizadorDeCarreras_Load(Nothing, Nothing)
+                ' A grid of a form never shown has no current row on Windows, so each chart takes every
+                ' driver of the race; Mono makes the first row current again whenever the data set
+                ' changes, so it is undone before each chart.
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.posiciones()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                ' The same check runs with two thresholds, giving two separate charts. CDbl uses the
+                ' current culture, so the default "12,5" needs a comma decimal separator.
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.demasiadoRápidas(CDbl(tbImposible.Text))
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.demasiadoRápidas(CDbl(tbMuyBueno.Text))
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.vueltasRápidas()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.noContadas(CDbl(tbMuyLento.Text))
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.tiemposSinPit()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.tiemposConPit()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.fuel()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                ' This returns the base name of the XML file. The grid's div id and its XML path are
+                ' both built from it.
+                frm.dbgDetalles.CurrentCell = Nothing
+                comando = frm.datosCarreraXml(CDbl(tbImposible.Text))
+                salida.WriteLine(HtmlDatos(carpetaRelativa, comando))
+            Finally
+                frm.Close()
+            End Try
             ' Lets the form repaint the list between races.
             Application.DoEvents()
         Else
