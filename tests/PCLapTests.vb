@@ -20,6 +20,18 @@ Public Class PCLapTests
     End Function
 
     <Fact>
+    Public Sub ReimportarBuscaDeNuevoAlLiderDeTodasLasVueltas()
+        ' Berto led the race imported before (204); in race 205 Ana leads every lap.
+        Dim c = Final1()
+        c.lideroTodasLasVueltas = "Berto"
+        Using f As New fPCLAP(BasePclc(), c)
+            f.modoRapido(True)
+            Assert.Equal(DialogResult.OK, f.ShowDialog())
+        End Using
+        Assert.Equal("Ana", c.lideroTodasLasVueltas)
+    End Sub
+
+    <Fact>
     Public Sub ImportarEnModoRapidoPasaLosDatosDeLaUltimaCarrera()
         Dim c = Final1()
         Using f As New fPCLAP(BasePclc(), c)

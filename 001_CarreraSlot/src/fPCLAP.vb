@@ -133,6 +133,8 @@ Public Partial Class fPCLAP
             seguro.Add(det.clone)
         Next
         Dim liderSeguro As String = carreraAImportar.lideroTodasLasVueltas
+        ' The leader is looked up anew, or a race imported before would keep its old leader.
+        carreraAImportar.lideroTodasLasVueltas = ""
 		
         ' The queries below reuse comando and this connection, which Load closed. A row that fails
         ' to convert or to be read is reported and ends the loop, leaving cantidad short, and the
