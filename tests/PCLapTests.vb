@@ -11,6 +11,30 @@ Public Class PCLapTests
         Return BaseSqlite(scriptPclc, "pclc.mdb")
     End Function
 
+    ''' <summary>The sample database with sql run after its script.</summary>
+    Private Shared Function BasePclc(ByVal sql As String) As String
+        Dim script = Path.Combine(NuevaCarpeta(), "pclc.sql")
+        File.WriteAllText(script, File.ReadAllText(Path.Combine(raiz, scriptPclc)) & sql)
+        Return BaseSqlite(script, "pclc.mdb")
+    End Function
+
+    ''' <summary>Runs accion, closing each dialog it opens as its window's close box does;
+    ''' returns how many it opened.</summary>
+    Private Shared Function Dialogos(ByVal accion As Action) As Integer
+        Dim n = 0
+        Using t As New Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each d In Application.OpenForms.OfType(Of Form)().Where(Function(v) v.Modal).ToList()
+                                       n += 1
+                                       d.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            accion()
+        End Using
+        Return n
+    End Function
+
     Private Shared Function Final1() As Carrera
         Dim c As New Carrera(3, "Final 1")
         For Each p In {"Ana", "Berto", "Carla", "Dani", "Eva", "Fede"}
@@ -85,6 +109,19 @@ Public Class PCLapTests
             Assert.Equal(media, CDbl(fila("Promedio")), 9)
             Assert.Equal(Math.Round(varianza, 3), fila("Varianza"))
             Assert.Equal(Math.Round(Math.Sqrt(varianza), 3), fila("DesvEst"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LaCarreraSeEncuentraConLaFilaDeResumenRepetida()
+        ' Race 205's summary rows twice over, as PC Lap Counter sometimes leaves them.
+        Dim ruta = BasePclc("INSERT INTO RaceHistorySum SELECT * FROM RaceHistorySum WHERE RaceID = 205;")
+        Dim c As New Carrera(3, "Final 1")
+        c.detalles.Add(New Detalle(New CorreCon("Ana", "."), 32) With {.tiempo = 6.958})
+        Using f As New fAnalizadorDeCarreras(ruta, c, Nothing)
+            Assert.Equal(0, Dialogos(Sub() f.Show()))
+            Dim carreras = CType(f.Controls.Find("dbgCarreras", True)(0), DataGridView)
+            Assert.Equal({205}, carreras.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("RaceID").Value)))
         End Using
     End Sub
 

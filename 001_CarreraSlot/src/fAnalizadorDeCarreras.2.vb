@@ -92,7 +92,9 @@ Partial Public Class fAnalizadorDeCarreras
             lsIDCarreras = New List(Of Integer)
 
             While dr.Read()
-                lsIDCarreras.Add(dr.GetValue(0))
+                ' The summary table may hold two rows for one driver in one race; each race is
+                ' listed once, so a single race is still recognised below.
+                If Not lsIDCarreras.Contains(dr.GetValue(0)) Then lsIDCarreras.Add(dr.GetValue(0))
             End While
 
             dr.Close()
