@@ -35,6 +35,13 @@ Public Class PCLapTests
         Return n
     End Function
 
+    ''' <summary>The series of each chart window open, which it closes.</summary>
+    Private Shared Function Graficos() As List(Of Integer)
+        Dim abiertos = Application.OpenForms.OfType(Of fGraficos)().ToList()
+        abiertos.ForEach(Sub(g) g.Close())
+        Return abiertos.Select(Function(g) g.dameElChart().Series.Count).ToList()
+    End Function
+
     Private Shared Function Final1() As Carrera
         Dim c As New Carrera(3, "Final 1")
         For Each p In {"Ana", "Berto", "Carla", "Dani", "Eva", "Fede"}
@@ -122,6 +129,24 @@ Public Class PCLapTests
             Assert.Equal(0, Dialogos(Sub() f.Show()))
             Dim carreras = CType(f.Controls.Find("dbgCarreras", True)(0), DataGridView)
             Assert.Equal({205}, carreras.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("RaceID").Value)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CarreraDeDiecinuevePilotosSeGraficaEntera()
+        ' Thirteen more drivers in race 205, each with a best and a suspicious lap: 19 in all.
+        Dim ruta = BasePclc(String.Concat(Enumerable.Range(1, 13).Select(Function(n) String.Format(
+            "INSERT INTO RaceHistorySum VALUES (205, 'P{0}', 7.5, 7.8, 0); INSERT INTO RaceHistoryClas VALUES (205, 'P{0}', 2);" &
+            "INSERT INTO RaceHistoryLap VALUES (205, 'P{0}', 1, 1, 7.5, 7.5, 7, 1, 0, 0, 0, 0, 0);" &
+            "INSERT INTO RaceHistoryLap VALUES (205, 'P{0}', 1, 2, 20.5, 28, 7, 3, 0, 0, 0, 0, 0);", n))))
+        Using f As New fAnalizadorDeCarreras(ruta)
+            f.Show()
+            ' No driver row current: every driver of the race is charted.
+            For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas"}
+                CType(f.Controls.Find("dbgDetalles", True)(0), DataGridView).CurrentCell = Nothing
+                CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
+            Next
+            Assert.Equal({19, 19, 19}, Graficos())
         End Using
     End Sub
 

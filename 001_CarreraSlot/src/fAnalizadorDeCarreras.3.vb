@@ -200,8 +200,8 @@ Partial Public Class fAnalizadorDeCarreras
 
         ' The series are rebuilt from scratch, one per driver.
         ch.Series.Clear()
-        ' Colors are assigned by driver position. The array holds 18, so bgColors(ind) has a color
-        ' only for the first 18 drivers.
+        ' Colors are assigned by driver position. The array holds 18, so they repeat from the 19th
+        ' driver on.
         Dim bgColors() As System.Drawing.Color = {Color.Red(), Color.Blue(), Color.Green(), Color.Black(), Color.Yellow, Color.LightGreen, Color.Orange, Color.LightBlue, Color.Aqua, Color.Beige, Color.Violet, Color.Tomato, Color.Tan, Color.SlateBlue, Color.SeaGreen, Color.Purple, Color.Pink, Color.OrangeRed()}
         For ind As Integer = 0 To pilotosAMostrar.Count - 1
             pilotoActual = pilotosAMostrar.Item(ind)
@@ -213,7 +213,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = pilotoActual
             serie.YValueType = DataVisualization.Charting.ChartValueType.Double
             serie.ChartType = DataVisualization.Charting.SeriesChartType.Point
-            serie.Color = bgColors(ind)
+            serie.Color = bgColors(ind Mod bgColors.Length)
             serie.BorderWidth = 3
             ch.Series.Add(serie)
         Next
@@ -486,7 +486,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = pilotoActual
             serie.YValueType = DataVisualization.Charting.ChartValueType.Double
             serie.ChartType = DataVisualization.Charting.SeriesChartType.Point
-            serie.Color = bgColors(ind)
+            serie.Color = bgColors(ind Mod bgColors.Length)
             serie.BorderWidth = 3
             ch.Series.Add(serie)
         Next

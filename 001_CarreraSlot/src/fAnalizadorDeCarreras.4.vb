@@ -225,7 +225,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         chart.Series.Clear()
         Dim serie As Series
-        ' Colours are taken by driver index, so at most 18 drivers can be charted.
+        ' Colours are taken by driver index; they repeat past 18 drivers.
         Dim colores() As Color = {Color.Red, Color.Blue, Color.Green, Color.Black, Color.Yellow, Color.LightGreen, _
                                   Color.Orange, Color.LightBlue, Color.Aqua, Color.Beige, Color.Violet, Color.Tomato, _
                                   Color.Tan, Color.SlateBlue, Color.SeaGreen, Color.Purple, Color.Pink, Color.OrangeRed}
@@ -238,7 +238,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = piloto
             serie.YValueType = ChartValueType.Double
             serie.ChartType = SeriesChartType.Line
-            serie.Color = colores(i)
+            serie.Color = colores(i Mod colores.Length)
             serie.BorderWidth = 3
             chart.Series.Add(serie)
         Next

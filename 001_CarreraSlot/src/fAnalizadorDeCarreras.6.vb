@@ -373,7 +373,7 @@ Partial Public Class fAnalizadorDeCarreras
 
 
         elChart.Series.Clear()
-        ' One colour per driver by index, so at most 18 drivers can be charted.
+        ' One colour per driver by index; they repeat past 18 drivers.
         colores = New Color() {Color.Red, Color.Blue, Color.Green, Color.Black, _
                                Color.Yellow, Color.LightGreen, Color.Orange, Color.LightBlue, _
                                Color.Aqua, Color.Beige, Color.Violet, Color.Tomato, _
@@ -389,7 +389,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueType = ChartValueType.Double
 
             serie.ChartType = SeriesChartType.Point
-            serie.Color = colores(i)
+            serie.Color = colores(i Mod colores.Length)
             serie.BorderWidth = 3
 
 
