@@ -150,4 +150,19 @@ Public Class PCLapTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CarreraSinVueltasDaGraficosVacios()
+        ' Race 206 was stopped before its first lap: classified, with no lap rows.
+        Using f As New fAnalizadorDeCarreras(BasePclc("INSERT INTO RaceHistory VALUES (206, 'Final 3', '2026-03-14 13:00:00');" &
+                                                      "INSERT INTO RaceHistoryClas VALUES (206, 'Ana', 0);"))
+            f.Show()
+            f.setDirectorio(NuevaCarpeta())
+            For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas"}
+                CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
+            Next
+            Assert.Equal("Vueltas por encima de 10 de ", f.noContadas(10))
+            Assert.Equal({0, 0, 0}, Graficos())
+        End Using
+    End Sub
+
 End Class

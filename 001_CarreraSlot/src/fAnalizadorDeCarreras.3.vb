@@ -141,8 +141,9 @@ Partial Public Class fAnalizadorDeCarreras
 
         '3)    Establecemos el número máximo de vueltas de la carrera
         Dim numMáximoVueltas As Integer = NumMaxVueltasDeUnaCarrera(númeroCarreraAMostrar)   'Vueltas totales de la carrera
-        ' The title lists the drivers separated by commas, for example "A, B, C".
-        Dim nombres As String = pilotosAMostrar.Item(0)
+        ' The title lists the drivers separated by commas, for example "A, B, C"; with no driver
+        ' in the grid it names none and the chart is empty.
+        Dim nombres As String = If(pilotosAMostrar.Count > 0, pilotosAMostrar.Item(0), "")
         'recorrer los pilotos y componer el título
         For ind As Integer = 1 To pilotosAMostrar.Count - 1
             nombres &= ", " & pilotosAMostrar.Item(ind)
@@ -421,7 +422,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         '3)    Establecemos el número máximo de vueltas de la carrera
         Dim numMáximoVueltas As Integer = NumMaxVueltasDeUnaCarrera(númeroCarreraAMostrar)   'Vueltas totales de la carrera
-        Dim nombres As String = pilotosAMostrar.Item(0)
+        Dim nombres As String = If(pilotosAMostrar.Count > 0, pilotosAMostrar.Item(0), "")
         'recorrer los pilotos y componer el título
         For ind As Integer = 1 To pilotosAMostrar.Count - 1
             nombres &= ", " & pilotosAMostrar.Item(ind)

@@ -180,8 +180,8 @@ Partial Public Class fAnalizadorDeCarreras
         dbgVueltas.Refresh()
         dbgVueltas.DataSource = dtCalculada
 
-        ' lista must hold at least one driver, or Item(0) throws.
-        Dim tituloGrafico As String = lista.Item(0)
+        ' With no driver in the grid the title names none and the chart is empty.
+        Dim tituloGrafico As String = If(lista.Count > 0, lista.Item(0), "")
         For i As Integer = 1 To lista.Count - 1 Step 1
             tituloGrafico &= ", " & lista.Item(i)
         Next

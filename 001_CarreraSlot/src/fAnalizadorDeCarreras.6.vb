@@ -321,8 +321,8 @@ Partial Public Class fAnalizadorDeCarreras
         cmbXAxis = NumMaxVueltasDeUnaCarrera(unaCarrera)
 
         'Sacamos el nombre de la carrera y de los pilotos ...
-        aSuperposición = pilotos(0)
-        ' pilotos(0) above needs at least one driver.
+        ' With no driver in the grid the title names none and the chart is empty.
+        aSuperposición = If(pilotos.Count > 0, pilotos(0), "")
         For i = 1 To pilotos.Count - 1
             aSuperposición = aSuperposición & ", " & pilotos(i)
         Next
