@@ -158,8 +158,11 @@ Partial Public Class fAnalizadorDeCarreras
         ch.Text = "Vuelta sospechosa"
         '3.A)  Posiciones y máximos y mínimos de la zona de representación
         'Buscar el mínimo Y máximo para adaptar el gráfico a la realidad de los datos
-        ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tmpMin)
-        ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(vueltaMaxima)
+        ' With no lap found the bounds keep their start values, so the axis is left automatic.
+        If derivedTable.Rows.Count > 0 Then
+            ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tmpMin)
+            ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(vueltaMaxima)
+        End If
         ch.ChartAreas(0).AxisX.Minimum = 1
         ' The X axis spans the whole race length from the classification, not just the laps found
         ' by this query.
@@ -440,8 +443,11 @@ Partial Public Class fAnalizadorDeCarreras
         ch.Text = "Vuelta rápida"
         '3.A)  Posiciones y máximos y mínimos de la zona de representación
         'Buscar el mínimo Y máximo para adaptar el gráfico a la realidad de los datos
-        ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tmpMin)
-        ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(vueltaMaxima)
+        ' With no lap found the bounds keep their start values, so the axis is left automatic.
+        If derivedTable.Rows.Count > 0 Then
+            ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tmpMin)
+            ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(vueltaMaxima)
+        End If
         ch.ChartAreas(0).AxisX.Minimum = 1
         ch.ChartAreas(0).AxisX.Maximum = numMáximoVueltas
         ch.ChartAreas(0).AxisX.Interval = IIf(numMáximoVueltas < 81, 1, Math.Round(numMáximoVueltas / 40))

@@ -196,11 +196,14 @@ Partial Public Class fAnalizadorDeCarreras
 
         Dim chart As Chart = gráfico.dameElChart
         chart.Text = IIf(sinPit, "Tiempos sin repostajes", "Tiempos con repostajes")
-        chart.ChartAreas(0).AxisY.Minimum = Math.Floor(min)
-        chart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(max)
+        ' With no lap found the bounds keep their start values, so the axes are left automatic.
+        If dtCalculada.Rows.Count > 0 Then
+            chart.ChartAreas(0).AxisY.Minimum = Math.Floor(min)
+            chart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(max)
 
-        chart.ChartAreas(0).AxisX.Minimum = 1
-        chart.ChartAreas(0).AxisX.Maximum = myVuelta
+            chart.ChartAreas(0).AxisX.Minimum = 1
+            chart.ChartAreas(0).AxisX.Maximum = myVuelta
+        End If
         ' Under 81 laps every lap is labelled. Otherwise about 40 labels are shown: 120 laps gives
         ' 3. Math.Round rounds halves to even, so 100 laps gives 2.
         chart.ChartAreas(0).AxisX.Interval = IIf((myVuelta < 81), 1, Math.Round(myVuelta / 40))

@@ -339,9 +339,12 @@ Partial Public Class fAnalizadorDeCarreras
 
         elChart.Text = "Vueltas demasiado lentas"
 
-        ' Widened to whole seconds: times from 7.8 to 12.3 give an axis from 7 to 13.
-        elChart.ChartAreas(0).AxisY.Minimum = Math.Floor(limInferiorYAxis)
-        elChart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(limSuperiorYAxis)
+        ' Widened to whole seconds: times from 7.8 to 12.3 give an axis from 7 to 13. With no lap
+        ' kept the bounds keep their start values, so the axis is left automatic.
+        If tt.Rows.Count > 0 Then
+            elChart.ChartAreas(0).AxisY.Minimum = Math.Floor(limInferiorYAxis)
+            elChart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(limSuperiorYAxis)
+        End If
         elChart.ChartAreas(0).AxisX.Minimum = 1
         elChart.ChartAreas(0).AxisX.Maximum = cmbXAxis
 
