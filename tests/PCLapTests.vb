@@ -116,6 +116,11 @@ Public Class PCLapTests
             Assert.Equal(media, CDbl(fila("Promedio")), 9)
             Assert.Equal(Math.Round(varianza, 3), fila("Varianza"))
             Assert.Equal(Math.Round(Math.Sqrt(varianza), 3), fila("DesvEst"))
+
+            ' With no race row current, the grid's first (and only) race is taken.
+            CType(f.Controls.Find("dbgCarreras", True)(0), DataGridView).CurrentCell = Nothing
+            CType(f.Controls.Find("bEstadísticas", True)(0), Button).PerformClick()
+            Assert.Equal(32, CInt(CType(CType(f.Controls.Find("dbgVueltas", True)(0), DataGridView).DataSource, DataTable).Rows(0)("MaxVueltas")))
         End Using
     End Sub
 

@@ -35,7 +35,12 @@ Partial Public Class fAnalizadorDeCarreras
         Dim pilotosAMostrar As New List(Of String)
         Dim derivedTable As DataTable
 
-        númeroCarreraAMostrar = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
+        ' With no current race row the first race in the grid is used, as the other charts do.
+        If Me.dbgCarreras.CurrentRow Is Nothing Then
+            númeroCarreraAMostrar = Me.dbgCarreras.Rows(0).Cells("RaceID").Value
+        Else
+            númeroCarreraAMostrar = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
+        End If
 
         'Aquí se supone que un piloto SOLO ha competido una vez por carrera
         'En caso contrario se produce un error!!

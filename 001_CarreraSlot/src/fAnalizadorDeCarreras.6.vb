@@ -28,7 +28,12 @@ Partial Public Class fAnalizadorDeCarreras
         pilotos = New List(Of String)
 
         'obtenemos la carrera actual.
-        unaCarrera = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        If dbgCarreras.CurrentRow Is Nothing Then
+            ' Without a current row the first race is used, as the charts do.
+            unaCarrera = dbgCarreras.Rows(0).Cells("RaceID").Value
+        Else
+            unaCarrera = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        End If
 
         If dbgDetalles.CurrentRow IsNot Nothing Then
             piloto = dbgDetalles.CurrentRow.Cells("Piloto").Value
