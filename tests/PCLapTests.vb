@@ -156,6 +156,19 @@ Public Class PCLapTests
     End Sub
 
     <Fact>
+    Public Sub NoContadasCanceladoPreguntaOtraVez()
+        Using f As New fAnalizadorDeCarreras(BasePclc())
+            f.Show()
+            Dim boton = CType(f.Controls.Find("bRegaladas", True)(0), Button)
+            Assert.Equal(2, Dialogos(Sub()
+                                         boton.PerformClick()
+                                         boton.PerformClick()
+                                     End Sub))
+            Assert.Empty(Graficos())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CarreraSinVueltasDaGraficosVacios()
         ' Race 206 was stopped before its first lap: classified, with no lap rows.
         Using f As New fAnalizadorDeCarreras(BasePclc("INSERT INTO RaceHistory VALUES (206, 'Final 3', '2026-03-14 13:00:00');" &

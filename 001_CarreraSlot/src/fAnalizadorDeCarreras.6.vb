@@ -181,14 +181,15 @@ Partial Public Class fAnalizadorDeCarreras
 
             Me.tiempoDemasiadoLento = Math.Round(media * 2, 3)
             ' The default offered is twice the race mean, to 3 decimals: a mean of 5.4321 gives
-            ' 10.864. An empty answer, as Cancel gives, stops here.
+            ' 10.864. An empty answer, as Cancel gives, or one that is not a number stops here,
+            ' and the threshold goes back to 0 so the next click asks again.
             intentoTiempoDemasiadoLento = InputBox("¿Qué tiempo es demasiado lento?", "Duda", tiempoDemasiadoLento)
 
-            If intentoTiempoDemasiadoLento.CompareTo("") = 0 Then
+            If Not IsNumeric(intentoTiempoDemasiadoLento) Then
+                tiempoDemasiadoLento = 0
                 Exit Sub
             Else
-                ' Converted under Option Strict Off; text that is not a number raises an
-                ' exception.
+                ' Converted under Option Strict Off, in the current culture.
                 Me.tiempoDemasiadoLento = intentoTiempoDemasiadoLento
             End If
         End If
