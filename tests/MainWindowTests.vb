@@ -26,6 +26,27 @@ Public Class MainWindowTests
         GetType(fCarreraSlot).GetMethod(manejador, Flags).Invoke(f, New Object() {origen, args})
     End Sub
 
+    ''' <summary>Runs accion answering each dialog it opens (message box, file dialog, import
+    ''' window), once it has been up for a moment, with the next of respuestas (Cancel when they run
+    ''' out); returns the dialogs' titles.</summary>
+    Private Shared Function Respondiendo(ByVal accion As Action, ParamArray respuestas As DialogResult()) As List(Of String)
+        Dim títulos As New List(Of String)
+        Dim cola As New Queue(Of DialogResult)(respuestas)
+        Dim vistos As New HashSet(Of Form)
+        Using t As New Timer() With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       If vistos.Add(d) Then Continue For
+                                       títulos.Add(d.Text)
+                                       d.DialogResult = If(cola.Count > 0, cola.Dequeue(), DialogResult.Cancel)
+                                   Next
+                               End Sub
+            t.Start()
+            accion()
+        End Using
+        Return títulos
+    End Function
+
     ''' <summary>A competition with one day of six drivers.</summary>
     Private Shared Function Competición() As Competicion
         Dim c As New Competicion("COPA", False)
@@ -259,6 +280,19 @@ Public Class MainWindowTests
         Assert.Equal(25.0, d.vueltas)
         Assert.Equal(4.0, d.promedio)
         Assert.Equal(Format(4.0, "00.000"), fila.Cells(3).Value)
+    End Sub
+
+    ''' <summary>A competition never saved: Yes to saving, then the location dialog cancelled.</summary>
+    <Fact>
+    Public Sub SalvarConLaUbicaciónCanceladaNiCierraNiDiceSalvada()
+        Dim f As fCarreraSlot = Ventana(Competición())
+        Dim cierre As New FormClosingEventArgs(CloseReason.UserClosing, False)
+
+        Respondiendo(Sub() Pulsar(f, "Form1_FormClosing", cierre), DialogResult.Yes, DialogResult.Cancel)
+        Respondiendo(Sub() Control(Of ToolStripMenuItem)(f, "SalvarToolStripMenuItem").PerformClick(), DialogResult.Cancel)
+
+        Assert.True(cierre.Cancel)
+        Assert.DoesNotContain("salvada", Control(Of ToolStripStatusLabel)(f, "status").Text)
     End Sub
 
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the

@@ -119,14 +119,15 @@ Partial Public Class fCarreraSlot
 
         If Not competición Is Nothing Then
             res = MessageBox.Show("¿Quieres salvar los datos?", "Cerrando", MessageBoxButtons.YesNoCancel)
-            ' Cancel keeps the form open. No closes without saving. With no competition loaded the
-            ' form closes without asking.
+            ' Cancel keeps the form open. No closes without saving. Yes saves, and keeps the form
+            ' open when the save did not happen. With no competition loaded the form closes
+            ' without asking.
             If res = Windows.Forms.DialogResult.Cancel Then
                 e.Cancel = True
                 Exit Sub
             End If
             If res = Windows.Forms.DialogResult.Yes Then
-                salvarCompeticion()
+                e.Cancel = Not salvarCompeticion()
                 Exit Sub
             End If
 
@@ -147,7 +148,7 @@ Partial Public Class fCarreraSlot
             If res = Windows.Forms.DialogResult.Cancel Then
                 mandoyFormAbandonar = False
             ElseIf res = Windows.Forms.DialogResult.Yes Then
-                salvarCompeticion()
+                mandoyFormAbandonar = salvarCompeticion()
             End If
         End If
 
@@ -454,8 +455,9 @@ Partial Public Class fCarreraSlot
     End Sub
 
     Private Sub SalvarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalvarToolStripMenuItem.Click
-        salvarCompeticion()
-        status.Text = "Competición " + competición.nombre + " salvada a las " + CStr(Now) + "."
+        If salvarCompeticion() Then
+            status.Text = "Competición " + competición.nombre + " salvada a las " + CStr(Now) + "."
+        End If
     End Sub
 
     Private Sub AbrirToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AbrirToolStripMenuItem.Click
@@ -508,7 +510,11 @@ Partial Public Class fCarreraSlot
         End Try
     End Sub
 
-    Private Sub salvarCompeticion()
+    ''' <summary>
+    ''' True when the competition was written; False with no competition, when the location
+    ''' dialog was cancelled or when the save failed (reported).
+    ''' </summary>
+    Private Function salvarCompeticion() As Boolean
         Dim res As DialogResult
         res = DialogResult.OK
 
@@ -527,6 +533,7 @@ Partial Public Class fCarreraSlot
                     ' directory.
                     System.IO.Directory.SetCurrentDirectory(rutaCompetición.DirectoryName)
                     Competicion.salvarCompetición(competición, competición.nombre + ".comp")
+                    salvarCompeticion = True
                     If Not My.Computer.FileSystem.FileExists("coloresExcel.xml") Then
                         ColoresExcel.salvarColoresExcel(New ColoresExcel())
                     End If
@@ -539,7 +546,7 @@ Partial Public Class fCarreraSlot
                 MessageBox.Show(ex.Message)
             End Try
         End If
-    End Sub
+    End Function
 
     Private Sub NuevoDíaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NuevoDíaToolStripMenuItem.Click
         Dim fecha As String
