@@ -282,6 +282,19 @@ Public Class MainWindowTests
         Assert.Equal(Format(4.0, "00.000"), fila.Cells(3).Value)
     End Sub
 
+    <Fact>
+    Public Sub SinCompeticiónSalvarNoRompeYLocalizarMAARDSOUR30Avisa()
+        Dim f As fCarreraSlot = Ventana(Nothing)
+
+        Control(Of ToolStripMenuItem)(f, "SalvarToolStripMenuItem").PerformClick()
+        Dim títulos = Respondiendo(Sub()
+                                       Control(Of ToolStripMenuItem)(f, "LocalizarArchivoIntercambioDeMAARDSToolStripMenuItem").PerformClick()
+                                       Control(Of ToolStripMenuItem)(f, "LocalizarBaseDeDatosDelUltimateRacingToolStripMenuItem").PerformClick()
+                                   End Sub)
+
+        Assert.Equal({"ERROR", "ERROR"}, títulos)
+    End Sub
+
     ''' <summary>A competition never saved: Yes to saving, then the location dialog cancelled.</summary>
     <Fact>
     Public Sub SalvarConLaUbicaciónCanceladaNiCierraNiDiceSalvada()
@@ -293,6 +306,24 @@ Public Class MainWindowTests
 
         Assert.True(cierre.Cancel)
         Assert.DoesNotContain("salvada", Control(Of ToolStripStatusLabel)(f, "status").Text)
+    End Sub
+
+    ''' <summary>After an earlier import left "Datos importados", the MAARDS window of the first
+    ''' final is cancelled.</summary>
+    <Fact>
+    Public Sub ImportarUnaFinalDelMAARDSCanceladaNoDaLosDatosPorImportados()
+        Dim c As Competicion = Competición()
+        PolesCorridas(c.dias(0))
+        c.dias(0).preparaSemis(3, False, True, False)
+        SemisCorridas(c.dias(0))
+        c.dias(0).preparaFinales(3, True, False)
+        c.getConfig().rutaMAARDS = Path.Combine(raiz, "tests", "data", "maards.txt")
+        Dim f As fCarreraSlot = Ventana(c)
+        Control(Of ToolStripStatusLabel)(f, "status").Text = "Datos importados"
+
+        Respondiendo(Sub() Pulsar(f, "bImportarFinales_Click", EventArgs.Empty), DialogResult.Cancel)
+
+        Assert.Equal("", Control(Of ToolStripStatusLabel)(f, "status").Text)
     End Sub
 
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the

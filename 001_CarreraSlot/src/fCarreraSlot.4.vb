@@ -113,6 +113,7 @@ Partial Public Class fCarreraSlot
             directorio = System.IO.Directory.CreateDirectory(numKedada)
             System.IO.Directory.SetCurrentDirectory(directorio.FullName)
             i.Save(nombre, System.Drawing.Imaging.ImageFormat.Png)
+            i.Dispose()
             If directorioAnterior IsNot Nothing Then System.IO.Directory.SetCurrentDirectory(directorioAnterior)
             ' Gives focus back to this form after the capture.
             LlamadasAPI32.SetForegroundWindow(Me.Handle)
@@ -129,6 +130,7 @@ Partial Public Class fCarreraSlot
         Dim g As Graphics
         g = Graphics.FromImage(pantallazo)
         g.CopyFromScreen(0, 0, 0, 0, tamMon)
+        g.Dispose()
         Return pantallazo
     End Function
 
@@ -298,12 +300,17 @@ Partial Public Class fCarreraSlot
 
 #Region "MAARDS"
     Private Sub LocalizarArchivoIntercambioDeMAARDSToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LocalizarArchivoIntercambioDeMAARDSToolStripMenuItem.Click
-        localizarMAARDS()
-        ActualizarMenuImportar()
+        Try
+            localizarMAARDS()
+            ActualizarMenuImportar()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     Private Function localizarMAARDS() As DialogResult
         Dim OpenFileDialog1 As New OpenFileDialog()
+        If competición Is Nothing Then Throw New Exception("Antes debes crear una competición.")
         If competición.getConfig.rutaMAARDS.CompareTo("") = 0 Then
             OpenFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         Else
@@ -326,6 +333,7 @@ Partial Public Class fCarreraSlot
 
     Private Sub importarDelMAARDS(ByVal c As logica.Carrera)
         Dim r As DialogResult = DialogResult.Yes
+        status.Text = ""
         If competición.getConfig.rutaMAARDS.CompareTo("") = 0 Then
             r = localizarMAARDS()
         End If
@@ -345,6 +353,7 @@ Partial Public Class fCarreraSlot
 #Region "UR30"
     Private Sub importarDelUR30(ByVal c As logica.Carrera)
         Dim r As DialogResult = DialogResult.Yes
+        status.Text = ""
         If competición.getConfig.rutaUR30.CompareTo("") = 0 Then
             r = localizarUR30()
         End If
@@ -362,6 +371,7 @@ Partial Public Class fCarreraSlot
 
     Private Function localizarUR30() As DialogResult
         Dim OpenFileDialog1 As New OpenFileDialog()
+        If competición Is Nothing Then Throw New Exception("Antes debes crear una competición.")
         If competición.getConfig.rutaUR30.CompareTo("") = 0 Then
             OpenFileDialog1.InitialDirectory = "C:\Program Files\Racer30\Database\"
         Else

@@ -539,8 +539,12 @@ Partial Public Class fCarreraSlot
         End If
     End Sub
     Private Sub LocalizarBaseDeDatosDelUltimateRacingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LocalizarBaseDeDatosDelUltimateRacingToolStripMenuItem.Click
-        localizarUR30()
-        ActualizarMenuImportar()
+        Try
+            localizarUR30()
+            ActualizarMenuImportar()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     Private Sub ActualizarMenuImportar()
