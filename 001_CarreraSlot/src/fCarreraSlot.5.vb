@@ -443,7 +443,7 @@ Partial Public Class fCarreraSlot
             openFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
 
         Else
-            openFileDialog.InitialDirectory = rutaCarreras
+            openFileDialog.InitialDirectory = Path.GetDirectoryName(rutaCarreras)
         End If
 
         openFileDialog.Filter = "Archivos Texto (*.txt)|*.txt|Todos los archivos (*.*)|*.*"
@@ -682,8 +682,9 @@ Partial Public Class fCarreraSlot
         AddHandler item.Click, AddressOf importarSemiConCambioNombre
         cmsCarrSemis.Items.Add(item)
 
-        ' Inserting a driver into a semi is offered only while the day has no finals.
-        If competición.dias(lbKedadas.SelectedIndex).finales.Count = 0 Then
+        ' Inserting a driver into a semi is offered only while the day has no finals and a semi is
+        ' selected.
+        If competición.dias(lbKedadas.SelectedIndex).finales.Count = 0 And cbSemis.SelectedIndex >= 0 Then
             item = New ToolStripMenuItem("-")
             item.Enabled = False
             cmsCarrSemis.Items.Add(item)
@@ -835,8 +836,8 @@ Partial Public Class fCarreraSlot
 
 #Region "Menu Final"
     ''' <summary>
-    ''' Same layout as the semis menu, but inserting a driver is always offered here, not only
-    ''' before a later stage exists.
+    ''' Same layout as the semis menu, but inserting a driver is offered whenever a final is
+    ''' selected, not only before a later stage exists.
     ''' </summary>
     Private Sub actualizaMenuContextualFinales()
 
@@ -863,16 +864,18 @@ Partial Public Class fCarreraSlot
         AddHandler item.Click, AddressOf importarFinalConCambioNombre
         cmsCarFinales.Items.Add(item)
 
-        item = New ToolStripMenuItem("-")
-        item.Enabled = False
-        cmsCarFinales.Items.Add(item)
+        If cbFinales.SelectedIndex >= 0 Then
+            item = New ToolStripMenuItem("-")
+            item.Enabled = False
+            cmsCarFinales.Items.Add(item)
 
-        Dim fin As String
-        fin = CStr(cbFinales.Items(cbFinales.SelectedIndex))
-        item = New ToolStripMenuItem("Insertar corredor en la " & fin)
-        item.Enabled = True
-        AddHandler item.Click, AddressOf añadirCorredorALaFinal
-        cmsCarFinales.Items.Add(item)
+            Dim fin As String
+            fin = CStr(cbFinales.Items(cbFinales.SelectedIndex))
+            item = New ToolStripMenuItem("Insertar corredor en la " & fin)
+            item.Enabled = True
+            AddHandler item.Click, AddressOf añadirCorredorALaFinal
+            cmsCarFinales.Items.Add(item)
+        End If
 
         item = New ToolStripMenuItem("Eliminar corredor de la kedada")
         item.Enabled = True
