@@ -326,6 +326,17 @@ Public Class MainWindowTests
         Assert.Equal("", Control(Of ToolStripStatusLabel)(f, "status").Text)
     End Sub
 
+    <Fact>
+    Public Sub ElAnalizadorSinLaBaseDeDatosAvisa()
+        Dim c As Competicion = Competición()
+        c.getConfig().rutaPCLAP = Path.Combine(NuevaCarpeta(), "pclc.mdb")
+        Dim f As fCarreraSlot = Ventana(c)
+
+        Dim títulos = Respondiendo(Sub() Control(Of ToolStripMenuItem)(f, "AnalizadorDeCarrerasToolStripMenuItem").PerformClick())
+
+        Assert.Equal({"ERROR"}, títulos)
+    End Sub
+
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the
     ''' program, where the server's name does not resolve (this machine has no entry for it).</summary>
     <Fact>

@@ -246,7 +246,7 @@ Partial Public Class fCarreraSlot
             ' Si los valores de las celda no son numericos, 
             ' simplemente compararlos como cadenas. 
             e.SortResult = String.Compare( _
-                e.CellValue1.ToString(), e.CellValue2.ToString())
+                Convert.ToString(e.CellValue1), Convert.ToString(e.CellValue2))
         End If
         e.Handled = True
     End Sub
@@ -345,6 +345,8 @@ Partial Public Class fCarreraSlot
             Else
                 Throw New Exception("No encuentro el archivo pclc_505.mdb")
             End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If borrarPCLAP Then : competición = Nothing : End If
         End Try
