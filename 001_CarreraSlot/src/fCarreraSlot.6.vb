@@ -518,14 +518,14 @@ Partial Public Class fCarreraSlot
             Try
                 ' si encuentro el servidor, me descargo el archivo con la información de la versión actual
                 If My.Computer.Network.Ping("www.slotupdates.example", 1000) Then
+                    Dim respuesta As HttpWebResponse = Nothing
                     Try
                         Dim request As WebRequest = WebRequest.Create("http://www.slotupdates.example/CS/versionActual.txt")
-                        Dim respuesta As HttpWebResponse
                         Dim flujo As Stream
                         Dim línea As String
 
-                        ' If required by the server, set the credentials.
-                        request.Credentials = CredentialCache.DefaultCredentials
+                        ' The server asks for no credentials, so the user's are not offered.
+                        request.Credentials = Nothing
 
                         ' Get the response.
                         respuesta = request.GetResponse()
@@ -545,6 +545,8 @@ Partial Public Class fCarreraSlot
                         respuesta.Close()
                     Catch ex As Exception
                         ' no pasa nada
+                    Finally
+                        If respuesta IsNot Nothing Then respuesta.Close()
                     End Try
 
                     Try
@@ -594,7 +596,8 @@ Partial Public Class fCarreraSlot
             saveFileDialog1.Dispose()
 
             rutaDownload = "http://www.slotupdates.example/CS/CarreraSlot" & versionActual & ".zip"
-            status.Text = "Descargando CarreraSlot" & versionActual & ".zip"
+            ' This runs on the update check's thread, so the status bar is changed on the form's.
+            Invoke(Sub() status.Text = "Descargando CarreraSlot" & versionActual & ".zip")
 
             ' borra el archivo si existe
             If My.Computer.FileSystem.FileExists(rutaFileToSave) Then
@@ -602,7 +605,7 @@ Partial Public Class fCarreraSlot
             End If
 
             My.Computer.Network.DownloadFile(rutaDownload, rutaFileToSave)
-            status.Text = ""
+            Invoke(Sub() status.Text = "")
 
             MsgBox("CarreraSlot" & versionActual & ".zip descargado.")
         End If
