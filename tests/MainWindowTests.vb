@@ -337,6 +337,22 @@ Public Class MainWindowTests
         Assert.Equal({"ERROR"}, títulos)
     End Sub
 
+    ''' <summary>Two poles run and three semis prepared (two drivers a race): undo in SimpleIGU
+    ''' removes the semis.</summary>
+    <Fact>
+    Public Sub SimpleIGUDeshaceLasSemisCuandoNoHayTantasComoPoles()
+        Dim c As Competicion = Competición()
+        PolesCorridas(c.dias(0))
+        c.dias(0).preparaSemis(2, False, True, False)
+        Assert.Equal(3, c.dias(0).semis.Count)
+        Dim s As New SimpleIGU(Ventana(c), 0)
+        Dim anterior = CType(GetType(SimpleIGU).GetProperty("bAnterior", Flags).GetValue(s, Nothing), Button)
+
+        Assert.Equal("Preparar Semifinales", anterior.Text)
+        GetType(SimpleIGU).GetMethod("bAnterior_Click", Flags).Invoke(s, New Object() {anterior, EventArgs.Empty})
+        Assert.Empty(c.dias(0).semis)
+    End Sub
+
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the
     ''' program, where the server's name does not resolve (this machine has no entry for it).</summary>
     <Fact>

@@ -339,12 +339,12 @@ Public Class SimpleIGU
         Dim etiqueta As String
         Dim ultima As Integer
         etiqueta = bSiguiente.Text
-        ultima = ked.poles.Count - 1
+        ultima = listaDeCarreras.Count - 1
         If etiqueta = "Preparar Poles" Then
             antAccion = ""
         ElseIf etiqueta = "Exportar al PCLAP" Then
-            ' At heat index ultima undo removes the prepared phase; otherwise it returns to heat
-            ' carreraQueToca + 1, which ran before this one.
+            ' At the last heat index of the phase shown undo removes the prepared phase; otherwise
+            ' it returns to heat carreraQueToca + 1, which ran before this one.
             If carreraQueToca = ultima Then
                 If quetipoDeCarreraToca = 0 Then
                     antAccion = "Preparar Poles"
