@@ -183,4 +183,60 @@ Public Class PCLapTests
         End Using
     End Sub
 
+    ''' <summary>The sample database with race 206 added: its classification and lap rows (2 laps
+    ''' of each driver, fuel 98 then 96, no pit stop) and, when resumen, its summary rows, without
+    ''' which the analyser's driver grid is empty.</summary>
+    Private Shared Function BaseConCarrera206(pilotos As IEnumerable(Of String), resumen As Boolean) As String
+        Dim sql As New Text.StringBuilder(File.ReadAllText(Path.Combine(raiz, scriptPclc)))
+        sql.AppendLine("INSERT INTO RaceHistory VALUES (206, 'Entreno', '2026-03-14 13:00:00');")
+        For Each p In pilotos
+            If resumen Then sql.AppendLine($"INSERT INTO RaceHistorySum VALUES (206, '{p}', 7.5, 7.6, 0);")
+            sql.AppendLine($"INSERT INTO RaceHistoryClas VALUES (206, '{p}', 2);")
+            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 1, 7.5, 7.5, 1, 1, 0, 0.0, NULL, 2.0, 98.0);")
+            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 2, 7.6, 15.1, 1, 1, 0, 0.0, NULL, 2.0, 96.0);")
+        Next
+        Dim script = Path.Combine(NuevaCarpeta(), "pclc.sql")
+        File.WriteAllText(script, sql.ToString())
+        Return BaseSqlite(script, "pclc.mdb")
+    End Function
+
+    Private Shared Function Carrera(id As Integer) As Carrera
+        Dim c = Final1()
+        c.IDCarreraDelPCLap = id
+        Return c
+    End Function
+
+    Private Shared Function Rejilla(f As Form, nombre As String) As DataGridView
+        Return CType(f.Controls.Find(nombre, True)(0), DataGridView)
+    End Function
+
+    ''' <summary>The columns of the table the analyser shows under its driver grid.</summary>
+    Private Shared Function Columnas(f As Form) As String()
+        Return CType(Rejilla(f, "dbgVueltas").DataSource, DataTable).Columns.Cast(Of DataColumn)().Select(Function(col) col.ColumnName).ToArray()
+    End Function
+
+    Private Shared Sub Pulsar(f As Form, boton As String)
+        CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub GraficosDeMasDeDieciochoPilotosLlevanATodos()
+        Dim pilotos = Enumerable.Range(1, 19).Select(Function(i) "P" & i.ToString("00")).ToArray()
+        Using f As New fAnalizadorDeCarreras(BaseConCarrera206(pilotos, True), Carrera(206), Nothing)
+            f.setDirectorio(NuevaCarpeta())
+            f.Show()
+            ' With no current driver row every driver of the grid is charted; Mono makes the first
+            ' row current again whenever the data changes, so it is undone before each chart.
+            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+            Assert.NotEqual("", f.fuel())
+            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+            Assert.NotEqual("", f.demasiadoRápidas(100))
+            For Each boton In {"bRepostajes1", "DifTiempos", "Button1"}
+                Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+                Pulsar(f, boton)
+                Assert.StartsWith("P19", Columnas(f).Last())
+            Next
+        End Using
+    End Sub
+
 End Class

@@ -403,8 +403,8 @@ Partial Public Class fAnalizadorDeCarreras
         Dim nombre As String
 
         Dim serie As Series
-        ' Colours are assigned by driver position; the list has 18 entries, so the chart covers at
-        ' most 18 drivers.
+        ' Colours are assigned by driver position; the list has 18 entries, which repeat for more
+        ' drivers.
         Dim colores() As Color = {Color.Red, Color.Blue, Color.Green, Color.Black, Color.Yellow, Color.LightGreen, Color.Orange, _
                             Color.LightBlue, Color.Aqua, Color.Beige, Color.Violet, _
                             Color.Tomato, Color.Tan, Color.SlateBlue, _
@@ -420,7 +420,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = nombre
             serie.YValueType = ChartValueType.Double
             serie.ChartType = SeriesChartType.Line
-            serie.Color = colores(j)
+            serie.Color = colores(j Mod colores.Length)
             serie.BorderWidth = 3
             graph.Series.Add(serie)
 

@@ -224,9 +224,8 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = pilotoActual
             serie.YValueType = DataVisualization.Charting.ChartValueType.Double
             serie.ChartType = DataVisualization.Charting.SeriesChartType.Point
-            ' Colours are picked by driver position, so at most 18 drivers can be charted, one per
-            ' entry in colores.
-            serie.Color = colores(i)
+            ' Colours are picked by driver position; past the 18 entries of colores they repeat.
+            serie.Color = colores(i Mod colores.Length)
             serie.BorderWidth = 3
             cartaTiempos.Series.Add(serie)
 
@@ -441,7 +440,7 @@ Partial Public Class fAnalizadorDeCarreras
         Dim colores() As Color = {Color.Red, Color.Blue, Color.Green, Color.Black, Color.Yellow,
                                   Color.LightGreen, Color.Orange, Color.LightBlue, Color.Aqua, Color.Beige,
                                   Color.Violet, Color.Tomato, Color.Tan, Color.SlateBlue, Color.SeaGreen,
-                                  Color.Purple, Color.Pink, Color.OrangeRed} 'vamos a dar como máximo 18 colores
+                                  Color.Purple, Color.Pink, Color.OrangeRed} '18 colores, que se repiten si hay más pilotos
 
 
         For i = 0 To pilotos.Count - 1
@@ -452,7 +451,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = pilotoActual
             serie.YValueType = DataVisualization.Charting.ChartValueType.Double
             serie.ChartType = DataVisualization.Charting.SeriesChartType.Line
-            serie.Color = colores(i)
+            serie.Color = colores(i Mod colores.Length)
             serie.BorderWidth = 3
             cartaTiempos.Series.Add(serie)
         Next

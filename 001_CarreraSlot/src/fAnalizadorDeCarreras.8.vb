@@ -212,9 +212,9 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = driverID & "Entra, " & driverID & "Sale"
             serie.YValueType = System.Windows.Forms.DataVisualization.Charting.ChartValueType.Double
             serie.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Stock
-            ' Colours are assigned by each driver's position in pilotos. There are 18 of them, so
-            ' the index must stay below colores.Length.
-            serie.Color = colores(piloto)
+            ' Colours are assigned by each driver's position in pilotos. There are 18 of them, and
+            ' they repeat for more drivers.
+            serie.Color = colores(piloto Mod colores.Length)
             serie.BorderWidth = 3
             g.Series.Add(serie)
         Next
@@ -404,7 +404,7 @@ Partial Public Class fAnalizadorDeCarreras
             serie.YValueMembers = driverID
             serie.YValueType = System.Windows.Forms.DataVisualization.Charting.ChartValueType.Double
             serie.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
-            serie.Color = colores(piloto)
+            serie.Color = colores(piloto Mod colores.Length)
             serie.BorderWidth = 3
             g.Series.Add(serie)
         Next
