@@ -185,10 +185,11 @@ Public Class PCLapTests
 
     ''' <summary>The sample database with race 206 added: its classification and lap rows (2 laps
     ''' of each driver, fuel 98 then 96, no pit stop) and, when resumen, its summary rows, without
-    ''' which the analyser's driver grid is empty.</summary>
+    ''' which the analyser's driver grid is empty; and race 207, with no lap yet.</summary>
     Private Shared Function BaseConCarrera206(pilotos As IEnumerable(Of String), resumen As Boolean) As String
         Dim sql As New Text.StringBuilder(File.ReadAllText(Path.Combine(raiz, scriptPclc)))
         sql.AppendLine("INSERT INTO RaceHistory VALUES (206, 'Entreno', '2026-03-14 13:00:00');")
+        sql.AppendLine("INSERT INTO RaceHistory VALUES (207, 'Sin empezar', '2026-03-14 13:30:00');")
         For Each p In pilotos
             If resumen Then sql.AppendLine($"INSERT INTO RaceHistorySum VALUES (206, '{p}', 7.5, 7.6, 0);")
             sql.AppendLine($"INSERT INTO RaceHistoryClas VALUES (206, '{p}', 2);")
@@ -217,6 +218,39 @@ Public Class PCLapTests
 
     Private Shared Sub Pulsar(f As Form, boton As String)
         CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
+    End Sub
+
+    ''' <summary>The title of the chart window the analyser opened last.</summary>
+    Private Shared Function UltimoGrafico() As String
+        Return Application.OpenForms.OfType(Of fGraficos)().Last().Text
+    End Function
+
+    <Fact>
+    Public Sub GraficosDeUnaCarreraSinPilotosEnLaRejillaSonDeLosPilotosDeSusVueltas()
+        ' Race 206 has no summary rows, so the driver grid is empty, as in a batch call.
+        Dim base = BaseConCarrera206({"Ana", "Berto"}, False)
+        Using f As New fAnalizadorDeCarreras(base, Carrera(206), Nothing)
+            f.setDirectorio(NuevaCarpeta())
+            f.Show()
+            Assert.Equal(0, Rejilla(f, "dbgDetalles").Rows.Count)
+            Assert.Equal("Final 1 - Fuel de Ana, Berto", f.fuel())
+            Assert.Equal({"Vuelta", "Ana", "Berto"}, Columnas(f))
+            Assert.Equal("Final 1 - Vueltas por debajo de 100 de Ana, Berto", f.demasiadoRápidas(100))
+            Pulsar(f, "bRepostajes1")
+            Assert.Equal("Final 1 - Repostajes de Ana, Berto", UltimoGrafico())
+            Pulsar(f, "DifTiempos")
+            Assert.Equal("Final 1 - Diferencia de tiempos de Ana, Berto", UltimoGrafico())
+            Pulsar(f, "Button1")
+            Assert.Equal("Final 1 - Tiempos totales de Ana, Berto", UltimoGrafico())
+        End Using
+        ' Race 207 has no lap yet: its charts are empty and name no driver.
+        Using f As New fAnalizadorDeCarreras(base, Carrera(207), Nothing)
+            f.setDirectorio(NuevaCarpeta())
+            f.Show()
+            Assert.Equal("Final 1 - Fuel de ", f.fuel())
+            Pulsar(f, "DifTiempos")
+            Assert.Equal("Final 1 - Diferencia de tiempos de ", UltimoGrafico())
+        End Using
     End Sub
 
     <Fact>

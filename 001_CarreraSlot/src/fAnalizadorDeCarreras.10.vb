@@ -190,6 +190,8 @@ Partial Public Class fAnalizadorDeCarreras
         End If
         daVueltas.Fill(ds, "Datos")
         Dim dtDatos As DataTable = ds.Tables("Datos")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotos.Count = 0 Then pilotos = (From fila In dtDatos.Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         ' Select() with no filter returns every row of the table.
         Me.segundaDiferenciaTiempos(dtDatos.Select(), pilotos, False)
@@ -331,8 +333,8 @@ Partial Public Class fAnalizadorDeCarreras
 
         Dim nombrePilotos As String
 
-        ' At least one driver is needed here to build the title.
-        nombrePilotos = pilotos(0)
+        ' With no driver the title names none and the chart is empty.
+        nombrePilotos = If(pilotos.Count > 0, pilotos(0), "")
 
         For l2 As Integer = 1 To pilotos.Count - 1
             nombrePilotos = nombrePilotos & ", " & pilotos(l2)

@@ -110,6 +110,9 @@ Partial Public Class fAnalizadorDeCarreras
             ds.Tables("Rápidas").Rows.Clear()
         End If
         da.Fill(ds, "Rápidas")
+        ' With no driver listed the query returned the fast laps of every driver of the race, and
+        ' those drivers are charted.
+        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Rápidas").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         Dim dtVueltas As New DataTable
         dtVueltas.Columns.Add("Vuelta", System.Type.GetType("System.Int32"))
@@ -157,8 +160,8 @@ Partial Public Class fAnalizadorDeCarreras
 
         Dim textoFijo As String
 
-        ' pilotos must hold at least one driver for this title to be built.
-        textoFijo = pilotos(0)
+        ' With no driver the title names none and the chart is empty.
+        textoFijo = If(pilotos.Count > 0, pilotos(0), "")
         For i = 1 To pilotos.Count - 1
             textoFijo &= ", " & pilotos(i)
         Next
@@ -316,6 +319,8 @@ Partial Public Class fAnalizadorDeCarreras
         End If
 
         da.Fill(ds, "Datos")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         ' Select with no filter returns every row of "Datos" as an array. Passing False means the
         ' chart is shown.
@@ -383,7 +388,8 @@ Partial Public Class fAnalizadorDeCarreras
         Dim maxNumVueltas As Integer = vueltaAnterior
         Dim textoFijo As String
 
-        textoFijo = pilotos(0)
+        ' With no driver the title names none and the chart is empty.
+        textoFijo = If(pilotos.Count > 0, pilotos(0), "")
         For i = 1 To pilotos.Count - 1
             textoFijo &= ", " & pilotos(i)
         Next

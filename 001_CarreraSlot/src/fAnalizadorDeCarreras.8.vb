@@ -59,6 +59,8 @@ Partial Public Class fAnalizadorDeCarreras
         ' first to keep earlier races or drivers out.
         If Not ds.Tables("Datos") Is Nothing Then ds.Tables.Remove("Datos")
         daDatos.Fill(ds, "Datos")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
 
         Dim pilotoActual As String = ""
@@ -148,7 +150,8 @@ Partial Public Class fAnalizadorDeCarreras
 
 
         ' Sacamos los gráficos con los datos calculados     
-        Dim titulo As String = pilotos(0)
+        ' With no driver the title names none and the chart is empty.
+        Dim titulo As String = If(pilotos.Count > 0, pilotos(0), "")
         For piloto As Integer = 1 To pilotos.Count - 1
             titulo &= ", " & pilotos(piloto)
         Next
@@ -296,6 +299,8 @@ Partial Public Class fAnalizadorDeCarreras
         ' first to keep earlier races or drivers out.
         If Not ds.Tables("Datos") Is Nothing Then ds.Tables.Remove("Datos")
         daDatos.Fill(ds, "Datos")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         ' Creamos una tabla con los datos que se van a mostrar en el datagrid
         Dim dtpr As New DataTable
@@ -343,7 +348,8 @@ Partial Public Class fAnalizadorDeCarreras
 
 
         ' Sacamos los gráficos con los datos calculados
-        Dim titulo As String = pilotos(0)
+        ' With no driver the title names none and the chart is empty.
+        Dim titulo As String = If(pilotos.Count > 0, pilotos(0), "")
         For piloto As Integer = 1 To pilotos.Count - 1
             titulo &= ", " & pilotos(piloto)
         Next
