@@ -273,4 +273,14 @@ Public Class PCLapTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DiferenciaDeTiemposSinCarreraActualEsLaDeLaPrimera()
+        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
+            f.Show()
+            Rejilla(f, "dbgCarreras").CurrentCell = Nothing
+            Pulsar(f, "DifTiempos")
+            Assert.Equal(32, CType(Rejilla(f, "dbgVueltas").DataSource, DataTable).Rows.Count)
+        End Using
+    End Sub
+
 End Class

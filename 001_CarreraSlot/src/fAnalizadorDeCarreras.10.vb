@@ -94,7 +94,13 @@ Partial Public Class fAnalizadorDeCarreras
         'Traer todos los detalles
         'Las carreras son las seleccionadas en el grid y si no hay niguna todas están en el dataset
 
-        raceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        If (dbgCarreras.CurrentRow Is Nothing) Then
+            ' With no current row, the first race listed in the grid is used.
+            raceID = dbgCarreras.Rows(0).Cells("RaceID").Value
+        Else
+            raceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
+
+        End If
 
 
         'Comprobar primero que hay algún piloto seleccionado

@@ -265,7 +265,12 @@ Partial Public Class fAnalizadorDeCarreras
         Dim raceId As Integer = 0
         Dim pilotos As New List(Of String)
 
-        raceId = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        If dbgCarreras.CurrentRow Is Nothing Then
+            ' With no current race row, the first listed race is used.
+            raceId = dbgCarreras.Rows(0).Cells("RaceID").Value
+        Else
+            raceId = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        End If
 
         If Not dbgDetalles.CurrentRow Is Nothing Then
             pilotoActual = dbgDetalles.CurrentRow.Cells("Piloto").Value

@@ -7,9 +7,12 @@ Partial Public Class fAnalizadorDeCarreras
         Dim daDatos As New System.Data.OleDb.OleDbDataAdapter
         comando.Connection = conexión
         Dim RaceID As Integer = 0
-        ' There is no fallback here, so a race row must be current. bFuel_Click uses row 0 when
-        ' none is.
-        RaceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        If dbgCarreras.CurrentRow Is Nothing Then
+            ' When no race is current, the first row is used, as in bFuel_Click.
+            RaceID = dbgCarreras.Rows(0).Cells("RaceID").Value
+        Else
+            RaceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
+        End If
         Dim driverID As String = ""
         Dim pilotos As New List(Of String)
         Dim laVuelta As DataRow = Nothing
