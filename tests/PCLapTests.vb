@@ -225,6 +225,20 @@ Public Class PCLapTests
         Return Application.OpenForms.OfType(Of fGraficos)().Last().Text
     End Function
 
+    ''' <summary>Answers the next modal dialog (the input box, the race list) as a user would:
+    ''' writes texto in its text box and presses OK.</summary>
+    Private Shared Sub Responder(texto As String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(fm) fm.Modal)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               d.Controls.OfType(Of TextBox)().First().Text = texto
+                               d.Controls.OfType(Of Button)().First(Function(b) b.Text.ToUpper() = "OK").PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
+
     <Fact>
     Public Sub GraficosDeUnaCarreraSinPilotosEnLaRejillaSonDeLosPilotosDeSusVueltas()
         ' Race 206 has no summary rows, so the driver grid is empty, as in a batch call.
@@ -280,6 +294,21 @@ Public Class PCLapTests
             Rejilla(f, "dbgCarreras").CurrentCell = Nothing
             Pulsar(f, "DifTiempos")
             Assert.Equal(32, CType(Rejilla(f, "dbgVueltas").DataSource, DataTable).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UmbralQueNoEsUnNumeroNoSeGuardaYSeVuelveAPreguntar()
+        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
+            f.Show()
+            Responder("abc")
+            Pulsar(f, "bTodo")
+            For Each respuesta In {"abc", "7,2"}
+                Responder(respuesta)
+                Pulsar(f, "bDemasiadoRápidas")
+            Next
+            ' The second click asked again and charted the current driver's laps under 7,2.
+            Assert.Equal("Final 1 - Vueltas por debajo de 7,2 de Ana", UltimoGrafico())
         End Using
     End Sub
 

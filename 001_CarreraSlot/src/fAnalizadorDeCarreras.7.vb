@@ -55,12 +55,14 @@ Partial Public Class fAnalizadorDeCarreras
             tiempoDemasiadoRápido = Math.Round(tiempoDemasiadoRápido, 3)
             'usamos Inputbox para permitir introducir cualquier dato
             Dim cadena As String = Microsoft.VisualBasic.InputBox("¿Qué tiempo es demasiado rápido?", "Duda", tiempoDemasiadoRápido)
-            'solo tenemos en cuenta el dato introducido si es diferente a ""
-            If cadena.CompareTo("") = 0 Then
+            'solo tenemos en cuenta el dato introducido si es un número
+            If Not IsNumeric(cadena) Then
+                ' Cancel ("") or text that is not a number keeps no threshold, so the next click
+                ' asks again.
+                tiempoDemasiadoRápido = 0
                 Exit Sub
             Else
-                ' The text is converted to Double using the current culture. A non-numeric entry
-                ' raises an exception here.
+                ' The text is converted to Double using the current culture.
                 tiempoDemasiadoRápido = cadena
             End If
 

@@ -32,13 +32,14 @@ Partial Public Class fAnalizadorDeCarreras
         End If
         ' Zero means no threshold has been chosen yet, so the question is asked once per form. The
         ' default is the mean minus one standard deviation, rounded to 3 decimals: 8.4 and 0.6
-        ' give 7.8. The value is stored before the prompt, so cancelling still keeps it and a
-        ' later click does not ask again. Text that CDbl cannot convert raises an exception.
+        ' give 7.8. Cancelling, or text that is not a number, puts it back to zero, so a later
+        ' click asks again.
         If Me.tiempoDemasiadoRápido = 0 Then
             CalculaLaMediaYLADesvEstDeUnaCarrera(raceID)
             Me.tiempoDemasiadoRápido = Math.Round(Me.media - Me.desvEst, 3)
             Dim tiempoDemasiadoRápidoMod As String = InputBox("¿Qué tiempo es demasiado rápido?", "Duda", Me.tiempoDemasiadoRápido)
-            If tiempoDemasiadoRápidoMod.CompareTo("") = 0 Then
+            If Not IsNumeric(tiempoDemasiadoRápidoMod) Then
+                Me.tiempoDemasiadoRápido = 0
                 Exit Sub
             Else
                 Me.tiempoDemasiadoRápido = CDbl(tiempoDemasiadoRápidoMod)
@@ -476,7 +477,8 @@ Partial Public Class fAnalizadorDeCarreras
             CalculaLaMediaYLADesvEstDeUnaCarrera(raceID)
             Me.tiempoDemasiadoRápido = Math.Round(Me.media - Me.desvEst, 3)
             Dim tiempoDemasiadoRápidoMod As String = InputBox("¿Qué tiempo es demasiado rápido?", "Duda", Me.tiempoDemasiadoRápido)
-            If tiempoDemasiadoRápidoMod.CompareTo("") = 0 Then
+            If Not IsNumeric(tiempoDemasiadoRápidoMod) Then
+                Me.tiempoDemasiadoRápido = 0
                 Exit Sub
             Else
                 Me.tiempoDemasiadoRápido = CDbl(tiempoDemasiadoRápidoMod)
