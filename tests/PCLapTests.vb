@@ -312,4 +312,14 @@ Public Class PCLapTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub JuntarCarrerasConUnDesfaseSinCarreraDetrasLoIgnora()
+        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
+            f.Show()
+            Responder("205" & vbCrLf & "600")
+            Pulsar(f, "bJuntarTiempoTotal")
+            Assert.Equal({"Ana", "Berto", "Carla", "Dani", "Eva", "Fede", "Vuelta"}, Columnas(f).OrderBy(Function(n) n).ToArray())
+        End Using
+    End Sub
+
 End Class

@@ -247,10 +247,9 @@ Partial Public Class fAnalizadorDeCarreras
         lsPilotos = juntarCarreras(ds.Tables("Todo"))
 
         ' lsCarreras holds the first block of race IDs, then pairs of time offset and race IDs,
-        ' e.g. {"3,4", "600", "5"}. It must have an odd number of entries, or the read at iCarrera
-        ' + 1 runs past the end.
+        ' e.g. {"3,4", "600", "5"}. A last offset with no race block after it is ignored.
         Dim iCarrera As Integer = 1
-        While lsCarreras.Count > iCarrera
+        While lsCarreras.Count > iCarrera + 1
             ' The offset accumulates and is added to DriverRaceTime, so with offsets 600 and 550
             ' the third block starts at 1150.
             lap += lsCarreras(iCarrera)
@@ -497,7 +496,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         ' Same block and offset layout as in bJuntarCarrerasPosición_Click.
         Dim iCarrera As Integer = 1
-        While lsCarreras.Count > iCarrera
+        While lsCarreras.Count > iCarrera + 1
             lap += lsCarreras(iCarrera)
             carreraAJuntar = lsCarreras(iCarrera + 1)
             iCarrera += 2
@@ -578,7 +577,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         ' Same block and offset layout as in bJuntarCarrerasPosición_Click.
         Dim iCarrera As Integer = 1
-        While lsCarreras.Count > iCarrera
+        While lsCarreras.Count > iCarrera + 1
             lap += lsCarreras(iCarrera)
             carreraAJuntar = lsCarreras(iCarrera + 1)
             iCarrera += 2
