@@ -359,18 +359,21 @@ Partial Public Class fAnalizadorDeCarreras
         Dim graph As Chart = fgraph.dameElChart()
 
         graph.Text = "Tiempos totales"
-        'Mostrar la diferencia de los tiempos de la vuelta
-        graph.ChartAreas(0).AxisY.Minimum = Math.Floor(diferenciaDeTiempoMínima)
-        graph.ChartAreas(0).AxisY.Maximum = Math.Ceiling(diferenciaDeTiempoMáxima)
+        ' With no lap found the bounds keep their start values, so the axes are left automatic.
+        If datosSeries.Rows.Count > 0 Then
+            'Mostrar la diferencia de los tiempos de la vuelta
+            graph.ChartAreas(0).AxisY.Minimum = Math.Floor(diferenciaDeTiempoMínima)
+            graph.ChartAreas(0).AxisY.Maximum = Math.Ceiling(diferenciaDeTiempoMáxima)
 
-        ' Reversed so the fastest driver (0) sits at the top and drivers further behind fall
-        ' lower.
-        graph.ChartAreas(0).AxisY.IsReversed = True
+            ' Reversed so the fastest driver (0) sits at the top and drivers further behind fall
+            ' lower.
+            graph.ChartAreas(0).AxisY.IsReversed = True
 
-        graph.ChartAreas(0).AxisX.Minimum = 1
-        ' After the loop vueltaEnProceso holds the highest lap number, because rows were taken in
-        ' lap order.
-        graph.ChartAreas(0).AxisX.Maximum = vueltaEnProceso
+            graph.ChartAreas(0).AxisX.Minimum = 1
+            ' After the loop vueltaEnProceso holds the highest lap number, because rows were taken
+            ' in lap order.
+            graph.ChartAreas(0).AxisX.Maximum = vueltaEnProceso
+        End If
         ' One label per lap up to 80 laps; above that about 40 labels, e.g. 120 laps gives an
         ' interval of 3.
         graph.ChartAreas(0).AxisX.Interval = IIf(vueltaEnProceso < 81, 1, Math.Round(vueltaEnProceso / 40))

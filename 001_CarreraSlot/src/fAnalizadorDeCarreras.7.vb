@@ -181,8 +181,11 @@ Partial Public Class fAnalizadorDeCarreras
         cartaTiempos.Text = "Vueltas muy rápidas"
 
         'Esto define los valores inicial y final del eje Y (Vertical)
-        cartaTiempos.ChartAreas(0).AxisY.Minimum = Math.Floor(minTiempo)
-        cartaTiempos.ChartAreas(0).AxisY.Maximum = Math.Ceiling(maxTiempo)
+        ' With no lap found the axis is left automatic.
+        If ds.Tables("Rápidas").Rows.Count > 0 Then
+            cartaTiempos.ChartAreas(0).AxisY.Minimum = Math.Floor(minTiempo)
+            cartaTiempos.ChartAreas(0).AxisY.Maximum = Math.Ceiling(maxTiempo)
+        End If
 
 
         'Esto define los valores inicial y final del eje X (Horizontal)
@@ -414,14 +417,16 @@ Partial Public Class fAnalizadorDeCarreras
 
         cartaTiempos.Text = "Tiempos totales"
 
-        'Esto define los valores inicial y final del eje Y (Vertical)
-        cartaTiempos.ChartAreas(0).AxisY.Minimum = Math.Floor(minTiempo)
-        cartaTiempos.ChartAreas(0).AxisY.Maximum = Math.Ceiling(maxTiempo)
+        ' With no lap rows both axes are left automatic.
+        If filas.Length > 0 Then
+            'Esto define los valores inicial y final del eje Y (Vertical)
+            cartaTiempos.ChartAreas(0).AxisY.Minimum = Math.Floor(minTiempo)
+            cartaTiempos.ChartAreas(0).AxisY.Maximum = Math.Ceiling(maxTiempo)
 
-
-        'Esto define los valores inicial y final del eje X (Horizontal)
-        cartaTiempos.ChartAreas(0).AxisX.Minimum = 1
-        cartaTiempos.ChartAreas(0).AxisX.Maximum = maxNumVueltas
+            'Esto define los valores inicial y final del eje X (Horizontal)
+            cartaTiempos.ChartAreas(0).AxisX.Minimum = 1
+            cartaTiempos.ChartAreas(0).AxisX.Maximum = maxNumVueltas
+        End If
 
 
         'Esto define el inicio, final y la división principal, de cada uno de los ejes

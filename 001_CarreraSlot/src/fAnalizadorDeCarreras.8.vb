@@ -169,8 +169,11 @@ Partial Public Class fAnalizadorDeCarreras
         ' Límites
         g.ChartAreas(0).AxisY.Minimum = 0
         g.ChartAreas(0).AxisY.Maximum = 100
-        g.ChartAreas(0).AxisX.Minimum = 1
-        g.ChartAreas(0).AxisX.Maximum = Vuelta
+        ' With no lap found the X axis is left automatic.
+        If dtpr.Rows.Count > 0 Then
+            g.ChartAreas(0).AxisX.Minimum = 1
+            g.ChartAreas(0).AxisX.Maximum = Vuelta
+        End If
         ' Up to 80 laps, every lap is labelled. Beyond that, the step is Vuelta / 40 rounded to
         ' even, giving about 40 labels. For example, 120 laps gives 3, and 100 laps gives 2.5,
         ' which rounds to 2.
@@ -368,8 +371,11 @@ Partial Public Class fAnalizadorDeCarreras
         ' Límites
         g.ChartAreas(0).AxisY.Minimum = 0
         g.ChartAreas(0).AxisY.Maximum = 100
-        g.ChartAreas(0).AxisX.Minimum = 1
-        g.ChartAreas(0).AxisX.Maximum = Vuelta
+        ' With no lap found the X axis is left automatic.
+        If dtpr.Rows.Count > 0 Then
+            g.ChartAreas(0).AxisX.Minimum = 1
+            g.ChartAreas(0).AxisX.Maximum = Vuelta
+        End If
         g.ChartAreas(0).AxisX.Interval = IIf(Vuelta < 81, 1, Math.Round(Vuelta / 40))
 
         'Lineas de fondo
