@@ -29,6 +29,29 @@ Friend Module Comun
         Return ruta
     End Function
 
+    ''' <summary>Runs accion answering each dialog it opens (message box, input box, file dialog,
+    ''' import window), once it has been up for a moment, with the next of respuestas as its
+    ''' button of that result would (Cancel when they run out); returns the dialogs' titles.</summary>
+    Friend Function Respondiendo(ByVal accion As Action, ParamArray respuestas As DialogResult()) As List(Of String)
+        Dim títulos As New List(Of String)
+        Dim cola As New Queue(Of DialogResult)(respuestas)
+        Dim vistos As New HashSet(Of Form)
+        Using t As New Timer() With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       If vistos.Add(d) Then Continue For
+                                       títulos.Add(d.Text)
+                                       Dim r = If(cola.Count > 0, cola.Dequeue(), DialogResult.Cancel)
+                                       Dim boton = d.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = r)
+                                       If boton IsNot Nothing Then boton.PerformClick() Else d.DialogResult = r
+                                   Next
+                               End Sub
+            t.Start()
+            accion()
+        End Using
+        Return títulos
+    End Function
+
 End Module
 
 ''' <summary>

@@ -155,8 +155,8 @@ End Class
 
 ''' <summary>
 ''' Metacompetitions made of competitions and metacompetitions saved in their own folders, and the
-''' metacompetition window driven through its handlers (a form built but not shown) while a timer
-''' answers its dialogs.
+''' metacompetition window driven through its handlers (a form built but not shown) while its
+''' dialogs are answered.
 ''' </summary>
 <Collection("CarpetaActual")>
 Public Class MetaCompeticionTests
@@ -184,25 +184,6 @@ Public Class MetaCompeticionTests
         MetaCompeticion.salvarMetaCompetición(m, Path.GetFullPath(nombre & ".metaComp"))
         Return Path.GetFullPath(nombre & ".metaComp")
     End Function
-
-    ''' <summary>Runs acción while a timer answers the dialogs that open, in turn, with the button of
-    ''' each text given; answers left when acción ends are dropped.</summary>
-    Private Shared Sub Respondiendo(ByVal acción As Action, ByVal ParamArray respuestas As String())
-        Dim pendientes As New Queue(Of String)(respuestas)
-        Using t As New Timer() With {.Interval = 200}
-            AddHandler t.Tick, Sub()
-                                   For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       Dim b = d.Controls.OfType(Of Button)().FirstOrDefault(Function(x) pendientes.Count > 0 AndAlso x.Text = pendientes.Peek())
-                                       If b IsNot Nothing Then
-                                           pendientes.Dequeue()
-                                           b.PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            acción()
-        End Using
-    End Sub
 
     Private Shared Sub Pulsar(ByVal f As CarreraSlot.fMetaComp, ByVal manejador As String, ByVal args As EventArgs)
         GetType(CarreraSlot.fMetaComp).GetMethod(manejador, Flags).Invoke(f, New Object() {Nothing, args})
@@ -233,14 +214,14 @@ Public Class MetaCompeticionTests
     <Fact>
     Public Sub SiYCancelarDondeGuardarNoPierdeLaMetacompeticion()
         Using carpeta As New CarpetaActual(), f As New CarreraSlot.fMetaComp()
-            Respondiendo(Sub() Pulsar(f, "NuevaToolStripMenuItem_Click", EventArgs.Empty), "OK")
+            Respondiendo(Sub() Pulsar(f, "NuevaToolStripMenuItem_Click", EventArgs.Empty), DialogResult.OK)
             Dim campo = GetType(CarreraSlot.fMetaComp).GetField("metaComp", Flags)
             Dim m = campo.GetValue(f)
             Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
-            Respondiendo(Sub() Pulsar(f, "fMetaComp_FormClosing", e), "Yes", "Cancel")
+            Respondiendo(Sub() Pulsar(f, "fMetaComp_FormClosing", e), DialogResult.Yes, DialogResult.Cancel)
             Assert.True(e.Cancel)
             ' Nor is a new one asked for ("OK" would name it).
-            Respondiendo(Sub() Pulsar(f, "NuevaToolStripMenuItem_Click", EventArgs.Empty), "Yes", "Cancel", "OK")
+            Respondiendo(Sub() Pulsar(f, "NuevaToolStripMenuItem_Click", EventArgs.Empty), DialogResult.Yes, DialogResult.Cancel, DialogResult.OK)
             Assert.Same(m, campo.GetValue(f))
         End Using
     End Sub
@@ -253,7 +234,7 @@ Public Class MetaCompeticionTests
             File.Delete(copa)
             Dim antes = File.ReadAllText(rota)
             f.cargarMetaCompeticiónYConfiguración(Meta("Buena", True, Comp("Liga", "Rayo")))
-            Respondiendo(Sub() f.cargarMetaCompeticiónYConfiguración(rota), "OK")
+            Respondiendo(Sub() f.cargarMetaCompeticiónYConfiguración(rota), DialogResult.OK)
             Pulsar(f, "GuardarToolStripMenuItem_Click", EventArgs.Empty)
             Assert.Equal(antes, File.ReadAllText(rota))
         End Using

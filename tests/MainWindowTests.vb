@@ -26,27 +26,6 @@ Public Class MainWindowTests
         GetType(fCarreraSlot).GetMethod(manejador, Flags).Invoke(f, New Object() {origen, args})
     End Sub
 
-    ''' <summary>Runs accion answering each dialog it opens (message box, file dialog, import
-    ''' window), once it has been up for a moment, with the next of respuestas (Cancel when they run
-    ''' out); returns the dialogs' titles.</summary>
-    Private Shared Function Respondiendo(ByVal accion As Action, ParamArray respuestas As DialogResult()) As List(Of String)
-        Dim títulos As New List(Of String)
-        Dim cola As New Queue(Of DialogResult)(respuestas)
-        Dim vistos As New HashSet(Of Form)
-        Using t As New Timer() With {.Interval = 300}
-            AddHandler t.Tick, Sub()
-                                   For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                       If vistos.Add(d) Then Continue For
-                                       títulos.Add(d.Text)
-                                       d.DialogResult = If(cola.Count > 0, cola.Dequeue(), DialogResult.Cancel)
-                                   Next
-                               End Sub
-            t.Start()
-            accion()
-        End Using
-        Return títulos
-    End Function
-
     ''' <summary>A competition with one day of six drivers.</summary>
     Private Shared Function Competición() As Competicion
         Dim c As New Competicion("COPA", False)

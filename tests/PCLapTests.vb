@@ -18,30 +18,6 @@ Public Class PCLapTests
         Return BaseSqlite(script, "pclc.mdb")
     End Function
 
-    ''' <summary>Runs accion, closing each dialog it opens as its window's close box does;
-    ''' returns how many it opened.</summary>
-    Private Shared Function Dialogos(ByVal accion As Action) As Integer
-        Dim n = 0
-        Using t As New Timer With {.Interval = 300}
-            AddHandler t.Tick, Sub()
-                                   For Each d In Application.OpenForms.OfType(Of Form)().Where(Function(v) v.Modal).ToList()
-                                       n += 1
-                                       d.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            accion()
-        End Using
-        Return n
-    End Function
-
-    ''' <summary>The series of each chart window open, which it closes.</summary>
-    Private Shared Function Graficos() As List(Of Integer)
-        Dim abiertos = Application.OpenForms.OfType(Of fGraficos)().ToList()
-        abiertos.ForEach(Sub(g) g.Close())
-        Return abiertos.Select(Function(g) g.dameElChart().Series.Count).ToList()
-    End Function
-
     Private Shared Function Final1() As Carrera
         Dim c As New Carrera(3, "Final 1")
         For Each p In {"Ana", "Berto", "Carla", "Dani", "Eva", "Fede"}
@@ -49,6 +25,64 @@ Public Class PCLapTests
         Next
         Return c
     End Function
+
+    ''' <summary>The sample database with race 206 added: its classification and lap rows (2 laps
+    ''' of each driver, fuel 98 then 96, no pit stop) and, when resumen, its summary rows, without
+    ''' which the analyser's driver grid is empty; and race 207, stopped before its first lap
+    ''' (classified, with no lap rows).</summary>
+    Private Shared Function BaseConCarrera206(pilotos As IEnumerable(Of String), resumen As Boolean) As String
+        Dim sql As New Text.StringBuilder()
+        sql.AppendLine("INSERT INTO RaceHistory VALUES (206, 'Entreno', '2026-03-14 13:00:00');")
+        sql.AppendLine("INSERT INTO RaceHistory VALUES (207, 'Sin empezar', '2026-03-14 13:30:00');")
+        sql.AppendLine("INSERT INTO RaceHistoryClas VALUES (207, 'Ana', 0);")
+        For Each p In pilotos
+            If resumen Then sql.AppendLine($"INSERT INTO RaceHistorySum VALUES (206, '{p}', 7.5, 7.6, 0);")
+            sql.AppendLine($"INSERT INTO RaceHistoryClas VALUES (206, '{p}', 2);")
+            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 1, 7.5, 7.5, 1, 1, 0, 0.0, NULL, 2.0, 98.0);")
+            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 2, 7.6, 15.1, 1, 1, 0, 0.0, NULL, 2.0, 96.0);")
+        Next
+        Return BasePclc(sql.ToString())
+    End Function
+
+    Private Shared Function Carrera(id As Integer) As Carrera
+        Dim c = Final1()
+        c.IDCarreraDelPCLap = id
+        Return c
+    End Function
+
+    Private Shared Function Rejilla(f As Form, nombre As String) As DataGridView
+        Return CType(f.Controls.Find(nombre, True)(0), DataGridView)
+    End Function
+
+    ''' <summary>The table the analyser shows under its driver grid.</summary>
+    Private Shared Function Tabla(f As Form) As DataTable
+        Return CType(Rejilla(f, "dbgVueltas").DataSource, DataTable)
+    End Function
+
+    Private Shared Sub Pulsar(f As Form, boton As String)
+        CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
+    End Sub
+
+    ''' <summary>The chart windows open, in the order they opened, which it closes.</summary>
+    Private Shared Function Graficos() As List(Of fGraficos)
+        Dim abiertos = Application.OpenForms.OfType(Of fGraficos)().ToList()
+        abiertos.ForEach(Sub(g) g.Close())
+        Return abiertos
+    End Function
+
+    ''' <summary>Answers the next modal dialog (the input box, the race list) as a user would:
+    ''' writes texto in its text box and presses OK.</summary>
+    Private Shared Sub Responder(texto As String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(fm) fm.Modal)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               d.Controls.OfType(Of TextBox)().First().Text = texto
+                               d.Controls.OfType(Of Button)().First(Function(b) b.Text.ToUpper() = "OK").PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
 
     <Fact>
     Public Sub ReimportarBuscaDeNuevoAlLiderDeTodasLasVueltas()
@@ -103,12 +137,10 @@ Public Class PCLapTests
         Dim media = tiempos.Average()
         Dim varianza = tiempos.Sum(Function(t) (t - media) ^ 2) / (tiempos.Count - 1)
 
-        Dim c = Final1()
-        c.IDCarreraDelPCLap = 205
-        Using f As New fAnalizadorDeCarreras(BasePclc(), c, Nothing)
+        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
             f.Show()
-            CType(f.Controls.Find("bEstadísticas", True)(0), Button).PerformClick()
-            Dim fila = CType(CType(f.Controls.Find("dbgVueltas", True)(0), DataGridView).DataSource, DataTable).Rows(0)
+            Pulsar(f, "bEstadísticas")
+            Dim fila = Tabla(f).Rows(0)
             Assert.Equal(32, CInt(fila("MaxVueltas")))
             Assert.Equal(27, CInt(fila("MinVueltas")))
             Assert.Equal(tiempos.Min(), fila("VRC"))
@@ -118,9 +150,13 @@ Public Class PCLapTests
             Assert.Equal(Math.Round(Math.Sqrt(varianza), 3), fila("DesvEst"))
 
             ' With no race row current, the grid's first (and only) race is taken.
-            CType(f.Controls.Find("dbgCarreras", True)(0), DataGridView).CurrentCell = Nothing
-            CType(f.Controls.Find("bEstadísticas", True)(0), Button).PerformClick()
-            Assert.Equal(32, CInt(CType(CType(f.Controls.Find("dbgVueltas", True)(0), DataGridView).DataSource, DataTable).Rows(0)("MaxVueltas")))
+            Rejilla(f, "dbgCarreras").CurrentCell = Nothing
+            Pulsar(f, "bEstadísticas")
+            Assert.Equal(32, CInt(Tabla(f).Rows(0)("MaxVueltas")))
+            Rejilla(f, "dbgCarreras").CurrentCell = Nothing
+            Pulsar(f, "DifTiempos")
+            Assert.Equal(32, Tabla(f).Rows.Count)
+            Graficos()
         End Using
     End Sub
 
@@ -131,112 +167,50 @@ Public Class PCLapTests
         Dim c As New Carrera(3, "Final 1")
         c.detalles.Add(New Detalle(New CorreCon("Ana", "."), 32) With {.tiempo = 6.958})
         Using f As New fAnalizadorDeCarreras(ruta, c, Nothing)
-            Assert.Equal(0, Dialogos(Sub() f.Show()))
-            Dim carreras = CType(f.Controls.Find("dbgCarreras", True)(0), DataGridView)
-            Assert.Equal({205}, carreras.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("RaceID").Value)))
+            Assert.Empty(Respondiendo(Sub() f.Show()))
+            Assert.Equal({205}, Rejilla(f, "dbgCarreras").Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("RaceID").Value)))
         End Using
     End Sub
 
     <Fact>
     Public Sub CarreraDeDiecinuevePilotosSeGraficaEntera()
-        ' Thirteen more drivers in race 205, each with a best and a suspicious lap: 19 in all.
-        Dim ruta = BasePclc(String.Concat(Enumerable.Range(1, 13).Select(Function(n) String.Format(
-            "INSERT INTO RaceHistorySum VALUES (205, 'P{0}', 7.5, 7.8, 0); INSERT INTO RaceHistoryClas VALUES (205, 'P{0}', 2);" &
-            "INSERT INTO RaceHistoryLap VALUES (205, 'P{0}', 1, 1, 7.5, 7.5, 7, 1, 0, 0, 0, 0, 0);" &
-            "INSERT INTO RaceHistoryLap VALUES (205, 'P{0}', 1, 2, 20.5, 28, 7, 3, 0, 0, 0, 0, 0);", n))))
-        Using f As New fAnalizadorDeCarreras(ruta)
-            f.Show()
-            ' No driver row current: every driver of the race is charted.
-            For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas"}
-                CType(f.Controls.Find("dbgDetalles", True)(0), DataGridView).CurrentCell = Nothing
-                CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
-            Next
-            Assert.Equal({19, 19, 19}, Graficos())
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub NoContadasCanceladoPreguntaOtraVez()
-        Using f As New fAnalizadorDeCarreras(BasePclc())
-            f.Show()
-            Dim boton = CType(f.Controls.Find("bRegaladas", True)(0), Button)
-            Assert.Equal(2, Dialogos(Sub()
-                                         boton.PerformClick()
-                                         boton.PerformClick()
-                                     End Sub))
-            Assert.Empty(Graficos())
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub CarreraSinVueltasDaGraficosVacios()
-        ' Race 206 was stopped before its first lap: classified, with no lap rows.
-        Using f As New fAnalizadorDeCarreras(BasePclc("INSERT INTO RaceHistory VALUES (206, 'Final 3', '2026-03-14 13:00:00');" &
-                                                      "INSERT INTO RaceHistoryClas VALUES (206, 'Ana', 0);"))
-            f.Show()
+        Dim pilotos = Enumerable.Range(1, 19).Select(Function(i) "P" & i.ToString("00")).ToArray()
+        Using f As New fAnalizadorDeCarreras(BaseConCarrera206(pilotos, True), Carrera(206), Nothing)
             f.setDirectorio(NuevaCarpeta())
-            For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas"}
-                CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
+            f.Show()
+            ' With no current driver row every driver of the grid is charted; Mono makes the first
+            ' row current again whenever the data changes, so it is undone before each chart.
+            For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas", "bRepostajes1", "DifTiempos", "Button1"}
+                Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+                Pulsar(f, boton)
             Next
-            Assert.Equal("Vueltas por encima de 10 de ", f.noContadas(10))
-            Assert.Equal({0, 0, 0}, Graficos())
+            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+            f.fuel()
+            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+            f.demasiadoRápidas(100)
+            Assert.Equal(Enumerable.Repeat(19, 6), Graficos().Select(Function(g) g.dameElChart().Series.Count))
         End Using
     End Sub
 
-    ''' <summary>The sample database with race 206 added: its classification and lap rows (2 laps
-    ''' of each driver, fuel 98 then 96, no pit stop) and, when resumen, its summary rows, without
-    ''' which the analyser's driver grid is empty; and race 207, with no lap yet.</summary>
-    Private Shared Function BaseConCarrera206(pilotos As IEnumerable(Of String), resumen As Boolean) As String
-        Dim sql As New Text.StringBuilder(File.ReadAllText(Path.Combine(raiz, scriptPclc)))
-        sql.AppendLine("INSERT INTO RaceHistory VALUES (206, 'Entreno', '2026-03-14 13:00:00');")
-        sql.AppendLine("INSERT INTO RaceHistory VALUES (207, 'Sin empezar', '2026-03-14 13:30:00');")
-        For Each p In pilotos
-            If resumen Then sql.AppendLine($"INSERT INTO RaceHistorySum VALUES (206, '{p}', 7.5, 7.6, 0);")
-            sql.AppendLine($"INSERT INTO RaceHistoryClas VALUES (206, '{p}', 2);")
-            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 1, 7.5, 7.5, 1, 1, 0, 0.0, NULL, 2.0, 98.0);")
-            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 2, 7.6, 15.1, 1, 1, 0, 0.0, NULL, 2.0, 96.0);")
-        Next
-        Dim script = Path.Combine(NuevaCarpeta(), "pclc.sql")
-        File.WriteAllText(script, sql.ToString())
-        Return BaseSqlite(script, "pclc.mdb")
-    End Function
+    <Fact>
+    Public Sub UmbralCanceladoONoNumericoSeVuelveAPreguntar()
+        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
+            f.Show()
+            Assert.Equal(2, Respondiendo(Sub()
+                                             Pulsar(f, "bRegaladas")
+                                             Pulsar(f, "bRegaladas")
+                                         End Sub).Count)
+            Assert.Empty(Graficos())
 
-    Private Shared Function Carrera(id As Integer) As Carrera
-        Dim c = Final1()
-        c.IDCarreraDelPCLap = id
-        Return c
-    End Function
-
-    Private Shared Function Rejilla(f As Form, nombre As String) As DataGridView
-        Return CType(f.Controls.Find(nombre, True)(0), DataGridView)
-    End Function
-
-    ''' <summary>The columns of the table the analyser shows under its driver grid.</summary>
-    Private Shared Function Columnas(f As Form) As String()
-        Return CType(Rejilla(f, "dbgVueltas").DataSource, DataTable).Columns.Cast(Of DataColumn)().Select(Function(col) col.ColumnName).ToArray()
-    End Function
-
-    Private Shared Sub Pulsar(f As Form, boton As String)
-        CType(f.Controls.Find(boton, True)(0), Button).PerformClick()
-    End Sub
-
-    ''' <summary>The title of the chart window the analyser opened last.</summary>
-    Private Shared Function UltimoGrafico() As String
-        Return Application.OpenForms.OfType(Of fGraficos)().Last().Text
-    End Function
-
-    ''' <summary>Answers the next modal dialog (the input box, the race list) as a user would:
-    ''' writes texto in its text box and presses OK.</summary>
-    Private Shared Sub Responder(texto As String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(fm) fm.Modal)
-                               If d Is Nothing Then Return
-                               t.Stop()
-                               d.Controls.OfType(Of TextBox)().First().Text = texto
-                               d.Controls.OfType(Of Button)().First(Function(b) b.Text.ToUpper() = "OK").PerformClick()
-                           End Sub
-        t.Start()
+            Responder("abc")
+            Pulsar(f, "bTodo")
+            For Each respuesta In {"abc", "7,2"}
+                Responder(respuesta)
+                Pulsar(f, "bDemasiadoRápidas")
+            Next
+            ' The second click asked again and charted the current driver's laps under 7,2.
+            Assert.Equal({"Final 1 - Vueltas por debajo de 7,2 de Ana"}, Graficos().Select(Function(g) g.Text))
+        End Using
     End Sub
 
     <Fact>
@@ -248,67 +222,24 @@ Public Class PCLapTests
             f.Show()
             Assert.Equal(0, Rejilla(f, "dbgDetalles").Rows.Count)
             Assert.Equal("Final 1 - Fuel de Ana, Berto", f.fuel())
-            Assert.Equal({"Vuelta", "Ana", "Berto"}, Columnas(f))
+            Assert.Equal({"Vuelta", "Ana", "Berto"}, Tabla(f).Columns.Cast(Of DataColumn)().Select(Function(col) col.ColumnName))
             Assert.Equal("Final 1 - Vueltas por debajo de 100 de Ana, Berto", f.demasiadoRápidas(100))
-            Pulsar(f, "bRepostajes1")
-            Assert.Equal("Final 1 - Repostajes de Ana, Berto", UltimoGrafico())
-            Pulsar(f, "DifTiempos")
-            Assert.Equal("Final 1 - Diferencia de tiempos de Ana, Berto", UltimoGrafico())
-            Pulsar(f, "Button1")
-            Assert.Equal("Final 1 - Tiempos totales de Ana, Berto", UltimoGrafico())
+            For Each boton In {"bRepostajes1", "DifTiempos", "Button1"}
+                Pulsar(f, boton)
+            Next
+            Assert.Equal({"Repostajes", "Diferencia de tiempos", "Tiempos totales"}.Select(Function(t) "Final 1 - " & t & " de Ana, Berto"),
+                         Graficos().Select(Function(g) g.Text))
         End Using
-        ' Race 207 has no lap yet: its charts are empty and name no driver.
+        ' Race 207 has no lap: its charts are empty and name no driver.
         Using f As New fAnalizadorDeCarreras(base, Carrera(207), Nothing)
             f.setDirectorio(NuevaCarpeta())
             f.Show()
-            Assert.Equal("Final 1 - Fuel de ", f.fuel())
-            Pulsar(f, "DifTiempos")
-            Assert.Equal("Final 1 - Diferencia de tiempos de ", UltimoGrafico())
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GraficosDeMasDeDieciochoPilotosLlevanATodos()
-        Dim pilotos = Enumerable.Range(1, 19).Select(Function(i) "P" & i.ToString("00")).ToArray()
-        Using f As New fAnalizadorDeCarreras(BaseConCarrera206(pilotos, True), Carrera(206), Nothing)
-            f.setDirectorio(NuevaCarpeta())
-            f.Show()
-            ' With no current driver row every driver of the grid is charted; Mono makes the first
-            ' row current again whenever the data changes, so it is undone before each chart.
-            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
-            Assert.NotEqual("", f.fuel())
-            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
-            Assert.NotEqual("", f.demasiadoRápidas(100))
-            For Each boton In {"bRepostajes1", "DifTiempos", "Button1"}
-                Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+            For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas", "DifTiempos"}
                 Pulsar(f, boton)
-                Assert.StartsWith("P19", Columnas(f).Last())
             Next
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub DiferenciaDeTiemposSinCarreraActualEsLaDeLaPrimera()
-        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
-            f.Show()
-            Rejilla(f, "dbgCarreras").CurrentCell = Nothing
-            Pulsar(f, "DifTiempos")
-            Assert.Equal(32, CType(Rejilla(f, "dbgVueltas").DataSource, DataTable).Rows.Count)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub UmbralQueNoEsUnNumeroNoSeGuardaYSeVuelveAPreguntar()
-        Using f As New fAnalizadorDeCarreras(BasePclc(), Carrera(205), Nothing)
-            f.Show()
-            Responder("abc")
-            Pulsar(f, "bTodo")
-            For Each respuesta In {"abc", "7,2"}
-                Responder(respuesta)
-                Pulsar(f, "bDemasiadoRápidas")
-            Next
-            ' The second click asked again and charted the current driver's laps under 7,2.
-            Assert.Equal("Final 1 - Vueltas por debajo de 7,2 de Ana", UltimoGrafico())
+            Assert.Equal("Final 1 - Fuel de ", f.fuel())
+            Assert.Equal("Final 1 - Vueltas por encima de 10 de ", f.noContadas(10))
+            Assert.Equal(Enumerable.Repeat(0, 4), Graficos().Select(Function(g) g.dameElChart().Series.Count))
         End Using
     End Sub
 
@@ -318,7 +249,8 @@ Public Class PCLapTests
             f.Show()
             Responder("205" & vbCrLf & "600")
             Pulsar(f, "bJuntarTiempoTotal")
-            Assert.Equal({"Ana", "Berto", "Carla", "Dani", "Eva", "Fede", "Vuelta"}, Columnas(f).OrderBy(Function(n) n).ToArray())
+            Assert.Equal({"Ana", "Berto", "Carla", "Dani", "Eva", "Fede", "Vuelta"}, Tabla(f).Columns.Cast(Of DataColumn)().Select(Function(col) col.ColumnName).OrderBy(Function(n) n))
+            Graficos()
         End Using
     End Sub
 
