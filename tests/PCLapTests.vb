@@ -27,7 +27,7 @@ Public Class PCLapTests
     End Function
 
     ''' <summary>The sample database with race 206 added: its classification and lap rows (2 laps
-    ''' of each driver, fuel 98 then 96, no pit stop) and, when resumen, its summary rows, without
+    ''' of each driver, the second flagged suspicious, fuel 98 then 96, no pit stop) and, when resumen, its summary rows, without
     ''' which the analyser's driver grid is empty; and race 207, stopped before its first lap
     ''' (classified, with no lap rows).</summary>
     Private Shared Function BaseConCarrera206(pilotos As IEnumerable(Of String), resumen As Boolean) As String
@@ -39,7 +39,7 @@ Public Class PCLapTests
             If resumen Then sql.AppendLine($"INSERT INTO RaceHistorySum VALUES (206, '{p}', 7.5, 7.6, 0);")
             sql.AppendLine($"INSERT INTO RaceHistoryClas VALUES (206, '{p}', 2);")
             sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 1, 7.5, 7.5, 1, 1, 0, 0.0, NULL, 2.0, 98.0);")
-            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 2, 7.6, 15.1, 1, 1, 0, 0.0, NULL, 2.0, 96.0);")
+            sql.AppendLine($"INSERT INTO RaceHistoryLap VALUES (206, '{p}', 1, 2, 7.6, 15.1, 1, 3, 0, 0.0, NULL, 2.0, 96.0);")
         Next
         Return BasePclc(sql.ToString())
     End Function
@@ -185,10 +185,12 @@ Public Class PCLapTests
                 Pulsar(f, boton)
             Next
             Rejilla(f, "dbgDetalles").CurrentCell = Nothing
+            Respondiendo(Sub() Pulsar(f, "bPosiciones"), DialogResult.No)
+            Rejilla(f, "dbgDetalles").CurrentCell = Nothing
             f.fuel()
             Rejilla(f, "dbgDetalles").CurrentCell = Nothing
             f.demasiadoRápidas(100)
-            Assert.Equal(Enumerable.Repeat(19, 6), Graficos().Select(Function(g) g.dameElChart().Series.Count))
+            Assert.Equal(Enumerable.Repeat(19, 7), Graficos().Select(Function(g) g.dameElChart().Series.Count))
         End Using
     End Sub
 
@@ -224,10 +226,11 @@ Public Class PCLapTests
             Assert.Equal("Final 1 - Fuel de Ana, Berto", f.fuel())
             Assert.Equal({"Vuelta", "Ana", "Berto"}, Tabla(f).Columns.Cast(Of DataColumn)().Select(Function(col) col.ColumnName))
             Assert.Equal("Final 1 - Vueltas por debajo de 100 de Ana, Berto", f.demasiadoRápidas(100))
-            For Each boton In {"bRepostajes1", "DifTiempos", "Button1"}
+            For Each boton In {"bRepostajes1", "DifTiempos", "Button1", "bTiemposSinPit", "bSospechosas", "bRápidas"}
                 Pulsar(f, boton)
             Next
-            Assert.Equal({"Repostajes", "Diferencia de tiempos", "Tiempos totales"}.Select(Function(t) "Final 1 - " & t & " de Ana, Berto"),
+            Respondiendo(Sub() Pulsar(f, "bPosiciones"), DialogResult.No)
+            Assert.Equal({"Repostajes", "Diferencia de tiempos", "Tiempos totales", "Tiempos sin repostajes", "Vueltas sospechosas", "Vueltas rapidas", "Posiciones"}.Select(Function(t) "Final 1 - " & t & " de Ana, Berto"),
                          Graficos().Select(Function(g) g.Text))
         End Using
         ' Race 207 has no lap: its charts are empty and name no driver.
@@ -237,9 +240,10 @@ Public Class PCLapTests
             For Each boton In {"bTiemposSinPit", "bSospechosas", "bRápidas", "DifTiempos"}
                 Pulsar(f, boton)
             Next
+            Respondiendo(Sub() Pulsar(f, "bPosiciones"), DialogResult.No)
             Assert.Equal("Final 1 - Fuel de ", f.fuel())
             Assert.Equal("Final 1 - Vueltas por encima de 10 de ", f.noContadas(10))
-            Assert.Equal(Enumerable.Repeat(0, 4), Graficos().Select(Function(g) g.dameElChart().Series.Count))
+            Assert.Equal(Enumerable.Repeat(0, 5), Graficos().Select(Function(g) g.dameElChart().Series.Count))
         End Using
     End Sub
 

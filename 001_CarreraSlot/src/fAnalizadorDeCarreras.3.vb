@@ -100,6 +100,8 @@ Partial Public Class fAnalizadorDeCarreras
         ' first. Otherwise they would be charted again.
         If Not ds.Tables.Item("Sospechosas") Is Nothing Then ds.Tables.Item("Sospechosas").Rows.Clear()
         cmdAdaptador.Fill(ds, "Sospechosas")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotosAMostrar.Count = 0 Then pilotosAMostrar = (From fila In ds.Tables("Sospechosas").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         derivedTable = New DataTable()
         derivedTable.Columns.Add("Vuelta", Type.GetType("System.Int32"))
@@ -396,6 +398,8 @@ Partial Public Class fAnalizadorDeCarreras
         cmdAdaptador.SelectCommand = cmdSqLite
         If Not ds.Tables.Item("Rápidas") Is Nothing Then ds.Tables.Item("Rápidas").Rows.Clear()
         cmdAdaptador.Fill(ds, "Rápidas")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotosAMostrar.Count = 0 Then pilotosAMostrar = (From fila In ds.Tables("Rápidas").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         derivedTable = New DataTable()
         derivedTable.Columns.Add("Vuelta", Type.GetType("System.Int32"))

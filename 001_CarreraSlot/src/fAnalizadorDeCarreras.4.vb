@@ -89,6 +89,8 @@ Partial Public Class fAnalizadorDeCarreras
             ds.Tables.Remove("Datos")
         End If
         adaptador.Fill(ds, "Datos")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If lista.Count = 0 Then lista = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
         ' tengo todos los datos en la tabla 'Datos'
         ' tengo que calcular los tiempos sin repostaje => quitar a cada vuelta del piloto los tiempos en pitlane..
@@ -355,6 +357,8 @@ Partial Public Class fAnalizadorDeCarreras
                 ds.Tables.Remove("DatosPosiciones")
             End If
             adaptador.Fill(ds, "DatosPosiciones")
+            ' With no driver listed the query returned every driver of the race, and they are charted.
+            If lista.Count = 0 Then lista = (From fila In ds.Tables("DatosPosiciones").Rows Select CStr(fila("Piloto")) Distinct).ToList()
 
             segundaParteGraficoPosiciones(ds.Tables("DatosPosiciones").Select(), lista, _
                                           sinNada, mostrarPitlane)

@@ -98,7 +98,8 @@ Partial Public Class fAnalizadorDeCarreras
         Me.dbgVueltas.DataSource = tablaDatosParaGrafico
 
         'creo el nombre de los pilotos que intervienen en la carrera, o solo el del piloto seleccionado
-        Dim pilotosStr As String = pilotos(0)
+        ' With no driver the title names none and the chart is empty.
+        Dim pilotosStr As String = If(pilotos.Count > 0, pilotos(0), "")
         For i = 1 To pilotos.Count - 1
             pilotosStr &= ", " & pilotos(i)
         Next
@@ -206,8 +207,8 @@ Partial Public Class fAnalizadorDeCarreras
             series.YValueType = DataVisualization.Charting.ChartValueType.Int32
 
             series.ChartType = DataVisualization.Charting.SeriesChartType.Line
-            ' Each pilot takes the color at his index in pilotos.
-            series.Color = Colores(Pos)
+            ' Each pilot takes the color at his index in pilotos; past the 18th they repeat.
+            series.Color = Colores(Pos Mod Colores.Length)
             series.BorderWidth = 3
             c.Series.Add(series)
         Next

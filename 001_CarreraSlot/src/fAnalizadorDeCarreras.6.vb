@@ -241,6 +241,8 @@ Partial Public Class fAnalizadorDeCarreras
         If ds.Tables("Rápidas") IsNot Nothing Then ds.Tables("Rápidas").Rows.Clear()
 
         da.Fill(ds, "Rápidas")
+        ' With no driver listed the query returned every driver of the race, and they are charted.
+        If pilotos.Count = 0 Then pilotos = (From r In ds.Tables("Rápidas").Rows Select CStr(r("Piloto")) Distinct).ToList()
 
         '''''''Le restamos a TiempoSinPit el tiempo en Pits. ''''''
         For Each piloto In pilotos
