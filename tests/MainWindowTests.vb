@@ -62,6 +62,14 @@ Public Class MainWindowTests
         Next
     End Sub
 
+    ''' <summary>Poles and semis run, finals prepared (three drivers a race).</summary>
+    Private Shared Sub FinalesPreparadas(ByVal k As Kedada)
+        PolesCorridas(k)
+        k.preparaSemis(3, False, True, False)
+        SemisCorridas(k)
+        k.preparaFinales(3, True, False)
+    End Sub
+
     <Fact>
     Public Sub PrepararSemisEnModoNormalPreparaLasSemisYLasMuestra()
         Dim c As Competicion = Competición()
@@ -237,10 +245,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub EditarLasVueltasDeUnaFinalMantieneElTiempoTotal()
         Dim c As Competicion = Competición()
-        PolesCorridas(c.dias(0))
-        c.dias(0).preparaSemis(3, False, True, False)
-        SemisCorridas(c.dias(0))
-        c.dias(0).preparaFinales(3, True, False)
+        FinalesPreparadas(c.dias(0))
         Dim d As Detalle = c.dias(0).finales(0).detalles(0)
         d.corredor.dorsal = 5
         d.vueltas = 20
@@ -292,10 +297,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ImportarUnaFinalDelMAARDSCanceladaNoDaLosDatosPorImportados()
         Dim c As Competicion = Competición()
-        PolesCorridas(c.dias(0))
-        c.dias(0).preparaSemis(3, False, True, False)
-        SemisCorridas(c.dias(0))
-        c.dias(0).preparaFinales(3, True, False)
+        FinalesPreparadas(c.dias(0))
         c.getConfig().rutaMAARDS = Path.Combine(raiz, "tests", "data", "maards.txt")
         Dim f As fCarreraSlot = Ventana(c)
         Control(Of ToolStripStatusLabel)(f, "status").Text = "Datos importados"
