@@ -8,7 +8,7 @@
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 www=${1:-/tmp/cs-updates}
-programa="$here/../../001_CarreraSlot/src/bin/Debug/net48"
+programa="$here/../../CarreraSlot/src/bin/Debug/net48"
 version=$(head -n 1 "$here/versionActual.txt" | tr -d '\r')
 
 mkdir -p "$www/CS"
