@@ -30,7 +30,7 @@ Public Class KedadaTests
         Return c
     End Function
 
-    ''' <summary>The day of probarClases (fCarreraSlot.3.vb) up to the semis run, with 3 per heat.</summary>
+    ''' <summary>The day of probarClases (fCarreraSlot.Competicion.vb) up to the semis run, with 3 per heat.</summary>
     Private Shared Function DiaDeProbarClases() As Kedada
         Dim k = Dia("Rayo", "Cometa", "Turbo", "Nitro", "Pistón", "Bujía")
         k.preparaPoles(3, True, False)

@@ -1,6 +1,6 @@
 #!/bin/sh
 # Stand-in for the program's update server (www.slotupdates.example), which can't be had here.
-# Serves, on http://127.0.0.1:80, what the update check in fCarreraSlot.6.vb reads:
+# Serves, on http://127.0.0.1:80, what the update check in fCarreraSlot.Corredores.vb reads:
 #   /CS/versionActual.txt          (this folder's versionActual.txt: newest version, then its notes)
 #   /CS/CarreraSlot<version>.zip   (zipped here from the program's build output)
 # Needs root (port 80) and the hosts line "127.0.0.1 www.slotupdates.example" in /etc/hosts.
