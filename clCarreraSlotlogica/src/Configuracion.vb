@@ -28,13 +28,13 @@ Public Class Configuracion
     ''' Overwrites configCarreraSlot.xml in the current working directory, not the program folder.
     ''' Every public field is written.
     ''' </summary>
-    Public Shared Sub salvarConfiguracion(ByVal comp As Configuracion)
+    Public Shared Sub salvarConfiguracion(ByVal conf As Configuracion)
         Dim fwrite As StreamWriter = Nothing
         Dim xmls As XmlSerializer = Nothing
         Try
             xmls = New XmlSerializer(GetType(Configuracion))
             fwrite = New StreamWriter("configCarreraSlot.xml")
-            xmls.Serialize(fwrite, comp)
+            xmls.Serialize(fwrite, conf)
         Catch ex As Exception
             ' Only the message of the original error is kept.
             Throw New Exception("No puedo salvar el archivo de la configuración. Error original: " & ex.Message)

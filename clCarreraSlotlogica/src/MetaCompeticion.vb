@@ -376,14 +376,14 @@ Public Class MetaCompeticion
         Dim salida As String = ""
 
         Dim i As Integer = 0
-        Dim primeraBarra As Integer = 0
+        Dim ultimaBarraComun As Integer = 0
 
         While i < origen.Length And i < destino.Length
             If origen.ElementAt(i) <> destino.ElementAt(i) Then
                 Exit While
             End If
             If origen.ElementAt(i) = "\" Then
-                primeraBarra = i
+                ultimaBarraComun = i
             End If
             i += 1
         End While
@@ -396,7 +396,7 @@ Public Class MetaCompeticion
             i += 1
         End While
 
-        salida = ".\" & salida & destino.Substring(primeraBarra + 1, destino.Length - primeraBarra - 1)
+        salida = ".\" & salida & destino.Substring(ultimaBarraComun + 1, destino.Length - ultimaBarraComun - 1)
         Return salida
     End Function
 
@@ -429,15 +429,15 @@ Public Class MetaCompeticion
     End Function
 
     Private Sub regenerarFI()
-        Dim listaDeCompeticiones As New List(Of String)
+        Dim rutasCompletas As New List(Of String)
         For Each c As String In competiciones
             If Not My.Computer.FileSystem.FileExists(c) Then
                 Throw New Exception("No existe la competición: " & c)
             End If
             competicionesFI.Add(My.Computer.FileSystem.GetFileInfo(c))
-            listaDeCompeticiones.Add(My.Computer.FileSystem.GetFileInfo(c).FullName)
+            rutasCompletas.Add(My.Computer.FileSystem.GetFileInfo(c).FullName)
         Next
-        competiciones = listaDeCompeticiones
+        competiciones = rutasCompletas
     End Sub
 
 #End Region
