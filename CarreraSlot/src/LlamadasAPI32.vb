@@ -10,7 +10,7 @@ Module LlamadasAPI32
     Public Const GW_CHILD As Long = 5
     Public Const WM_SETTEXT As Integer = &HC
     Public Const WM_GETTEXT As Integer = &HD
-    Public Const WM_GETTEXT_LENGHT As Integer = &HE
+    Public Const WM_GETTEXTLENGTH As Integer = &HE
 
 
     Public Const EM_GETLINE = &HC4
@@ -38,7 +38,7 @@ Module LlamadasAPI32
         Dim style As Integer
         Dim lpfnwndproc As Integer
         Dim cbClsextra As Integer
-        Dim cbWndExtra2 As Integer
+        Dim cbWndExtra As Integer
         Dim hInstance As Integer
         Dim hIcon As Integer
         Dim hCursor As Integer
@@ -53,10 +53,10 @@ Module LlamadasAPI32
         Dim Right As Integer
         Dim Bottom As Integer
     End Structure
-    Declare Function FillRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT, ByVal color As Integer) As Integer
+    Declare Function FillRect Lib "user32" (ByVal hdc As Integer, ByRef lpRect As RECT, ByVal hBrush As Integer) As Integer
     Declare Function GetWindowRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
-    Declare Function TextOut Lib "gdi32" (ByVal hwnd As Integer, ByVal nXStrat As Integer, ByVal nYStart As Integer, ByVal lpString As StringBuilder, ByVal lenght As Integer) As Integer
-    Declare Function SetBkColor Lib "gdi32" (ByVal hwnd As Integer, ByVal color As Integer) As Integer
+    Declare Function TextOut Lib "gdi32" (ByVal hdc As Integer, ByVal nXStart As Integer, ByVal nYStart As Integer, ByVal lpString As StringBuilder, ByVal nCount As Integer) As Integer
+    Declare Function SetBkColor Lib "gdi32" (ByVal hdc As Integer, ByVal color As Integer) As Integer
     ''' <summary>
     ''' With ETO_OPAQUE in wOptions, the rectangle is filled with the color set by SetBkColor before
     ''' the text is drawn.
@@ -75,9 +75,9 @@ Module LlamadasAPI32
     Declare Function EnumChildWindows Lib "user32" (ByVal hWndParent As Integer, ByVal lpEnumFunc As System.Delegate, ByVal lParam As Integer) As Boolean
     Declare Function GetDesktopWindow Lib "user32" () As Integer
     Function GetWindowTextLength(ByVal hWnd As Integer) As Integer
-        ' WM_GETTEXT_LENGHT gives the text length in characters without the terminating null; a
+        ' WM_GETTEXTLENGTH gives the text length in characters without the terminating null; a
         ' buffer for WM_GETTEXT needs one more.
-        GetWindowTextLength = SendMessage(hWnd, WM_GETTEXT_LENGHT, 0, Nothing)
+        GetWindowTextLength = SendMessage(hWnd, WM_GETTEXTLENGTH, 0, Nothing)
     End Function
     ''' <summary>
     ''' Returns the first process whose main window title contains partialTitle, ignoring case, or
@@ -106,7 +106,7 @@ Module LlamadasAPI32
     Declare Sub Sleep Lib "kernel32" (ByVal mili As Integer)
     Declare Function SetFocusAPI Lib "user32" Alias "SetFocus" (ByVal hwnd As Integer) As Integer
 
-    Declare Function GetWindowLW Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
+    Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
     Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
     Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Integer, ByVal lpClassName As StringBuilder, ByVal nMaxCount As Integer) As Integer
 
@@ -118,7 +118,7 @@ Module LlamadasAPI32
     Declare Function mciSendString Lib "winmm.dll" Alias "mciSendStringA" (ByVal lpstrCommand As String, ByVal lpstrReturnString As String, ByVal uReturnLength As UInteger, ByVal hwndCallback As IntPtr) As UInteger
 
     ' teclas de acceso rápido globales
-    Declare Function RegisterHotKey Lib "user32.dll" (ByVal hwnd As IntPtr, ByVal id As Integer, ByVal fsModifiers As Integer, ByVal vlc As Integer) As Boolean
+    Declare Function RegisterHotKey Lib "user32.dll" (ByVal hwnd As IntPtr, ByVal id As Integer, ByVal fsModifiers As Integer, ByVal vk As Integer) As Boolean
     ''' <summary>
     ''' This must be called with the same window handle and id that were given to RegisterHotKey.
     ''' </summary>

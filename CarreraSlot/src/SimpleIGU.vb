@@ -233,41 +233,41 @@ Public Class SimpleIGU
     Private Sub gCarrera_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gCarrera.CellEndEdit
         Dim p As Carrera
         p = listaDeCarreras(carreraQueToca)
-        Dim dorsal As String
-        Dim nuevoTiempo, nuevaVuelta, vueltas, nuevoPromedio, promedio, tiempo, nuevaPenalización, nuevaGasolina As Double
+        Dim piloto As String
+        Dim nuevoTiempo, nuevaVuelta, nuevoPromedio, promedio, vueltas, nuevaPenalización, nuevaGasolina As Double
 
         Try
-            dorsal = fPrinc.extraerPilotoDePilotoYDorsal(gCarrera.Rows(e.RowIndex).Cells(0).Value)
+            piloto = fPrinc.extraerPilotoDePilotoYDorsal(gCarrera.Rows(e.RowIndex).Cells(0).Value)
             ' Columns: 0 driver, 1 laps, 2 fast lap, 3 average, 4 penalty, 5 fuel.
             Select Case e.ColumnIndex
                 Case 2
                     ' The dot is replaced by a comma before the implicit conversion to Double,
                     ' which follows the current culture.
                     nuevoTiempo = gCarrera.Rows(e.RowIndex).Cells(2).Value.Replace(".", ",")
-                    p.cambiaTiempoEnCarrera(dorsal, nuevoTiempo)
+                    p.cambiaTiempoEnCarrera(piloto, nuevoTiempo)
                 Case 1
                     ' Read before cambiaVueltasEnCarrera overwrites the lap count.
-                    tiempo = p.buscarVueltasEnCarrera(dorsal)
-                    promedio = p.buscarPromedioEnCarrera(dorsal)
+                    vueltas = p.buscarVueltasEnCarrera(piloto)
+                    promedio = p.buscarPromedioEnCarrera(piloto)
                     nuevaVuelta = gCarrera.Rows(e.RowIndex).Cells(1).Value.Replace(".", ",")
-                    p.cambiaVueltasEnCarrera(dorsal, nuevaVuelta)
+                    p.cambiaVueltasEnCarrera(piloto, nuevaVuelta)
 
                     ' Keeps total time constant: 20 laps at 5.000 is 100 s, so 25 laps gives
                     ' 4.000. Zero laps divides a Double by zero and yields infinity or NaN instead
                     ' of an exception.
-                    nuevoPromedio = Math.Round(tiempo * promedio / nuevaVuelta, 3)
-                    p.cambiaPromedioEnCarrera(dorsal, nuevoPromedio)
+                    nuevoPromedio = Math.Round(vueltas * promedio / nuevaVuelta, 3)
+                    p.cambiaPromedioEnCarrera(piloto, nuevoPromedio)
                     gCarrera.Rows(e.RowIndex).Cells(3).Value = Format(nuevoPromedio, "00.000")
                 Case 4
                     nuevaPenalización = gCarrera.Rows(e.RowIndex).Cells(4).Value.Replace(".", ",")
                     ' CInt rounds halves to even, so 2.5 becomes 2.
-                    p.cambiaPenalizaciónEnCarrera(dorsal, CInt(nuevaPenalización))
+                    p.cambiaPenalizaciónEnCarrera(piloto, CInt(nuevaPenalización))
                 Case 3
-                    vueltas = gCarrera.Rows(e.RowIndex).Cells(3).Value.Replace(".", ",")
-                    p.cambiaPromedioEnCarrera(dorsal, vueltas)
+                    nuevoPromedio = gCarrera.Rows(e.RowIndex).Cells(3).Value.Replace(".", ",")
+                    p.cambiaPromedioEnCarrera(piloto, nuevoPromedio)
                 Case 5
                     nuevaGasolina = gCarrera.Rows(e.RowIndex).Cells(5).Value.Replace(".", ",")
-                    p.cambiaGasolinaEnCarrera(dorsal, nuevaGasolina)
+                    p.cambiaGasolinaEnCarrera(piloto, nuevaGasolina)
             End Select
 
         Catch ex As Exception

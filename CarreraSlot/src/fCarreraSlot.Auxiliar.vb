@@ -1,10 +1,5 @@
 Imports System.IO
 Imports clCarreraSlot.logica
-Imports CarreraSlot.detalle
-Imports CarreraSlot.pantallas
-Imports CarreraSlot.fases
-Imports clCarreraSlot.gestordb
-Imports clCarreraSlot.detalle
 
 Partial Public Class fCarreraSlot
     Inherits System.Windows.Forms.Form
@@ -88,10 +83,9 @@ Partial Public Class fCarreraSlot
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As Message)
-        Const LM_WRITE As Integer = &H312
 
 
-        If (m.Msg = LM_WRITE) Then
+        If (m.Msg = WM_HOTKEY) Then
             ' WParam is compared as decimal text, so the codes 100 and 200 are numeric values.
             Dim parametro As String = m.WParam.ToString()
 

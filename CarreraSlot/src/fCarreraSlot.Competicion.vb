@@ -138,21 +138,21 @@ Partial Public Class fCarreraSlot
     Private Sub NuevaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NuevaToolStripMenuItem.Click
         Dim res As DialogResult
         Dim nombre As String
-        Dim mandoyFormAbandonar As Boolean
+        Dim podemosAbandonar As Boolean
 
         status.Text = "Creando una nueva competición"
-        mandoyFormAbandonar = True
+        podemosAbandonar = True
         'Preguntamos si queremos salvar la competición actual
         If Not competición Is Nothing Then
             res = MessageBox.Show("¿Deseas salvar la " + competición.nombre + "?", "Ya hay una competición", MessageBoxButtons.YesNoCancel)
             If res = Windows.Forms.DialogResult.Cancel Then
-                mandoyFormAbandonar = False
+                podemosAbandonar = False
             ElseIf res = Windows.Forms.DialogResult.Yes Then
-                mandoyFormAbandonar = salvarCompeticion()
+                podemosAbandonar = salvarCompeticion()
             End If
         End If
 
-        If mandoyFormAbandonar Then
+        If podemosAbandonar Then
             ' The path is cleared before the name is asked. If no name is given, the old
             ' competition stays but the next save goes through preguntarDondeSalvarCompeticion.
             rutaCompetición = Nothing
@@ -343,7 +343,6 @@ Partial Public Class fCarreraSlot
 
     Private Sub cargarListaPilotosPropia()
         Dim linea As String
-        Dim e As Exception
 
         ' The list is cleared first, so on a read error it is left empty or holds only the lines
         ' read before the failure.
@@ -361,8 +360,7 @@ Partial Public Class fCarreraSlot
                 input.Close()
             End Using
         Catch ex As Exception
-            e = ex
-            MessageBox.Show("Problemas al leer el archivo ListaPilotos.txt: " & e.Message, "ERROR", MessageBoxButtons.OK)
+            MessageBox.Show("Problemas al leer el archivo ListaPilotos.txt: " & ex.Message, "ERROR", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -370,7 +368,6 @@ Partial Public Class fCarreraSlot
         Dim contenido As String
         Dim v() As String
         Dim p As String
-        Dim e As Exception
 
         cbPiloto.Items.Clear()
 
@@ -390,8 +387,7 @@ Partial Public Class fCarreraSlot
                 cbPiloto.Items.Add(p)
             Next
         Catch ex As Exception
-            e = ex
-            MessageBox.Show("Problemas al leer el archivo pilote.ini: " & e.Message, "ERROR", MessageBoxButtons.OK)
+            MessageBox.Show("Problemas al leer el archivo pilote.ini: " & ex.Message, "ERROR", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -408,7 +404,6 @@ Partial Public Class fCarreraSlot
 
     Private Sub cargarListaCochesPropia()
         Dim linea As String
-        Dim e As Exception
 
         cbCoche.Items.Clear()
 
@@ -422,8 +417,7 @@ Partial Public Class fCarreraSlot
                 input.Close()
             End Using
         Catch ex As Exception
-            e = ex
-            MessageBox.Show("Problemas al leer el archivo ListaCoches.txt: " & e.Message, "ERROR", MessageBoxButtons.OK)
+            MessageBox.Show("Problemas al leer el archivo ListaCoches.txt: " & ex.Message, "ERROR", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -431,7 +425,6 @@ Partial Public Class fCarreraSlot
         Dim contenido As String
         Dim v() As String
         Dim c As String
-        Dim e As Exception
 
         cbCoche.Items.Clear()
 
@@ -449,8 +442,7 @@ Partial Public Class fCarreraSlot
                 cbCoche.Items.Add(c)
             Next
         Catch ex As Exception
-            e = ex
-            MessageBox.Show("Problemas al leer el archivo car.ini: " & e.Message, "ERROR", MessageBoxButtons.OK)
+            MessageBox.Show("Problemas al leer el archivo car.ini: " & ex.Message, "ERROR", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -490,7 +482,6 @@ Partial Public Class fCarreraSlot
     ''' competición, rutaCompetición and the current directory are left as they were.
     ''' </summary>
     Private Sub cargarCompeticiónPilotosCochesYConfiguración(ByVal archivo As String)
-        Dim c As Competicion
         Dim ruta As FileInfo
         Dim directorioAnterior As String = My.Computer.FileSystem.CurrentDirectory
 
@@ -499,8 +490,7 @@ Partial Public Class fCarreraSlot
             ' The configuration, scoring and list files are read by bare name, so the competition
             ' folder must be current before anything is loaded.
             My.Computer.FileSystem.CurrentDirectory = ruta.DirectoryName
-            c = Competicion.cargarCompetición(archivo)
-            competición = c
+            competición = Competicion.cargarCompetición(archivo)
             rutaCompetición = ruta
             CargarListaPilotos()
             CargarListaCoches()
@@ -810,23 +800,23 @@ Partial Public Class fCarreraSlot
     ''' by semifinal laps.
     ''' </summary>
     Private Sub actualizarDatosTodasPoles()
-        Dim longitud As Integer
-        Dim desde As Integer
+        Dim posicion As Integer
+        Dim indKedada As Integer
         Dim cadena As String
         Dim masPoles As Boolean
-        Dim memoria As Object
+        Dim clasificacion As List(Of Detalle)
         Dim mostrado As Boolean
 
         masPoles = True  'siempre habrá poles
-        desde = lbKedadas.SelectedIndex
-        If competición.dias(desde).poles.Count > 0 Then
+        indKedada = lbKedadas.SelectedIndex
+        If competición.dias(indKedada).poles.Count > 0 Then
             masPoles = True
-            memoria = competición.dias(desde).polesOrdenadas()
+            clasificacion = competición.dias(indKedada).polesOrdenadas()
             gTodasPoles.Columns(0).HeaderText = "Poles"
             gTodasPoles.Columns(2).HeaderText = "Tiempo (Instante)"
         Else
             masPoles = False
-            memoria = competición.dias(desde).semisOrdenadas()
+            clasificacion = competición.dias(indKedada).semisOrdenadas()
             gTodasPoles.Columns(0).HeaderText = "Semis"
             gTodasPoles.Columns(2).HeaderText = "Vueltas"
         End If
@@ -835,21 +825,21 @@ Partial Public Class fCarreraSlot
         gTodasPoles.Rows.Clear()
         ' The position counter starts at 1 and follows the order of the ranking returned by the
         ' day.
-        longitud = 1
-        For Each dtc As Detalle In CType(memoria, System.Collections.IEnumerable)
+        posicion = 1
+        For Each dtc As Detalle In clasificacion
             If masPoles Then
                 ' For example, tiempo 11.51 and instanteVRC 3.2 show as "11.51  (03.200)".
                 cadena = Format(dtc.tiempo, "00.00") + "  (" + Format(dtc.instanteVRC, "00.000") + ")"
             Else
                 cadena = Format(dtc.vueltas, "00.00")
             End If
-            gTodasPoles.Rows.Add(longitud, dtc.corredor.piloto, cadena)
-            longitud = longitud + 1
+            gTodasPoles.Rows.Add(posicion, dtc.corredor.piloto, cadena)
+            posicion = posicion + 1
         Next
         mostrado = True
         ' A ranking built from semis is hidden until finals exist. A ranking built from poles
         ' always stays visible.
-        If Not masPoles And competición.dias(desde).finales.Count = 0 Then
+        If Not masPoles And competición.dias(indKedada).finales.Count = 0 Then
             'No habrá más poles y todavía no hay finales, así que no mostraremos más las poles
             mostrado = False
         End If
@@ -897,8 +887,8 @@ Partial Public Class fCarreraSlot
         End If
 
         'Registramos los eventos de teclas de acceso de este programa
-        RegisterHotKey(Me.Handle, 100, 2, 90)
-        RegisterHotKey(Me.Handle, 200, 2, 68)
+        RegisterHotKey(Me.Handle, 100, MOD_CONTROL, Keys.Z)
+        RegisterHotKey(Me.Handle, 200, MOD_CONTROL, Keys.D)
 
         'Iniciamos el reloj de detección de otras ventanas
         reloj.Interval = 200

@@ -13,7 +13,7 @@ Partial Public Class fCarreraSlot
 
     Private Sub cambiarDorsalDelCorredorEnFinal(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim ndia As Integer
-        Dim nkedada As Integer
+        Dim nFinal As Integer
 
         Try
             If cbFinales.Items.Count = 0 Then
@@ -23,16 +23,16 @@ Partial Public Class fCarreraSlot
             ndia = lbKedadas.SelectedIndex
             Dim nombrePiloto As String = extraerPilotoDePilotoYDorsal(gFinales.CurrentRow.Cells(0).Value)
             Dim dorsal As Integer = extraerDorsalDePilotoYDorsal(gFinales.CurrentRow.Cells(0).Value)
-            nkedada = cbFinales.SelectedIndex
+            nFinal = cbFinales.SelectedIndex
 
             Dim nuevoDorsal As String = InputBox("Nuevo dorsal para " & nombrePiloto, "Cambiar de dorsal", dorsal)
 
             If nuevoDorsal <> "" Then
-                If competición.dias(ndia).dorsalRepetido(competición.dias(ndia).finales(nkedada).detalles, CInt(nuevoDorsal)) Then
+                If competición.dias(ndia).dorsalRepetido(competición.dias(ndia).finales(nFinal).detalles, CInt(nuevoDorsal)) Then
                     Throw New Exception("No se puede pasar. Coincidiría el dorsal " & nuevoDorsal & " en dos pilotos.")
                 End If
 
-                competición.dias(ndia).finales(nkedada).detalles(gFinales.CurrentRow.Index).corredor.dorsal = nuevoDorsal
+                competición.dias(ndia).finales(nFinal).detalles(gFinales.CurrentRow.Index).corredor.dorsal = nuevoDorsal
                 actualizaDatosKedada(competición.dias(ndia))
             End If
         Catch ex As Exception
@@ -63,8 +63,8 @@ Partial Public Class fCarreraSlot
 
     Private Sub moverCorredorAOtraFinal(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim ndia As Integer
-        Dim nkedada As Integer
-        Dim nfinal As Integer
+        Dim nFinalOrigen As Integer
+        Dim nFinalDestino As Integer
         Dim nombrePiloto As String
         Dim dorsal As Integer
 
@@ -76,7 +76,7 @@ Partial Public Class fCarreraSlot
             ndia = lbKedadas.SelectedIndex
             nombrePiloto = extraerPilotoDePilotoYDorsal(gFinales.CurrentRow.Cells(0).Value)
             dorsal = extraerDorsalDePilotoYDorsal(gFinales.CurrentRow.Cells(0).Value)
-            nkedada = cbFinales.SelectedIndex
+            nFinalOrigen = cbFinales.SelectedIndex
 
             Dim nombreCarrera As String
             Dim i As Integer
@@ -84,16 +84,16 @@ Partial Public Class fCarreraSlot
                 nombreCarrera = cbFinales.Items(i)
                 If nombreCarrera.CompareTo(CType(sender, ToolStripMenuItem).Text) = 0 Then Exit For
             Next
-            nfinal = i
+            nFinalDestino = i
             If i = cbFinales.Items.Count Then Throw New Exception("Cosa rara, no he encontrado la final. Malo, malo.")
 
-            If competición.dias(ndia).dorsalRepetido(competición.dias(ndia).finales(nfinal).detalles, dorsal) Then
+            If competición.dias(ndia).dorsalRepetido(competición.dias(ndia).finales(nFinalDestino).detalles, dorsal) Then
                 Throw New Exception("No se puede pasar. Coincidiría el dorsal " & dorsal & " en dos pilotos.")
             End If
 
-            If MessageBox.Show("¿Mover al piloto " & nombrePiloto & " de la " & cbFinales.Items(nkedada) & " a la " & cbFinales.Items(nfinal) & " ?", "PREGUNTA", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                competición.dias(ndia).cambiaPilotoDeFinal(nombrePiloto, nkedada, nfinal)
-                actualizaDatosFinales(competición.dias(ndia).finales(nkedada))
+            If MessageBox.Show("¿Mover al piloto " & nombrePiloto & " de la " & cbFinales.Items(nFinalOrigen) & " a la " & cbFinales.Items(nFinalDestino) & " ?", "PREGUNTA", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                competición.dias(ndia).cambiaPilotoDeFinal(nombrePiloto, nFinalOrigen, nFinalDestino)
+                actualizaDatosFinales(competición.dias(ndia).finales(nFinalOrigen))
             End If
 
         Catch ex As Exception
@@ -132,7 +132,7 @@ Partial Public Class fCarreraSlot
 
     Private Sub importarFinalConCambioNombre(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim ndia As Integer
-        Dim nKedada As Integer
+        Dim nFinal As Integer
 
         Try
             If cbFinales.Items.Count = 0 Then
@@ -141,18 +141,18 @@ Partial Public Class fCarreraSlot
 
             ndia = lbKedadas.SelectedIndex
             Dim nombrePiloto As String = extraerPilotoDePilotoYDorsal(gFinales.CurrentRow.Cells(0).Value)
-            nKedada = cbFinales.SelectedIndex
+            nFinal = cbFinales.SelectedIndex
 
-            If nKedada < 0 Then
+            If nFinal < 0 Then
                 Throw New Exception("Todavía no hay finales.")
             End If
 
             Dim pilotoEnBD As String = InputBox("¿Nombre del Piloto en la BD?", "Importar datos especial")
             If pilotoEnBD.CompareTo("") = 0 Then : Return : End If
 
-            ImportarDelPCLAP(competición.dias(ndia).nKedada, competición.dias(ndia).finales(nKedada), nombrePiloto, pilotoEnBD)
+            ImportarDelPCLAP(competición.dias(ndia).nKedada, competición.dias(ndia).finales(nFinal), nombrePiloto, pilotoEnBD)
 
-            actualizaDatosFinales(competición.dias(ndia).finales(nKedada))
+            actualizaDatosFinales(competición.dias(ndia).finales(nFinal))
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -321,11 +321,11 @@ Partial Public Class fCarreraSlot
 
     Private Sub AnalizadorDeCarrerasToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles AnalizadorDeCarrerasToolStripMenuItem.Click
         Dim resp As DialogResult = DialogResult.Yes
-        Dim borrarPCLAP As Boolean
-        Dim urlPCLAP As String
+        Dim competiciónTemporal As Boolean
+        Dim rutaPCLAP As String
         Try
-            borrarPCLAP = (competición Is Nothing)
-            If borrarPCLAP Then
+            competiciónTemporal = (competición Is Nothing)
+            If competiciónTemporal Then
                 competición = New Competicion()
                 competición.setConfig(New Configuracion)
             End If
@@ -335,10 +335,10 @@ Partial Public Class fCarreraSlot
                 resp = localizarPCLC()
             End If
             If resp = DialogResult.Cancel Then : Return : End If
-            urlPCLAP = competición.getConfig.rutaPCLAP
+            rutaPCLAP = competición.getConfig.rutaPCLAP
 
-            If My.Computer.FileSystem.FileExists(urlPCLAP) Then
-                Dim f As New fAnalizadorDeCarreras(urlPCLAP, Nothing, Nothing)
+            If My.Computer.FileSystem.FileExists(rutaPCLAP) Then
+                Dim f As New fAnalizadorDeCarreras(rutaPCLAP, Nothing, Nothing)
 
                 f.ShowDialog()
                 f.Close()
@@ -348,7 +348,7 @@ Partial Public Class fCarreraSlot
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            If borrarPCLAP Then : competición = Nothing : End If
+            If competiciónTemporal Then : competición = Nothing : End If
         End Try
     End Sub
 
@@ -377,17 +377,17 @@ Partial Public Class fCarreraSlot
 
     Private Sub mostrarGráficos(ByVal c As Carrera)
         Dim resp As DialogResult = DialogResult.Yes
-        Dim urlPCLAP As String
+        Dim rutaPCLAP As String
 
         If competición.getConfig.rutaPCLAP.CompareTo("") = 0 Then
             resp = localizarPCLC()
         End If
         If resp = DialogResult.Cancel Then : Return : End If
 
-        urlPCLAP = competición.getConfig.rutaPCLAP
-        If My.Computer.FileSystem.FileExists(urlPCLAP) Then
+        rutaPCLAP = competición.getConfig.rutaPCLAP
+        If My.Computer.FileSystem.FileExists(rutaPCLAP) Then
 
-            Dim f As New fAnalizadorDeCarreras(urlPCLAP, c, competición)
+            Dim f As New fAnalizadorDeCarreras(rutaPCLAP, c, competición)
 
             f.Show()
         Else
@@ -445,9 +445,9 @@ Partial Public Class fCarreraSlot
 
                         If preguntarDondeSalvarCompeticion() = Windows.Forms.DialogResult.OK Then
                             salvarCompeticion()
-                            Dim pDataSemis As New System.Diagnostics.Process()
-                            pDataSemis.StartInfo.FileName = rutaCompetición.FullName
-                            pDataSemis.Start()
+                            Dim proceso As New System.Diagnostics.Process()
+                            proceso.StartInfo.FileName = rutaCompetición.FullName
+                            proceso.Start()
                         End If
 
                     End If

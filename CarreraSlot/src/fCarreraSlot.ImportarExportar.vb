@@ -7,7 +7,7 @@ Partial Public Class fCarreraSlot
 
 
 #Region "PCLC y PCLAP"
-    Private Sub bPCLAPPoles_Click(sender As Object, e As EventArgs) Handles bImportarPoles.Click
+    Private Sub bImportarPoles_Click(sender As Object, e As EventArgs) Handles bImportarPoles.Click
         Try
             Dim indKedada As Integer
             indKedada = lbKedadas.SelectedIndex
@@ -69,7 +69,7 @@ Partial Public Class fCarreraSlot
     Private Sub ImportarDelPCLAP(ByVal numKedada As String, ByVal c As logica.Carrera, Optional ByVal piloto As String = "", Optional ByVal pilotoenBD As String = "")
         Dim r As DialogResult = DialogResult.Yes
         status.Text = ""
-        ' From the shown callers rutaPCLAP is never empty here, but when it is, the user is asked
+        ' From its callers rutaPCLAP is never empty here, but when it is, the user is asked
         ' for the database first and Cancel aborts the import.
         If competición.getConfig.rutaPCLAP.CompareTo("") = 0 Then
             r = localizarPCLC()
@@ -262,7 +262,7 @@ Partial Public Class fCarreraSlot
         End Try
     End Sub
 
-    Public Sub importarFinales(ByVal nKedada As Integer, ByVal c As logica.Carrera, ByVal p As Integer, ByVal k As logica.Kedada)
+    Public Sub importarFinales(ByVal nKedada As Integer, ByVal c As logica.Carrera, ByVal indFinal As Integer, ByVal k As logica.Kedada)
         If competición.getConfig.rutaPCLAP.CompareTo("") <> 0 Then
             ImportarDelPCLAP(nKedada, c, "", "")
         ElseIf competición.getConfig.rutaMAARDS.CompareTo("") <> 0 Then
@@ -278,7 +278,7 @@ Partial Public Class fCarreraSlot
         If status.Text = "Datos importados" Then
             ' Scoring happens once per kedada, on import of the first final, and only when none of
             ' the finals-only, championship or discontinuous-endurance modes is on.
-            If p = 0 And competición.modofinales = False And competición.modoCampeonato = False And competición.modoResitenciaDiscont = False Then
+            If indFinal = 0 And competición.modofinales = False And competición.modoCampeonato = False And competición.modoResitenciaDiscont = False Then
                 k.puntuarFinales(competición.dameLaPuntuación(), competición.getConfig.puntosPorPole, competición.getConfig.puntosPorVRC)
                 ' CompareTo is case-sensitive here, so only an exact match of the winner's name
                 ' starts the video.
@@ -593,14 +593,14 @@ Partial Public Class fCarreraSlot
             ' none are overwritten.
             If indKedada = 0 Then Throw New Exception("Hace falta que se haya corrido ya una kedada.")
             If competición.dias(indKedada).corredores.Count > 0 Then Throw New Exception("Ya has introducido corredores.")
-            copiarPilotosDeOtrasKedada(competición.dias(indKedada - 1), competición.dias(indKedada))
+            copiarPilotosDeOtraKedada(competición.dias(indKedada - 1), competición.dias(indKedada))
             actualizaDatosKedada(competición.dias(indKedada))
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
-    Private Sub copiarPilotosDeOtrasKedada(ByVal kedadaAnterior As logica.Kedada, ByVal kedadaDestino As logica.Kedada)
+    Private Sub copiarPilotosDeOtraKedada(ByVal kedadaAnterior As logica.Kedada, ByVal kedadaDestino As logica.Kedada)
         Dim porPoles As Boolean
         ' The question about pole times is only asked when the previous kedada has poles.
         ' Otherwise the copy is done with porPoles False.
@@ -643,12 +643,12 @@ Partial Public Class fCarreraSlot
 
     Private Sub gCorreCon_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gCorreCon.CellEndEdit
         Try
-            Dim nn As String
+            Dim coche As String
             Dim indK As Integer = lbKedadas.SelectedIndex
-            nn = gCorreCon.Rows(e.RowIndex).Cells(1).Value
+            coche = gCorreCon.Rows(e.RowIndex).Cells(1).Value
             ' Only column 1, the car, is written back. Edits in other columns stay in the grid and
             ' are not stored in the kedada.
-            competición.dias(indK).corredores(e.RowIndex).coche = nn
+            competición.dias(indK).corredores(e.RowIndex).coche = coche
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

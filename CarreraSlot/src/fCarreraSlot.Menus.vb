@@ -43,7 +43,7 @@ Partial Public Class fCarreraSlot
                 uKedadaConCorredores = competición.ultimaKedadaConCorredores
 
 
-                copiarPilotosDeOtrasKedada(uKedadaConCorredores, miCompeticion.dias(numKedada))
+                copiarPilotosDeOtraKedada(uKedadaConCorredores, miCompeticion.dias(numKedada))
             End If
 
         Catch ex As Exception
@@ -303,7 +303,7 @@ Partial Public Class fCarreraSlot
     End Sub
 
 #Region "Eventos previos"
-    Private Sub bRellenar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bRellenarSemis.Click
+    Private Sub bRellenarSemis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bRellenarSemis.Click
         Try
             Dim kedada As Integer
             Dim numSemi As Integer
