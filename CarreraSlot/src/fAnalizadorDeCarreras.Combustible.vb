@@ -68,7 +68,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         Dim pilotoActual As String = ""
         Dim lastPitStopWithStop As Integer = 0
-        Dim lastLapLeft As Double = 100.0
+        Dim lastFuelLeft As Double = 100.0
         ' Rows come sorted by DriverID then Lap, so this single pass can carry each driver's state
         ' from lap to lap. The state is reset whenever the driver changes, and every driver is
         ' assumed to start on 100.
@@ -76,7 +76,7 @@ Partial Public Class fAnalizadorDeCarreras
             If pilotoActual.CompareTo(laVuelta("Piloto")) <> 0 Then
                 pilotoActual = laVuelta("Piloto")
                 lastPitStopWithStop = 0
-                lastLapLeft = 100.0
+                lastFuelLeft = 100.0
             End If
             ' Si la vuelta acaba con un repostaje calculamos lo repostado
             If laVuelta("PitStopNo") <> lastPitStopWithStop Then
@@ -85,15 +85,15 @@ Partial Public Class fAnalizadorDeCarreras
                 ' refuel is FuelLeft + FuelUsed. For example, 60.5 + 3.25 gives 63.75. A first lap
                 ' with PitStopNo 0 matches the initial 0, so it is never a pit lap.
                 laVuelta("Repostaje") = Math.Round(laVuelta("FuelLeft") + laVuelta("FuelUsed"), 2)
-                ' This must be read before lastLapLeft is overwritten below, so it holds the
+                ' This must be read before lastFuelLeft is overwritten below, so it holds the
                 ' previous lap's FuelLeft, or 100 on a driver's first lap.
-                laVuelta("EntroCon") = lastLapLeft
+                laVuelta("EntroCon") = lastFuelLeft
             Else
                 laVuelta("Repostaje") = 0
             End If
             ' This update has to come after the pit check, or EntroCon would get this lap's own
             ' value.
-            lastLapLeft = laVuelta("FuelLeft")
+            lastFuelLeft = laVuelta("FuelLeft")
         Next
 
         ' Creamos una tabla con los datos que se van a mostrar en el datagrid
@@ -108,8 +108,7 @@ Partial Public Class fAnalizadorDeCarreras
         Next
 
         ' Ordenamos los datos de la carrera
-        Dim oDrvOrdenados = From orig In ds.Tables("Datos").Rows Order By orig("Vuelta")
-        Dim dr As IEnumerable(Of Object) = From orig In oDrvOrdenados Select orig ' Creamos un conjunto con los elementos ordenados
+        Dim dr As IEnumerable(Of Object) = From orig In ds.Tables("Datos").Rows Order By orig("Vuelta") ' Creamos un conjunto con los elementos ordenados
 
         Dim Vuelta As Integer = -1
 

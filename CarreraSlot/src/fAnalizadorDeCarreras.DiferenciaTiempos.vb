@@ -69,9 +69,9 @@ Partial Public Class fAnalizadorDeCarreras
         dbgVueltas.Refresh()
 
 
-        Dim repPortClear As New RepPCLAP
-        repPortClear.setDatosCarrera(ds.Tables("TablaVisor"))
-        repPortClear.Show()
+        Dim visor As New RepPCLAP
+        visor.setDatosCarrera(ds.Tables("TablaVisor"))
+        visor.Show()
 
     End Sub
 
@@ -244,7 +244,7 @@ Partial Public Class fAnalizadorDeCarreras
         Next
 
         'Generar la secuencia de registros ordenados por vuelta
-        filasAAgregar = filas.OrderBy(Function(ro) ro("Vuelta")).Select(Function(ro) ro)
+        filasAAgregar = filas.OrderBy(Function(ro) ro("Vuelta"))
 
         'Crear una fila
         For Each filaActual As DataRow In filasAAgregar

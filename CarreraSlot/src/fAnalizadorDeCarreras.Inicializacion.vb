@@ -98,10 +98,9 @@ Partial Public Class fAnalizadorDeCarreras
             End While
 
             dr.Close()
-            Dim numRegs As Integer = lsIDCarreras.Count
 
             ' Si sólo hay una carrera candidata
-            If numRegs = 1 Then
+            If lsIDCarreras.Count = 1 Then
                 ' The loop returns as soon as one detail leaves exactly one candidate race.
                 ' Otherwise the command is rewritten below, so the next driver is searched only
                 ' among the races still in the candidate list.

@@ -1,4 +1,3 @@
-Imports clCarreraSlot.persistencia
 Imports System.Data.OleDb
 Partial Public Class fAnalizadorDeCarreras
     Inherits System.Windows.Forms.Form
@@ -236,10 +235,10 @@ Partial Public Class fAnalizadorDeCarreras
         If lsCarreras.Count < 1 Then Exit Sub
 
         mostrarPitLane = MessageBox.Show("¿Quieres ver las entradas al pitlane?", "Pitlane", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes
-        Dim lap As Integer = 0
+        Dim totalTiempo As Integer = 0
         Dim carreraAJuntar As String = lsCarreras(0)
 
-        cmd.CommandText = construyeSQL(lap, carreras, lsPilotos, carreraAJuntar)
+        cmd.CommandText = construyeSQL(totalTiempo, carreras, lsPilotos, carreraAJuntar)
         adapter.SelectCommand = cmd
         If Not Me.ds.Tables("Todo") Is Nothing Then Me.ds.Tables("Todo").Rows.Clear()
         adapter.Fill(ds, "Todo")
@@ -252,10 +251,10 @@ Partial Public Class fAnalizadorDeCarreras
         While lsCarreras.Count > iCarrera + 1
             ' The offset accumulates and is added to DriverRaceTime, so with offsets 600 and 550
             ' the third block starts at 1150.
-            lap += lsCarreras(iCarrera)
+            totalTiempo += lsCarreras(iCarrera)
             carreraAJuntar = lsCarreras(iCarrera + 1)
             iCarrera += 2
-            cmd.CommandText = construyeSQL(lap, carreras, lsPilotos, carreraAJuntar)
+            cmd.CommandText = construyeSQL(totalTiempo, carreras, lsPilotos, carreraAJuntar)
             If Not Me.ds.Tables("AuxiliarParaSumar") Is Nothing Then Me.ds.Tables("AuxiliarParaSumar").Rows.Clear()
             adapter.Fill(ds, "AuxiliarParaSumar")
 
@@ -429,7 +428,7 @@ Partial Public Class fAnalizadorDeCarreras
         Return 0
     End Function
 
-    Private Sub bJuantarCarrerasTodo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub bJuntarCarrerasTodo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim cmd As New OleDbCommand
         Dim adapter As New OleDbDataAdapter
         Dim raceID As Integer = 0
@@ -484,9 +483,9 @@ Partial Public Class fAnalizadorDeCarreras
             End If
         End If
 
-        Dim lap As Integer = 0
+        Dim totalTiempo As Integer = 0
         Dim carreraAJuntar As String = lsCarreras(0)
-        cmd.CommandText = construyeSQL(lap, carreras, lsPilotos, carreraAJuntar)
+        cmd.CommandText = construyeSQL(totalTiempo, carreras, lsPilotos, carreraAJuntar)
 
         adapter.SelectCommand = cmd
         If Not Me.ds.Tables("Todo") Is Nothing Then Me.ds.Tables("Todo").Rows.Clear()
@@ -497,10 +496,10 @@ Partial Public Class fAnalizadorDeCarreras
         ' Same block and offset layout as in bJuntarCarrerasPosición_Click.
         Dim iCarrera As Integer = 1
         While lsCarreras.Count > iCarrera + 1
-            lap += lsCarreras(iCarrera)
+            totalTiempo += lsCarreras(iCarrera)
             carreraAJuntar = lsCarreras(iCarrera + 1)
             iCarrera += 2
-            cmd.CommandText = construyeSQL(lap, carreras, lsPilotos, carreraAJuntar)
+            cmd.CommandText = construyeSQL(totalTiempo, carreras, lsPilotos, carreraAJuntar)
 
             If Not Me.ds.Tables("AuxiliarParaSumar") Is Nothing Then Me.ds.Tables("AuxiliarParaSumar").Rows.Clear()
             adapter.Fill(ds, "AuxiliarParaSumar")
@@ -565,9 +564,9 @@ Partial Public Class fAnalizadorDeCarreras
             raceID = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
         End If
 
-        Dim lap As Integer = 0
+        Dim totalTiempo As Integer = 0
         Dim carreraAJuntar As String = lsCarreras(0)
-        cmd.CommandText = construyeSQL(lap, carreras, lsPilotos, carreraAJuntar)
+        cmd.CommandText = construyeSQL(totalTiempo, carreras, lsPilotos, carreraAJuntar)
 
         adapter.SelectCommand = cmd
         If Not Me.ds.Tables("Todo") Is Nothing Then Me.ds.Tables("Todo").Rows.Clear()
@@ -578,10 +577,10 @@ Partial Public Class fAnalizadorDeCarreras
         ' Same block and offset layout as in bJuntarCarrerasPosición_Click.
         Dim iCarrera As Integer = 1
         While lsCarreras.Count > iCarrera + 1
-            lap += lsCarreras(iCarrera)
+            totalTiempo += lsCarreras(iCarrera)
             carreraAJuntar = lsCarreras(iCarrera + 1)
             iCarrera += 2
-            cmd.CommandText = construyeSQL(lap, carreras, lsPilotos, carreraAJuntar)
+            cmd.CommandText = construyeSQL(totalTiempo, carreras, lsPilotos, carreraAJuntar)
 
             If Not Me.ds.Tables("AuxiliarParaSumar") Is Nothing Then Me.ds.Tables("AuxiliarParaSumar").Rows.Clear()
             adapter.Fill(ds, "AuxiliarParaSumar")

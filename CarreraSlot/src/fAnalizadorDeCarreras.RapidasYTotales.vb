@@ -76,14 +76,13 @@ Partial Public Class fAnalizadorDeCarreras
 
             cmd.CommandText &= " WHERE RaceID = " & raceId & " AND DriverID IN ("
             For i = 0 To pilotos.Count - 1
-                Dim u As String = pilotos(i)
                 If i > 0 Then
                     cmd.CommandText &= ", "
                 End If
                 cmd.CommandText &= "@piloto" & i & " "
                 ' Each driver name is passed as a parameter in the same order as its placeholder.
                 ' raceId is an Integer, so it is concatenated directly.
-                cmd.Parameters.AddWithValue("@piloto" & i, u)
+                cmd.Parameters.AddWithValue("@piloto" & i, pilotos(i))
             Next
             cmd.CommandText &= " ) AND LapTime < @tiempoRápido "
 
@@ -301,12 +300,11 @@ Partial Public Class fAnalizadorDeCarreras
             cmd.CommandText &= " WHERE RaceID = " & raceId & " AND DriverID IN ("
 
             For i = 0 To pilotos.Count - 1
-                Dim u As String = pilotos(i)
                 If i > 0 Then
                     cmd.CommandText &= ", "
                 End If
                 cmd.CommandText &= "@piloto" & i & " "
-                cmd.Parameters.AddWithValue("@piloto" & i, u)
+                cmd.Parameters.AddWithValue("@piloto" & i, pilotos(i))
             Next
 
             cmd.CommandText &= " ) "

@@ -1,4 +1,3 @@
-Imports clCarreraSlot.herramientas
 Imports clCarreraSlot.logica
 Imports System.Data.OleDb
 Imports System.Windows.Forms.DataVisualization.Charting
@@ -96,14 +95,14 @@ Partial Public Class fAnalizadorDeCarreras
         ' tengo que calcular los tiempos sin repostaje => quitar a cada vuelta del piloto los tiempos en pitlane..
         ' guardar en esta misma tabla los tiempos sin parar. Luego crear una tabla específica para los tiempos sin pit.
 
-        Dim tmp As String = ""
+        Dim pilotoActual As String = ""
         Dim totalesEnPit As Integer = 0
         Dim tiempoEnPit As Double = 0.0
 
         ' calculo de los tiempos sin parar.
         For Each drDatos In ds.Tables("Datos").Rows
-            If tmp.CompareTo(drDatos("Piloto")) <> 0 Then
-                tmp = drDatos("Piloto")
+            If pilotoActual.CompareTo(drDatos("Piloto")) <> 0 Then
+                pilotoActual = drDatos("Piloto")
                 totalesEnPit = 0
                 tiempoEnPit = 0
             End If
@@ -127,8 +126,8 @@ Partial Public Class fAnalizadorDeCarreras
         ' these column names, or the assignment below fails.
         Dim dtCalculada As New DataTable
         dtCalculada.Columns.Add("Vuelta")
-        For Each tmp In lista
-            dtCalculada.Columns.Add(New DataColumn(tmp, Type.GetType("System.Double")))
+        For Each pilotoActual In lista
+            dtCalculada.Columns.Add(New DataColumn(pilotoActual, Type.GetType("System.Double")))
         Next
 
         ' tengo que calcular el máximo y el mínimo, ordenar lo temporalmente, y crear los datos..

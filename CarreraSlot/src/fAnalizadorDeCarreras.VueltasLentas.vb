@@ -1,10 +1,8 @@
 Option Strict Off
 
-Imports clCarreraSlot.LogicaSQLite
 Imports clCarreraSlot.logica
 Imports System.Data.OleDb
 Imports clCarreraSlot
-Imports clCarreraSlot.logica.CarreraSlotException
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System
 
@@ -119,7 +117,7 @@ Partial Public Class fAnalizadorDeCarreras
         Dim unaCarrera As Integer
         Dim elChart As Chart
         Dim colores As Color()
-        Dim tt As DataTable
+        Dim dtVueltas As DataTable
         Dim grafico As fGraficos
         Dim cmbXAxis As Integer
         Dim limInferiorYAxis As Double
@@ -131,8 +129,8 @@ Partial Public Class fAnalizadorDeCarreras
         ' True only when both sender and e are Nothing, as noContadas calls it; the chart is then
         ' saved and closed instead of shown.
         Dim salvarGráficoAOculta As Boolean
-        Dim aSuperposición As String
-        Dim lap As Integer
+        Dim titulo As String
+        Dim pitStopAnterior As Integer
         Dim TiempoEnPit As Double
         Dim tiempoVuelta As Double
         Dim intentoTiempoDemasiadoLento As String
@@ -246,19 +244,19 @@ Partial Public Class fAnalizadorDeCarreras
 
         '''''''Le restamos a TiempoSinPit el tiempo en Pits. ''''''
         For Each piloto In pilotos
-            ' lap holds the last PitStopNo seen; both counters restart for each driver.
-            lap = 0
+            ' pitStopAnterior holds the last PitStopNo seen; both counters restart for each driver.
+            pitStopAnterior = 0
 
             TiempoEnPit = 0
 
             For Each fila In ds.Tables("Rápidas").Rows
                 If piloto.CompareTo(fila("Piloto")) = 0 Then
-                    If fila("PitStopNo") <> lap Then
+                    If fila("PitStopNo") <> pitStopAnterior Then
                         ' Takes off the growth in TiempoEnPit since this driver's last change of
                         ' PitStopNo; e.g. a lap of 20.3 with TiempoEnPit 12.5, after 0 before,
                         ' becomes 7.8.
                         fila("TiempoSinPit") += TiempoEnPit - fila("TiempoEnPit")
-                        lap = fila("PitStopNo")
+                        pitStopAnterior = fila("PitStopNo")
                         TiempoEnPit = fila("TiempoEnPit")
                     End If
 
@@ -274,15 +272,15 @@ Partial Public Class fAnalizadorDeCarreras
 
         'Creamos y rellenamos el DataTable con el que relleno el control
         '   dbgVueltas y con el que preparo el Chart
-        tt = New DataTable
+        dtVueltas = New DataTable
 
-        tt.Columns.Add("Vuelta", Type.GetType("System.Int32"))
+        dtVueltas.Columns.Add("Vuelta", Type.GetType("System.Int32"))
 
         For Each piloto In pilotos
             ' Columns are named by driver, which the series and the cell assignment below depend
             ' on; DataTable rejects a repeated column name.
             Dim dc As New DataColumn(piloto, Type.GetType("System.Double"))
-            tt.Columns.Add(dc)
+            dtVueltas.Columns.Add(dc)
         Next
 
         ' If no lap passes the filter, the bounds keep these start values.
@@ -297,10 +295,10 @@ Partial Public Class fAnalizadorDeCarreras
 
                 If filaDeDatos("Vuelta") <> cmbXAxis Then
                     cmbXAxis = filaDeDatos("Vuelta")
-                    fila = tt.NewRow
+                    fila = dtVueltas.NewRow
                     fila("Vuelta") = cmbXAxis
 
-                    tt.Rows.Add(fila)
+                    dtVueltas.Rows.Add(fila)
                 End If
 
                 ' The chart plots the time with pit included; only the filter used the corrected
@@ -322,7 +320,7 @@ Partial Public Class fAnalizadorDeCarreras
             End If
         Next
 
-        dbgVueltas.DataSource = tt
+        dbgVueltas.DataSource = dtVueltas
         dbgVueltas.Refresh()
 
         ' cmbXAxis now holds the race's lap count for the X axis.
@@ -330,26 +328,26 @@ Partial Public Class fAnalizadorDeCarreras
 
         'Sacamos el nombre de la carrera y de los pilotos ...
         ' With no driver in the grid the title names none and the chart is empty.
-        aSuperposición = If(pilotos.Count > 0, pilotos(0), "")
+        titulo = If(pilotos.Count > 0, pilotos(0), "")
         For i = 1 To pilotos.Count - 1
-            aSuperposición = aSuperposición & ", " & pilotos(i)
+            titulo = titulo & ", " & pilotos(i)
         Next
 
         If carreraAMostrar IsNot Nothing Then
-            aSuperposición = carreraAMostrar.nombre & " - Vueltas por encima de " & tiempoDemasiadoLento & " de " & aSuperposición
+            titulo = carreraAMostrar.nombre & " - Vueltas por encima de " & tiempoDemasiadoLento & " de " & titulo
         Else
-            aSuperposición = "Vueltas por encima de " & tiempoDemasiadoLento & " de " & aSuperposición
+            titulo = "Vueltas por encima de " & tiempoDemasiadoLento & " de " & titulo
         End If
 
         'Construimos el gráfico ...
-        grafico = New fGraficos(aSuperposición, directorioASalvar)
+        grafico = New fGraficos(titulo, directorioASalvar)
         elChart = grafico.dameElChart
 
         elChart.Text = "Vueltas demasiado lentas"
 
         ' Widened to whole seconds: times from 7.8 to 12.3 give an axis from 7 to 13. With no lap
         ' kept the bounds keep their start values, so the axis is left automatic.
-        If tt.Rows.Count > 0 Then
+        If dtVueltas.Rows.Count > 0 Then
             elChart.ChartAreas(0).AxisY.Minimum = Math.Floor(limInferiorYAxis)
             elChart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(limSuperiorYAxis)
         End If
@@ -408,8 +406,8 @@ Partial Public Class fAnalizadorDeCarreras
         Next
 
 
-        ' Each series binds to the tt column of its driver's name when the data source is set.
-        elChart.DataSource = tt
+        ' Each series binds to the dtVueltas column of its driver's name when the data source is set.
+        elChart.DataSource = dtVueltas
         If salvarGráficoAOculta Then
             Me.nombreArchivoSalvado = grafico.salvarGráfico()
 

@@ -18,16 +18,16 @@ Partial Public Class fAnalizadorDeCarreras
     ''' <remarks></remarks>
     Private Sub bSospechosas_Click(sender As System.Object, e As System.EventArgs) Handles bSospechosas.Click
         '1) establecer los parámetros de la consulta SELECT
-        Dim cmdSqLite As New OleDb.OleDbCommand()
+        Dim comando As New OleDb.OleDbCommand()
         Dim cmdAdaptador As New OleDb.OleDbDataAdapter()
-        cmdSqLite.Connection = conexión
+        comando.Connection = conexión
         Dim númeroCarreraAMostrar As Integer = 0
         Dim indice As Integer
 
         '1)b.2) Averiguar el piloto a visualizar:
         '     en la fila actual de la tabla de detalles de las carrera
         'Esta variable contendrá el máximo tiempo con pit de la carrera
-        Dim vueltaMaxima As Double
+        Dim tiempoMáximo As Double
 
         '1)b.3) Averiguar el número de la carrera a mostrar:
         '     en la fila actual de la tabla de carreras
@@ -67,35 +67,35 @@ Partial Public Class fAnalizadorDeCarreras
 
         If pilotosAMostrar.Count > 0 Then
             'Muestra los tiempos con pit según se desee el tiempo con pit o sin pit
-            cmdSqLite.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
+            comando.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
 
-            cmdSqLite.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID IN ("
+            comando.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID IN ("
             For indice = 0 To pilotosAMostrar.Count - 1
-                If indice > 0 Then cmdSqLite.CommandText &= ", "
+                If indice > 0 Then comando.CommandText &= ", "
                 ' OleDb binds "?" placeholders by position and ignores the parameter names. Each
                 ' AddWithValue must therefore be added in the same order as its placeholder.
-                cmdSqLite.CommandText &= "? "
-                cmdSqLite.Parameters.AddWithValue("@piloto" & indice, pilotosAMostrar.Item(indice))
+                comando.CommandText &= "? "
+                comando.Parameters.AddWithValue("@piloto" & indice, pilotosAMostrar.Item(indice))
             Next
             ' Only laps with BestLap = 3 are charted here. The fastest-lap chart uses 1 instead.
-            cmdSqLite.CommandText &= " ) AND BestLap = 3 "
+            comando.CommandText &= " ) AND BestLap = 3 "
 
         Else
             'Muestra los tiempos con pit según se desee el tiempo con pit o sin pit
-            cmdSqLite.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
+            comando.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
             If Not (Me.dbgDetalles.CurrentRow Is Nothing) Then
-                cmdSqLite.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID = ? AND BestLap = 3 "
-                cmdSqLite.Parameters.AddWithValue("@piloto", pilotoActual)
+                comando.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID = ? AND BestLap = 3 "
+                comando.Parameters.AddWithValue("@piloto", pilotoActual)
             Else
-                cmdSqLite.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND BestLap = 3 "
+                comando.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND BestLap = 3 "
             End If
         End If
 
         ' The pivot loop below depends on this ordering by lap.
-        cmdSqLite.CommandText &= " ORDER BY Lap ;"
+        comando.CommandText &= " ORDER BY Lap ;"
 
         '2) establecer el comando select del adaptador y expectar los resultados
-        cmdAdaptador.SelectCommand = cmdSqLite
+        cmdAdaptador.SelectCommand = comando
         ' Fill adds rows to an existing table, so the rows from the previous selection are cleared
         ' first. Otherwise they would be charted again.
         If Not ds.Tables.Item("Sospechosas") Is Nothing Then ds.Tables.Item("Sospechosas").Rows.Clear()
@@ -110,33 +110,33 @@ Partial Public Class fAnalizadorDeCarreras
             ' DuplicateNameException, which is why each driver may appear only once.
             derivedTable.Columns.Add(New DataColumn(piloto, Type.GetType("System.Double")))
         Next
-        Dim tmp As Double = 0
+        Dim tiempo As Double = 0
         ' Starting at Double.MaxValue lets the first lap time always become the minimum.
-        ' vueltaMaxima starts at 0 instead.
-        Dim tmpMin As Double = Double.MaxValue
+        ' tiempoMáximo starts at 0 instead.
+        Dim tiempoMínimo As Double = Double.MaxValue
         ' Starting at -1 makes the first result row always open a new lap row.
-        Dim count As Integer = -1
+        Dim vueltaActual As Integer = -1
         Dim row As DataRow = Nothing
         For Each dr As DataRow In ds.Tables("Sospechosas").Rows
             ' This pivot starts a new output row each time the lap number changes. It relies on
             ' the ORDER BY Lap, so that all drivers' times for one lap arrive together. For
             ' example, rows (1,A,7.2), (1,B,7.5), (3,A,7.1) become lap 1 with A=7.2 and B=7.5,
             ' then lap 3 with A=7.1 and B left empty.
-            If dr.Item("Vuelta") <> count Then
-                count = dr.Item("Vuelta")
+            If dr.Item("Vuelta") <> vueltaActual Then
+                vueltaActual = dr.Item("Vuelta")
                 row = derivedTable.NewRow()
-                row.Item("Vuelta") = count
+                row.Item("Vuelta") = vueltaActual
                 derivedTable.Rows.Add(row)
             End If
-            tmp = dr.Item("TiempoConPit")
+            tiempo = dr.Item("TiempoConPit")
             ' The driver id from the query selects the column. It matches because the query is
             ' filtered to the same list of drivers.
-            row.Item(dr.Item("Piloto")) = tmp
-            If vueltaMaxima < tmp Then
-                vueltaMaxima = tmp
+            row.Item(dr.Item("Piloto")) = tiempo
+            If tiempoMáximo < tiempo Then
+                tiempoMáximo = tiempo
             End If
-            If tmpMin > tmp Then
-                tmpMin = tmp
+            If tiempoMínimo > tiempo Then
+                tiempoMínimo = tiempo
             End If
         Next
 
@@ -167,8 +167,8 @@ Partial Public Class fAnalizadorDeCarreras
         'Buscar el mínimo Y máximo para adaptar el gráfico a la realidad de los datos
         ' With no lap found the bounds keep their start values, so the axis is left automatic.
         If derivedTable.Rows.Count > 0 Then
-            ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tmpMin)
-            ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(vueltaMaxima)
+            ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tiempoMínimo)
+            ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(tiempoMáximo)
         End If
         ch.ChartAreas(0).AxisX.Minimum = 1
         ' The X axis spans the whole race length from the classification, not just the laps found
@@ -319,13 +319,13 @@ Partial Public Class fAnalizadorDeCarreras
     'NO utilizar esta rutina si los datos del gráfico han sido obtenidos de forma local
     Private Sub bRápidas_Click(sender As System.Object, e As System.EventArgs) Handles bRápidas.Click
         '1) establecer los parámetros de la consulta SELECT
-        Dim cmdSqLite As New OleDb.OleDbCommand()
+        Dim comando As New OleDb.OleDbCommand()
         Dim cmdAdaptador As New OleDb.OleDbDataAdapter()
-        cmdSqLite.Connection = conexión
+        comando.Connection = conexión
         Dim númeroCarreraAMostrar As Integer
         Dim indice As Integer
 
-        Dim vueltaMaxima As Double
+        Dim tiempoMáximo As Double
 
         ' Automatic saving is chosen only when both arguments are Nothing, as vueltasRápidas
         ' passes them. A real button click always has a sender, so it shows the chart instead.
@@ -370,32 +370,32 @@ Partial Public Class fAnalizadorDeCarreras
 
         If pilotosAMostrar.Count > 0 Then
             'Muestra los tiempos con pit según se desee el tiempo con pit o sin pit
-            cmdSqLite.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
+            comando.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
 
-            cmdSqLite.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID IN ("
+            comando.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID IN ("
             For indice = 0 To pilotosAMostrar.Count - 1
-                If indice > 0 Then cmdSqLite.CommandText &= ", "
-                cmdSqLite.CommandText &= "? "
-                cmdSqLite.Parameters.AddWithValue("@piloto" & indice, pilotosAMostrar.Item(indice))
+                If indice > 0 Then comando.CommandText &= ", "
+                comando.CommandText &= "? "
+                comando.Parameters.AddWithValue("@piloto" & indice, pilotosAMostrar.Item(indice))
             Next
             ' Only laps with BestLap = 1 are charted here. The suspicious-lap chart uses 3.
-            cmdSqLite.CommandText &= " ) AND BestLap = 1 "
+            comando.CommandText &= " ) AND BestLap = 1 "
 
         Else
             'Muestra los tiempos con pit según se desee el tiempo con pit o sin pit
-            cmdSqLite.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
+            comando.CommandText = "SELECT RaceID , DriverID As Piloto, Lap as Vuelta, LapTime As TiempoConPit, BestLap  FROM RaceHistoryLap "
             If Not (Me.dbgDetalles.CurrentRow Is Nothing) Then
-                cmdSqLite.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID = ? AND BestLap = 1 "
-                cmdSqLite.Parameters.AddWithValue("@piloto", pilotoActual)
+                comando.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND DriverID = ? AND BestLap = 1 "
+                comando.Parameters.AddWithValue("@piloto", pilotoActual)
             Else
-                cmdSqLite.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND BestLap = 1 "
+                comando.CommandText &= " WHERE RaceID = " & númeroCarreraAMostrar & " AND BestLap = 1 "
             End If
         End If
 
-        cmdSqLite.CommandText &= " ORDER BY Lap ;"
+        comando.CommandText &= " ORDER BY Lap ;"
 
         '2) establecer el comando select del adaptador y expectar los resultados
-        cmdAdaptador.SelectCommand = cmdSqLite
+        cmdAdaptador.SelectCommand = comando
         If Not ds.Tables.Item("Rápidas") Is Nothing Then ds.Tables.Item("Rápidas").Rows.Clear()
         cmdAdaptador.Fill(ds, "Rápidas")
         ' With no driver listed the query returned every driver of the race, and they are charted.
@@ -406,24 +406,24 @@ Partial Public Class fAnalizadorDeCarreras
         For Each piloto As String In pilotosAMostrar
             derivedTable.Columns.Add(New DataColumn(piloto, Type.GetType("System.Double")))
         Next
-        Dim tmp As Double = 0
-        Dim tmpMin As Double = Double.MaxValue
-        Dim count As Integer = -1
+        Dim tiempo As Double = 0
+        Dim tiempoMínimo As Double = Double.MaxValue
+        Dim vueltaActual As Integer = -1
         Dim row As DataRow = Nothing
         For Each dr As DataRow In ds.Tables("Rápidas").Rows
-            If dr.Item("Vuelta") <> count Then
-                count = dr.Item("Vuelta")
+            If dr.Item("Vuelta") <> vueltaActual Then
+                vueltaActual = dr.Item("Vuelta")
                 row = derivedTable.NewRow()
-                row.Item("Vuelta") = count
+                row.Item("Vuelta") = vueltaActual
                 derivedTable.Rows.Add(row)
             End If
-            tmp = dr.Item("TiempoConPit")
-            row.Item(dr.Item("Piloto")) = tmp
-            If vueltaMaxima < tmp Then
-                vueltaMaxima = tmp
+            tiempo = dr.Item("TiempoConPit")
+            row.Item(dr.Item("Piloto")) = tiempo
+            If tiempoMáximo < tiempo Then
+                tiempoMáximo = tiempo
             End If
-            If tmpMin > tmp Then
-                tmpMin = tmp
+            If tiempoMínimo > tiempo Then
+                tiempoMínimo = tiempo
             End If
         Next
 
@@ -454,8 +454,8 @@ Partial Public Class fAnalizadorDeCarreras
         'Buscar el mínimo Y máximo para adaptar el gráfico a la realidad de los datos
         ' With no lap found the bounds keep their start values, so the axis is left automatic.
         If derivedTable.Rows.Count > 0 Then
-            ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tmpMin)
-            ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(vueltaMaxima)
+            ch.ChartAreas(0).AxisY.Minimum = Math.Floor(tiempoMínimo)
+            ch.ChartAreas(0).AxisY.Maximum = Math.Ceiling(tiempoMáximo)
         End If
         ch.ChartAreas(0).AxisX.Minimum = 1
         ch.ChartAreas(0).AxisX.Maximum = numMáximoVueltas
