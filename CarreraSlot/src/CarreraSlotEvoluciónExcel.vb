@@ -210,7 +210,7 @@ Public Class CarreraSlotEvoluciónExcel
     Private Sub gráficoTabla(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, _
                             ByVal filaCom As Integer, ByVal colCom As Integer, _
                             ByVal cuantosPilotos As Integer, ByVal cuantasKedadas As Integer, _
-                            ByVal titulo As String, ByVal nGrafico As String, Optional ByVal invertirEjeX As Boolean = False, _
+                            ByVal titulo As String, ByVal nombreGrafico As String, Optional ByVal invertirEjeValores As Boolean = False, _
                             Optional ByVal desplazamiento As Integer = 0)
 
         With oSheet
@@ -237,15 +237,15 @@ Public Class CarreraSlotEvoluciónExcel
             Next i
 
             ' Reverses the value axis when asked, so in position charts 1st is drawn at the top.
-            chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).ReversePlotOrder = invertirEjeX
+            chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).ReversePlotOrder = invertirEjeValores
 
             chart.Location(Microsoft.Office.Interop.Excel.XlChartLocation.xlLocationAsObject, oSheet.Name)
 
             Dim oShp As Microsoft.Office.Interop.Excel.Shape
-            ' The shape is found by name, so nGrafico must equal the name the sheet gives the
+            ' The shape is found by name, so nombreGrafico must equal the name the sheet gives the
             ' embedded chart. The callers count "Chart 1", "Chart 2"... in creation order and
             ' raise the counter only after a chart is actually placed.
-            oShp = oSheet.Shapes.Item(nGrafico)
+            oShp = oSheet.Shapes.Item(nombreGrafico)
             ' The chart's top is two rows above the table header, at the block title's row minus
             ' one. Its bottom is the row after the last pilot.
             oShp.Top = oSheet.Rows(filaCom - 2).Top
@@ -484,13 +484,13 @@ Public Class CarreraSlotEvoluciónExcel
     ''' </summary>
     Private Function buscaVueltasDelPiloto(ByVal lVueltas As List(Of Object), ByVal piloto As String) As Double
 
-        Dim obj As Object
+        Dim par As Object
         Dim p As String
         Dim v As Double
 
-        For Each obj In lVueltas
-            p = obj(0)
-            v = obj(1)
+        For Each par In lVueltas
+            p = par(0)
+            v = par(1)
             If p.CompareTo(piloto) = 0 Then
 
                 Return v
@@ -787,13 +787,13 @@ Public Class CarreraSlotEvoluciónExcel
     ''' </summary>
     Private Function buscaDatosDelPiloto(ByVal datos As List(Of Object), ByVal piloto As String) As Object
 
-        Dim obj As Object
+        Dim par As Object
         Dim p As String
         Dim lp As Object
 
-        For Each obj In datos
-            p = obj(0)
-            lp = obj(1)
+        For Each par In datos
+            p = par(0)
+            lp = par(1)
             If p.CompareTo(piloto) = 0 Then
 
                 Return lp
@@ -808,7 +808,7 @@ Public Class CarreraSlotEvoluciónExcel
     Private Sub gráficoFila(ByVal oSheet As Microsoft.Office.Interop.Excel.Worksheet, _
                        ByVal filaCom As Integer, ByVal colCom As Integer, _
                        ByVal cuantasKedadas As Integer, ByVal titulo As String, _
-                       ByVal nGrafico As String, Optional ByVal invertirEjeX As Boolean = False)
+                       ByVal nombreGrafico As String, Optional ByVal invertirEjeValores As Boolean = False)
 
         With oSheet
 
@@ -822,18 +822,18 @@ Public Class CarreraSlotEvoluciónExcel
 
             chart = oSheet.Parent.Charts.Add
 
-            chart.ChartWizard(oRngC, ExcelGráficos.Lineas, , Microsoft.Office.Interop.Excel.XlRowCol.xlColumns, , , False, titulo)
+            chart.ChartWizard(oRngC, Microsoft.Office.Interop.Excel.XlChartType.xlLine, , Microsoft.Office.Interop.Excel.XlRowCol.xlColumns, , , False, titulo)
 
             ' En el libro me pide leyendas, en uno no
             s = chart.SeriesCollection(1)
             s.XValues = oSheet.Range(Columna(colCom) & (filaCom + 1).ToString & ":" & Columna(colCom) & (filaCom + cuantasKedadas).ToString)
 
-            chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).ReversePlotOrder = invertirEjeX
+            chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).ReversePlotOrder = invertirEjeValores
 
             chart.Location(Microsoft.Office.Interop.Excel.XlChartLocation.xlLocationAsObject, oSheet.Name)
 
             Dim oShp As Microsoft.Office.Interop.Excel.Shape
-            oShp = oSheet.Shapes.Item(nGrafico)
+            oShp = oSheet.Shapes.Item(nombreGrafico)
             oShp.Top = oSheet.Rows(filaCom).Top
             ' The chart is placed two columns right of the values, and its height runs to the row
             ' after the last day.
@@ -849,10 +849,3 @@ Public Class CarreraSlotEvoluciónExcel
 #End Region
 
 End Class
-
-''' <summary>
-''' Chart types passed as ChartWizard's Gallery; the values are Excel's.
-''' </summary>
-Public Enum ExcelGráficos
-    Lineas = 4 ' xlLine
-End Enum

@@ -55,7 +55,7 @@ Partial Public Class CarreraSlotExcel
                 ' Most laps first, and equal laps are ordered by lower time. This order sets the
                 ' position numbers and makes the first row the leader for the DIF. formula.
                 For Each corred As clCarreraSlot.logica.Detalle In
-                    carrera.detalles.OrderByDescending(Function(a) a.vueltas).ThenBy(Function(b) b.tiempo).Select(Function(f) f)
+                    carrera.detalles.OrderByDescending(Function(a) a.vueltas).ThenBy(Function(b) b.tiempo)
 
                     oSheet.Cells(fila + numFila, col) = numFila.ToString & "º"
                     oSheet.Cells(fila + numFila, col + 1) = corred.corredor.piloto
@@ -188,11 +188,11 @@ Partial Public Class CarreraSlotExcel
         Dim res
 
         If modoFinales Then
-            res = CType(k.puntuarFinalesIndividuales(competición.dameLaPuntuación(),
-                              competición.getConfig().puntosPorPole, competición.getConfig().puntosPorVRC), List(Of Object))
+            res = k.puntuarFinalesIndividuales(competición.dameLaPuntuación(),
+                              competición.getConfig().puntosPorPole, competición.getConfig().puntosPorVRC)
         Else
-            res = CType(k.puntuarFinales(competición.dameLaPuntuación(),
-                                   competición.getConfig().puntosPorPole, competición.getConfig().puntosPorVRC), List(Of Object))
+            res = k.puntuarFinales(competición.dameLaPuntuación(),
+                                   competición.getConfig().puntosPorPole, competición.getConfig().puntosPorVRC)
         End If
 
         numPuntos = res.Count
@@ -208,7 +208,7 @@ Partial Public Class CarreraSlotExcel
 
         Dim fila As Object
         Dim sumaPuntos As Object
-        Dim peksumaPuntos As String
+        Dim sufijoBonos As String
         Dim numFila As Integer = 1
         ' Each row holds the Detalle in item 0, total points in item 1 and position in item 2.
         For Each fila In res
@@ -220,24 +220,24 @@ Partial Public Class CarreraSlotExcel
             ' text. For example, 23 points with a pole bonus of 2 shows "21+2". Adding a V.R.C.
             ' bonus of 1 to 24 shows "21+2+1".
             sumaPuntos = fila(1)
-            peksumaPuntos = ""
+            sufijoBonos = ""
             If Not k.detallePole Is Nothing Then
                 If k.detallePole.corredor.piloto.CompareTo(fila(0).corredor.piloto) = 0 And
                     fila(2) <> 8889 Then
                     sumaPuntos -= competición.getConfig().puntosPorPole
                     ' A zero bonus leaves the total unchanged and appends nothing.
-                    peksumaPuntos &= IIf(competición.getConfig().puntosPorPole > 0, "+" & competición.getConfig().puntosPorPole.ToString, "")
+                    sufijoBonos &= IIf(competición.getConfig().puntosPorPole > 0, "+" & competición.getConfig().puntosPorPole.ToString, "")
                 End If
             End If
             If Not k.detalleVRKedada Is Nothing Then
                 If k.detalleVRKedada.corredor.piloto.CompareTo(fila(0).corredor.piloto) = 0 And
                     fila(2) <> 8889 Then
                     sumaPuntos -= competición.getConfig().puntosPorVRC
-                    peksumaPuntos &= IIf(competición.getConfig().puntosPorVRC > 0, "+" & competición.getConfig().puntosPorVRC.ToString, "")
+                    sufijoBonos &= IIf(competición.getConfig().puntosPorVRC > 0, "+" & competición.getConfig().puntosPorVRC.ToString, "")
                 End If
             End If
 
-            oSheet.Cells(fPunB + numFila, colPun + 2) = sumaPuntos.ToString & peksumaPuntos
+            oSheet.Cells(fPunB + numFila, colPun + 2) = sumaPuntos.ToString & sufijoBonos
             ' The cell holds text, so right alignment keeps it lined up like numbers.
             oSheet.Cells(fPunB + numFila, colPun + 2).HorizontalAlignment = Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignRight
             numFila += 1
@@ -258,43 +258,43 @@ Partial Public Class CarreraSlotExcel
         If k.detallePole Is Nothing And k.detalleCarrera Is Nothing And k.detalleVRKedada Is Nothing Then _
             Exit Sub
 
-        Dim fVRC As Integer                      'FILA GANADORES ETC
+        Dim filaGan As Integer                      'FILA GANADORES ETC
         Dim colGan As Integer
         Dim cuantosCorredores As Integer = k.corredores.Count
         ' This assumes the points block has one row per driver, followed by a blank row.
-        fVRC = 4 + cuantosPilotosEnPole + IIf(cuantosPilotosEnPole > 0, 2, 0) +
+        filaGan = 4 + cuantosPilotosEnPole + IIf(cuantosPilotosEnPole > 0, 2, 0) +
                 cuantosCorredores + 2
         colGan = 2
 
 
-        coloresDatos(3, fVRC, oSheet, Columna(colGan + 1), Columna(colGan + 2))
+        coloresDatos(3, filaGan, oSheet, Columna(colGan + 1), Columna(colGan + 2))
 
-        bordesMarco(oSheet, Columna(colGan) & fVRC.ToString & ":" & Columna(colGan) & (fVRC + 2).ToString,
-                    Columna(colGan + 1) & fVRC.ToString & ":" & Columna(colGan + 2) &
-                    (fVRC + 2).ToString)
+        bordesMarco(oSheet, Columna(colGan) & filaGan.ToString & ":" & Columna(colGan) & (filaGan + 2).ToString,
+                    Columna(colGan + 1) & filaGan.ToString & ":" & Columna(colGan + 2) &
+                    (filaGan + 2).ToString)
 
 
-        oSheet.Cells(fVRC, colGan) = "POLE"
-        oSheet.Cells(fVRC + 1, colGan) = "VICTORIA"
-        oSheet.Cells(fVRC + 2, colGan) = "V.R.C."
+        oSheet.Cells(filaGan, colGan) = "POLE"
+        oSheet.Cells(filaGan + 1, colGan) = "VICTORIA"
+        oSheet.Cells(filaGan + 2, colGan) = "V.R.C."
         If Not k.detallePole Is Nothing Then
-            oSheet.Cells(fVRC, colGan + 1) = k.detallePole.corredor.piloto
-            oSheet.Cells(fVRC, colGan + 2) = k.detallePole.tiempo
-            oSheet.Cells(fVRC, colGan + 2).NumberFormat = "0.00"
+            oSheet.Cells(filaGan, colGan + 1) = k.detallePole.corredor.piloto
+            oSheet.Cells(filaGan, colGan + 2) = k.detallePole.tiempo
+            oSheet.Cells(filaGan, colGan + 2).NumberFormat = "0.00"
         Else
-            oSheet.Cells(fVRC, colGan + 1) = ""
+            oSheet.Cells(filaGan, colGan + 1) = ""
         End If
         If Not k.detalleCarrera Is Nothing Then
-            oSheet.Cells(fVRC + 1, colGan + 1) = k.detalleCarrera.corredor.piloto
+            oSheet.Cells(filaGan + 1, colGan + 1) = k.detalleCarrera.corredor.piloto
         Else
-            oSheet.Cells(fVRC + 1, colGan + 1) = ""
+            oSheet.Cells(filaGan + 1, colGan + 1) = ""
         End If
         If Not k.detalleVRKedada Is Nothing Then
-            oSheet.Cells(fVRC + 2, colGan + 1) = k.detalleVRKedada.corredor.piloto
-            oSheet.Cells(fVRC + 2, colGan + 2) = k.detalleVRKedada.tiempo
-            oSheet.Cells(fVRC + 2, colGan + 2).NumberFormat = "0.00"
+            oSheet.Cells(filaGan + 2, colGan + 1) = k.detalleVRKedada.corredor.piloto
+            oSheet.Cells(filaGan + 2, colGan + 2) = k.detalleVRKedada.tiempo
+            oSheet.Cells(filaGan + 2, colGan + 2).NumberFormat = "0.00"
         Else
-            oSheet.Cells(fVRC + 2, colGan + 1) = ""
+            oSheet.Cells(filaGan + 2, colGan + 1) = ""
         End If
     End Sub
 

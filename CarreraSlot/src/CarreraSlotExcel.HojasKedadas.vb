@@ -78,10 +78,10 @@ Partial Public Class CarreraSlotExcel
             ' Leaves Excel under the user's control so it stays open after this method returns.
             excelApp.UserControl = True
         Catch ex As Exception
-            Dim ms As String = ""
+            Dim mensajeExtra As String = ""
             ' The inner message is appended with no separator.
-            If ex.InnerException IsNot Nothing Then ms = ex.InnerException.Message
-            MessageBox.Show(ex.Message & ms, "ERROR")
+            If ex.InnerException IsNot Nothing Then mensajeExtra = ex.InnerException.Message
+            MessageBox.Show(ex.Message & mensajeExtra, "ERROR")
         End Try
 
     End Sub

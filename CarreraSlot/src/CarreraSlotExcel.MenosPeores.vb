@@ -46,14 +46,14 @@ Partial Public Class CarreraSlotExcel
     ''' "AA", 53 gives "BA". Only one prefix letter is built, so it holds for 1 to 702 ("ZZ").
     ''' </summary>
     Private Shared Function Columna(ByVal c As Integer) As String
-        Dim restoLetra As String = ""
+        Dim letraPrefijo As String = ""
         c = c - 1
         Dim residuo = c Mod 26
         Dim cociente = c \ 26
         If cociente > 0 Then
-            restoLetra = Chr(Asc("A") + cociente - 1)
+            letraPrefijo = Chr(Asc("A") + cociente - 1)
         End If
-        Return restoLetra & Chr(Asc("A") + residuo)
+        Return letraPrefijo & Chr(Asc("A") + residuo)
     End Function
     Private Sub mostrarTablaVueltas(ByVal oSheet As Excel.Worksheet, ByVal filaCom As Integer, ByVal colCom As Integer)
         Dim i As Integer
@@ -187,7 +187,6 @@ Partial Public Class CarreraSlotExcel
     ''' Returns 0 when the pilot is not in the list; the first matching entry wins.
     ''' </summary>
     Private Function buscaVueltasDelPiloto(ByVal lVueltas As List(Of Object), ByVal piloto As String) As Double
-        Dim numVueltas As Integer = 0
         Dim p As String
         Dim v As Double
         For Each Tuplap In lVueltas
@@ -197,7 +196,7 @@ Partial Public Class CarreraSlotExcel
                 Return v
             End If
         Next
-        Return numVueltas
+        Return 0
     End Function
 
     ' si antes hay menos de 5 kedadas, no aplica los peores resultados, pués habrá que repetir carreras

@@ -39,11 +39,11 @@ Partial Public Class CarreraSlotExcel
             j += 1
         Next
         K = colCom + 1
-        Dim nika As Integer = 1
+        Dim nDias As Integer = 1
         Dim vueltInc As Double
         Dim pil As String
         For Each nK In competición.dias
-            Dim lk As List(Of Object) = competición.listaDetallePorCantidadVueltasResistencia(nika)
+            Dim lk As List(Of Object) = competición.listaDetallePorCantidadVueltasResistencia(nDias)
             For j = 1 To nPilotos
                 ' Names are read back from the sheet so the laps line up with the row order
                 ' written above.
@@ -53,7 +53,7 @@ Partial Public Class CarreraSlotExcel
                 oSheet.Cells(filaCom + j, K).NumberFormat = "0.0"
             Next
             K += 1
-            nika += 1
+            nDias += 1
         Next
         ' Points come only from the first day, scored against the whole competition.
         nK = competición.dias(0)
@@ -100,7 +100,7 @@ Partial Public Class CarreraSlotExcel
     Private Function buscaVueltDelPiloto(ByVal lPuntos As List(Of Object), ByVal piloto As String) As Double
         Dim pil As CorreCon
         For Each detC As Object In lPuntos
-            pil = CType(detC, Object)(0).corredor
+            pil = detC(0).corredor
             'Lo ponemos así para que los corredores visitantes 
             'que van en el campeonato deje el nombre de la escudería
             If pil.piloto.CompareTo(piloto) = 0 Then
@@ -115,7 +115,7 @@ Partial Public Class CarreraSlotExcel
         Dim nK As Kedada
         ' modoFinales is a field that the loop overwrites per day from lkO. Its starting value
         ' is kept here and restored after the loop.
-        Dim fIF As Boolean = modoFinales
+        Dim modoFinalesInicial As Boolean = modoFinales
         Dim numMangas As Integer = competición.nKedadas
         Dim lPuntos As List(Of Object)
 
@@ -143,10 +143,10 @@ Partial Public Class CarreraSlotExcel
             j += 1
         Next
         K = colCom + 1
-        Dim guardarKedada As List(Of Integer) = Nothing
+        Dim puntuación As List(Of Integer) = Nothing
         Dim puntoPorPole As Integer = 0
         Dim puntosPorVRK As Integer
-        Dim modoI As Integer = 0
+        Dim posKedada As Integer = 0
         Dim modoR As Boolean = False
         For Each nK In competición.dias
             If Not lkO Is Nothing Then
@@ -155,13 +155,13 @@ Partial Public Class CarreraSlotExcel
                 If mcSoloResumen Then GoTo sigui
                 ' lkO must hold one entry per day in the same order as competición.dias, and
                 ' element 2 of each entry supplies that day's scoring settings.
-                guardarKedada = lkO(modoI)(2).dameLaPuntuación()
-                puntoPorPole = lkO(modoI)(2).getConfig.puntosPorPole
-                puntosPorVRK = lkO(modoI)(2).getConfig.puntosPorVRC
-                modoFinales = lkO(modoI)(2).modoFinales
-                modoR = lkO(modoI)(2).modoResitenciaDiscont
+                puntuación = lkO(posKedada)(2).dameLaPuntuación()
+                puntoPorPole = lkO(posKedada)(2).getConfig.puntosPorPole
+                puntosPorVRK = lkO(posKedada)(2).getConfig.puntosPorVRC
+                modoFinales = lkO(posKedada)(2).modoFinales
+                modoR = lkO(posKedada)(2).modoResitenciaDiscont
             Else
-                guardarKedada = competición.dameLaPuntuación()
+                puntuación = competición.dameLaPuntuación()
                 puntoPorPole = competición.getConfig.puntosPorPole
                 puntosPorVRK = competición.getConfig.puntosPorVRC
             End If
@@ -169,14 +169,14 @@ sigui:
             ' The order matters: finals mode wins over endurance mode, which wins over
             ' summary-only mode.
             If modoFinales Then
-                lPuntos = nK.puntuarFinalesIndividuales(guardarKedada, puntoPorPole, puntosPorVRK)
+                lPuntos = nK.puntuarFinalesIndividuales(puntuación, puntoPorPole, puntosPorVRK)
             ElseIf modoR Then
-                ' modoR is only set to True when lkO is given, so lkO(modoI) exists here.
-                lPuntos = nK.puntuarResistencia(lkO(modoI)(2))
+                ' modoR is only set to True when lkO is given, so lkO(posKedada) exists here.
+                lPuntos = nK.puntuarResistencia(lkO(posKedada)(2))
             ElseIf mcSoloResumen Then
                 lPuntos = nK.noPuntuarResumenes
             Else
-                lPuntos = nK.puntuarFinales(guardarKedada, puntoPorPole, puntosPorVRK)
+                lPuntos = nK.puntuarFinales(puntuación, puntoPorPole, puntosPorVRK)
             End If
             For j = 1 To nPilotos
                 If nK.anulada Then
@@ -188,15 +188,14 @@ sigui:
                     If Not nK.detalleCarrera Is Nothing Or modoFinales Then
                         Dim piloto As String
                         piloto = oSheet.Cells(filaCom + j, colCom).Value
-                        Dim Puntos As Object = buscaPuntosDelPiloto(lPuntos, piloto)
-                        oSheet.Cells(filaCom + j, K) = Puntos
+                        oSheet.Cells(filaCom + j, K) = buscaPuntosDelPiloto(lPuntos, piloto)
                     End If
                 End If
             Next
             K += 1
-            modoI += 1
+            posKedada += 1
         Next
-        modoFinales = fIF
+        modoFinales = modoFinalesInicial
         Dim lClasProMK As List(Of Object)
         If modoFinales Then
             K = colCom + numMangas + 3
@@ -236,32 +235,32 @@ sigui:
                     Columna(colCom - 1) & (filaCom + 1).ToString & ":" & Columna(colCom + numMangas + 2) & (filaCom + nPilotos).ToString)
         nPilotos = competición.nPilotos
         K = colCom + 1
-        Dim rC As String
+        Dim pilotoFila As String
         Dim color As Integer
         For Each nK In competición.dias
             If Not nK.detalleCarrera Is Nothing And Not nK.anulada Then
                 For j = 1 To nPilotos
                     ' Rows were moved by the sorts, so each driver's name is read again from
                     ' its current row.
-                    rC = oSheet.Cells(filaCom + j, colCom).Value
+                    pilotoFila = oSheet.Cells(filaCom + j, colCom).Value
                     color = 0
                     If Not nK.detallePole Is Nothing Then
-                        If nK.detallePole.corredor.piloto.CompareTo(rC) = 0 Then
-                            If nK.detalleCarrera.corredor.piloto.CompareTo(rC) = 0 Then
+                        If nK.detallePole.corredor.piloto.CompareTo(pilotoFila) = 0 Then
+                            If nK.detalleCarrera.corredor.piloto.CompareTo(pilotoFila) = 0 Then
                                 color = colorE.victoriaYSuperPole
                             Else
                                 color = colorE.superPole
                             End If
-                        ElseIf nK.detalleCarrera.corredor.piloto.CompareTo(rC) = 0 Then
+                        ElseIf nK.detalleCarrera.corredor.piloto.CompareTo(pilotoFila) = 0 Then
                             color = colorE.victoria
                         End If
-                    ElseIf nK.detalleCarrera.corredor.piloto.CompareTo(rC) = 0 Then
+                    ElseIf nK.detalleCarrera.corredor.piloto.CompareTo(pilotoFila) = 0 Then
                         color = colorE.victoria
                     End If
                     ' Checked last so a gran chelem overrides victory and pole colours. The
                     ' full priority is gran chelem, then victory plus pole, then pole, then
                     ' victory.
-                    If nK.granChelem = rC Then
+                    If nK.granChelem = pilotoFila Then
                         color = colorE.granChelem()
                     End If
                     If color <> 0 Then

@@ -103,20 +103,20 @@ Partial Public Class CarreraSlotExcel
         cabecera.Font.Bold = True
         cabecera.Font.Size = 10
         cabecera.Interior.Color = colorE.resaltado
-        cabecera.Borders.LineStyle = 1 ' xlContinuous
-        cabecera.Borders.Weight = 2
-        ' Inner borders are continuous and thin (weight 2). BorderAround(1, 4) draws a thick
+        cabecera.Borders.LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous
+        cabecera.Borders.Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+        ' Inner borders are continuous and thin. BorderAround draws a thick
         ' outline around the whole range.
-        cabecera.BorderAround(1, 4)
+        cabecera.BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThick)
         cabecera = Nothing
 
         Dim xr As Microsoft.Office.Interop.Excel.Range
         xr = oSheet.Range(sDat)
         xr.Font.Bold = True
         xr.Font.Size = 10
-        xr.Borders.LineStyle = 1 ' xlContinuous
-        xr.Borders.Weight = 2
-        xr.BorderAround(1, 4)
+        xr.Borders.LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous
+        xr.Borders.Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+        xr.BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThick)
         xr = Nothing
 
     End Sub
@@ -169,7 +169,7 @@ Partial Public Class CarreraSlotExcel
             .Font.Bold = True
             .HorizontalAlignment = -4108 ' xlCenter
             .Interior.Color = colorE.resaltado
-            .BorderAround(1, 4)
+            .BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThick)
         End With
 
         oSheet.Cells(filaCom + 1, colCom + 5).Interior.Color = colorE.victoria
@@ -200,8 +200,8 @@ Partial Public Class CarreraSlotExcel
             oSheet.Range(Columna(colCom + 6) & (filaCom + 3).ToString & ":" & Columna(colCom + 9) & (filaCom + 3).ToString).Merge()
 
             xRange = oSheet.Range(Columna(colCom + 5) & (filaCom - 1).ToString & ":" & Columna(colCom + 5) & (filaCom + 3).ToString)
-            xRange.Borders.LineStyle = 1
-            xRange.Borders.Weight = 2
+            xRange.Borders.LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous
+            xRange.Borders.Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
         End If
 
         Dim lResultado As List(Of Object) = competición.listaVictorias
@@ -217,7 +217,7 @@ Partial Public Class CarreraSlotExcel
         ' The 2 sorts descending by the second column (the count in x(1)), so the most wins come
         ' first. Only the data rows are sorted, from filaCom to the last one, not the merged title.
         xRange = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 2) & (filaCom + numVictorias - 1).ToString)
-        xRange.Sort(xRange.Columns(2), 2)
+        xRange.Sort(xRange.Columns(2), Microsoft.Office.Interop.Excel.XlSortOrder.xlDescending)
 
         coloresDatos(numVictorias, filaCom, oSheet, Columna(colCom), Columna(colCom + 2))
         ' marco y fondos
@@ -255,7 +255,7 @@ Partial Public Class CarreraSlotExcel
             .Font.Bold = True
             .HorizontalAlignment = -4108 ' xlCenter
             .Interior.Color = colorE.resaltado
-            .BorderAround(1, 4)
+            .BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThick)
         End With
 
         Dim numFilas As Integer = lResultado.Count
@@ -268,7 +268,7 @@ Partial Public Class CarreraSlotExcel
 
         ' Only the data rows are sorted, descending by the count.
         Dim xRange As Microsoft.Office.Interop.Excel.Range = oSheet.Range(Columna(colCom + 1) & filaCom.ToString & ":" & Columna(colCom + 2) & (filaCom + numFilas - 1).ToString)
-        xRange.Sort(xRange.Columns(2), 2)
+        xRange.Sort(xRange.Columns(2), Microsoft.Office.Interop.Excel.XlSortOrder.xlDescending)
 
         coloresDatos(numFilas, filaCom, oSheet, Columna(colCom), Columna(colCom + 2))
         bordesMarco(oSheet, Columna(colCom) & (filaCom - 1).ToString & ":" & Columna(colCom + 2) & (filaCom - 1).ToString,

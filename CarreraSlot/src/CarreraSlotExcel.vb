@@ -241,14 +241,12 @@ Partial Public Class CarreraSlotExcel
                 ' Annulled events and cells that are already non-numeric are left untouched.
                 If competición.dias(col - colCompFCkedadas).anulada = False AndAlso IsNumeric(oSheet.Cells(fila, col).Value) Then
                     'si no ha sido anulada comprobar si ha menos peores estos
-                    Dim objKedada, objCompeti As Object, kedadaMeta As Kedada, compeCascada As Competicion
+                    Dim kedadaMeta As Kedada, compeCascada As Competicion
 
                     Dim posKedada As Integer = col - colCompFCkedadas
 
-                    objKedada = lkO(posKedada)(0)
-                    objCompeti = lkO(posKedada)(2)
-                    kedadaMeta = objKedada
-                    compeCascada = objCompeti
+                    kedadaMeta = lkO(posKedada)(0)
+                    compeCascada = lkO(posKedada)(2)
 
                     'comprobamos ahora si la kedada tiene menosPeores.... si no es así salimos pues hemos terminado....
                     If compeCascada.modoResitenciaDiscont Then
@@ -294,7 +292,7 @@ Partial Public Class CarreraSlotExcel
 
 
         'Ponemos los colores a las Kedadas
-        Dim filaC1, filaF1 As Integer, letra, piloto As String, PoleV As Integer, kedadaDia As Kedada
+        Dim filaC1, filaF1 As Integer, letra, piloto As String, colorCelda As Integer, kedadaDia As Kedada
         ' Pilot names are read back from the rows as they stand after the sort, so the
         ' highlights follow the reordered rows.
         For Each kedadaDia In competición.dias
@@ -302,26 +300,26 @@ Partial Public Class CarreraSlotExcel
                 For filaC1 = 1 To nPilotos
                     piloto = oSheet.Cells(filaCom + filaC1, colCom).Value
 
-                    PoleV = 0
+                    colorCelda = 0
                     If kedadaDia.detallePole IsNot Nothing Then
                         If kedadaDia.detallePole.corredor.piloto.CompareTo(piloto) = 0 Then
                             'es piloto en pole
                             If kedadaDia.detalleCarrera.corredor.piloto.CompareTo(piloto) = 0 Then
                                 'es piloto en la VICTORIA
-                                PoleV = colorE.victoriaYSuperPole
+                                colorCelda = colorE.victoriaYSuperPole
                             Else
-                                PoleV = colorE.superPole
+                                colorCelda = colorE.superPole
                             End If
                         Else
                             If kedadaDia.detalleCarrera.corredor.piloto.CompareTo(piloto) = 0 Then
                                 'es piloto en la VICTORIA
-                                PoleV = colorE.victoria
+                                colorCelda = colorE.victoria
                             End If
                         End If
                     Else
                         If kedadaDia.detalleCarrera.corredor.piloto.CompareTo(piloto) = 0 Then
                             'es piloto en la VICTORIA
-                            PoleV = colorE.victoria
+                            colorCelda = colorE.victoria
                         End If
                     End If
 
@@ -329,14 +327,14 @@ Partial Public Class CarreraSlotExcel
                     ' colour.
                     If kedadaDia.granChelem() = piloto Then
                         'es gran chelem
-                        PoleV = colorE.granChelem
+                        colorCelda = colorE.granChelem
                     End If
 
                     ' 0 means no highlight. A ColoresExcel colour equal to 0 would therefore
                     ' never be painted here.
-                    If PoleV <> 0 Then
+                    If colorCelda <> 0 Then
                         'poner color
-                        oSheet.Cells(filaCom + filaC1, colCompFCkedadas).interior.Color = PoleV
+                        oSheet.Cells(filaCom + filaC1, colCompFCkedadas).interior.Color = colorCelda
                     End If
                 Next
                 'FIN DE ENCONTRAR VICTORIAS O POLES
