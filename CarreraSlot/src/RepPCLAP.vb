@@ -84,17 +84,17 @@ Public Class RepPCLAP
             Dim carril As Integer = r("LaneID")
 
             Dim i As Integer = 1
-            Dim noEsta As Boolean = False
+            Dim yaEsta As Boolean = False
             For Each fila As DataGridViewRow In dbgRep.Rows
                 If fila.Cells("cPiloto").Value = piloto Then
-                    noEsta = True
+                    yaEsta = True
                     Exit For
                 Else
                     i += 1
                 End If
             Next
 
-            If Not noEsta Then
+            If Not yaEsta Then
                 ' Ten values for twelve columns: cPitStopTime and cVueltasConSAGSinEntrar start
                 ' empty, which converts to 0 when read in cadaVez.
                 dbgRep.Rows.Add(dbgRep.Rows.Count + 1, My.Resources.negro, piloto, "0", "", "", "", "0", "100", carril)
@@ -159,14 +159,14 @@ Public Class RepPCLAP
     ''' <summary>
     ''' Example: 3725.5 gives "1:02:05.500". A whole number of seconds omits the fraction.
     ''' </summary>
-    Private Function transformarSegundos(ByVal num As Double)
+    Private Function transformarSegundos(ByVal totalSegundos As Double)
 
-        Dim mil As Integer = (num - Math.Truncate(num)) * 1000
-        num = Math.Truncate(num)
+        Dim mil As Integer = (totalSegundos - Math.Truncate(totalSegundos)) * 1000
+        totalSegundos = Math.Truncate(totalSegundos)
 
-        Dim horas As Integer = Math.Floor(num / 3600)
-        Dim minutos As Integer = Math.Floor((num - (horas * 3600)) / 60)
-        Dim segundos As Integer = num - ((horas * 3600) + (minutos * 60))
+        Dim horas As Integer = Math.Floor(totalSegundos / 3600)
+        Dim minutos As Integer = Math.Floor((totalSegundos - (horas * 3600)) / 60)
+        Dim segundos As Integer = totalSegundos - ((horas * 3600) + (minutos * 60))
 
         Return Trim(horas) & ":" & Format(minutos, "00") & ":" & Format(segundos, "00") & IIf(mil > 0, "." & Format(mil, "000"), "")
     End Function
@@ -315,12 +315,12 @@ Public Class RepPCLAP
                         Next
                     End If
 
-                    Dim flag As Boolean
+                    Dim nuevaVueltaRápida As Boolean
                     If tiempoLap < vrapida Then
                         vrapida = tiempoLap
-                        flag = True
+                        nuevaVueltaRápida = True
                     Else
-                        flag = False
+                        nuevaVueltaRápida = False
                     End If
 
 
@@ -335,7 +335,7 @@ Public Class RepPCLAP
                     dbgRep.Rows(posicion - 1).Cells("cVuelta").Value = vuelta
                     dbgRep.Rows(posicion - 1).Cells("cTiempoVuelta").Value = Format(tiempoLap, "00.00")
                     dbgRep.Rows(posicion - 1).Cells("cVR").Value = Format(vrapida, "00.00")
-                    If flag Then
+                    If nuevaVueltaRápida Then
                         dbgRep.Rows(posicion - 1).Cells("cVR").Style.ForeColor = Color.Pink
                     Else
                         dbgRep.Rows(posicion - 1).Cells("cVR").Style.ForeColor = Color.Red
@@ -590,9 +590,9 @@ Public Class RepPCLAP
         End If
 
         Dim valor As Integer = BarraTiempo.Value
-        Dim primerpantallazo As Integer = pantallazos(pantallazos.Count - 1)(0)
+        Dim tiempoÚltimoPantallazo As Integer = pantallazos(pantallazos.Count - 1)(0)
 
-        If valor > primerpantallazo Then
+        If valor > tiempoÚltimoPantallazo Then
             Exit Sub
         End If
 
@@ -603,11 +603,11 @@ Public Class RepPCLAP
     ''' Setting tiempo lets Play resume from here, replaying snapshots until it reaches the recorded
     ''' edge.
     ''' </summary>
-    Private Sub cambiarLaPantallaPorScroll(ByVal t As Integer)
-        tiempo = t
-        SetTiempo(transformarSegundos(t))
+    Private Sub cambiarLaPantallaPorScroll(ByVal segundo As Integer)
+        tiempo = segundo
+        SetTiempo(transformarSegundos(segundo))
 
-        Dim pantallazo As Object = buscaPantallazo(t)
+        Dim pantallazo As Object = buscaPantallazo(segundo)
         If pantallazo IsNot Nothing Then
             ponerFilasEnLaPantalla(pantallazo(1))
         End If

@@ -11,7 +11,7 @@ Public Class fExportPCLAP
                    Optional ByVal combinaciónPulsada As String = "")
 
         Dim i As Integer
-        Dim corredoresIncorrectos As New List(Of String)
+        Dim dorsalesUsados As New List(Of String)
         Dim d As Detalle
 
         ' Llamada necesaria para el diseñador.
@@ -31,12 +31,12 @@ Public Class fExportPCLAP
             If d.corredor.piloto.CompareTo("NOPILOTO") <> 0 Then
                 lbPiloto.Items.Add(d.corredor.piloto)
                 If d.corredor.dorsal <> 0 Then
-                    If corredoresIncorrectos.Contains(d.corredor.dorsal) Then
+                    If dorsalesUsados.Contains(d.corredor.dorsal) Then
                         bExportar.Enabled = False
                         bExportar.Text &= d.corredor.dorsal & " "
                     End If
                     Me.tbCarril.Text &= d.corredor.dorsal.ToString() & vbCrLf
-                    corredoresIncorrectos.Add(d.corredor.dorsal)
+                    dorsalesUsados.Add(d.corredor.dorsal)
                 Else
                     ' Dorsal 0 falls back to the 1-based position among all detalles, NOPILOTO
                     ' included, so the third entry gets 3.
@@ -65,7 +65,7 @@ Public Class fExportPCLAP
         Dim dato As String
         Dim d As Detalle
         Dim pares As New List(Of Object)
-        Dim pares2 As IEnumerable(Of Object)
+        Dim paresOrdenados As IEnumerable(Of Object)
         Dim carriles() As String
 
         carriles = Me.tbCarril.Lines
@@ -77,12 +77,12 @@ Public Class fExportPCLAP
                 pares.Add({d, Convert.ToInt32(carriles(i))})
                 i += 1
             Next
-            pares2 = From pos In (From p In pares Order By p(1)) Select pos
+            paresOrdenados = From p In pares Order By p(1)
 
             sw = New System.IO.StreamWriter(ruta)
 
             sw.WriteLine("Segment" & vbTab & "Piste" & vbTab & "Pilote" & vbTab & "Team" & vbTab & "car" & vbTab & "endlap" & vbTab & "fuel" & vbTab & "fuelmax")
-            For Each x In pares2
+            For Each x In paresOrdenados
                 d = x(0)
                 i = x(1)
                 ' Segment is always 1, endlap 0, fuelmax 100 and team (none).

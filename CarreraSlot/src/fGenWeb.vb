@@ -27,7 +27,7 @@ Public Class fGenWeb
     End Sub
 
     ' Coloco las carreras en orden inverso para que aparezcan en primer lugar las más recientes
-    Private Sub bOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bGenerar.Click
+    Private Sub bGenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bGenerar.Click
         Dim salida As StreamWriter = Nothing
         Dim carpetaAnterior As String = Nothing
         Dim dirCreado As DirectoryInfo
@@ -89,7 +89,7 @@ Public Class fGenWeb
                              ByVal dirCreado As DirectoryInfo)
         Dim línea As String
         ' Types 1 and 2 open a spoiler block here that stays open while the charts are written.
-        ' The closing at 279 must stay in step with it.
+        ' The closing after salvarGráficos must stay in step with it.
         If tipoGenerador = 1 Or tipoGenerador = 2 Then
             línea = "<div class=""spoiler"">" & vbCrLf
             línea = línea & "   <input type=""checkbox"" onclick=""showSpoiler(this);"" /> <b>" & carrera.nombre & "</b>" & vbCrLf
@@ -155,7 +155,7 @@ Public Class fGenWeb
     Private Sub salvarGráficos(ByVal c As clCarreraSlot.logica.Carrera, _
                      ByVal directorio As String, ByVal carpetaRelativa As String, ByVal salida As StreamWriter)
         Dim frm As fAnalizadorDeCarreras
-        Dim comando As String = Nothing
+        Dim nombreArchivo As String = Nothing
         ' The working directory is now the day's folder; a relative database path (as "Localizar"
         ' stores it) is taken from the folder above, the working directory it was made for.
         Dim rutaPCLAP As String = Path.Combine(Path.GetDirectoryName(directorio), competición.getConfig().rutaPCLAP)
@@ -171,36 +171,36 @@ Public Class fGenWeb
                 ' driver of the race; Mono makes the first row current again whenever the data set
                 ' changes, so it is undone before each chart.
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.posiciones()
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.posiciones()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 ' The same check runs with two thresholds, giving two separate charts. CDbl uses the
                 ' current culture, so the default "12,5" needs a comma decimal separator.
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.demasiadoRápidas(CDbl(tbImposible.Text))
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.demasiadoRápidas(CDbl(tbImposible.Text))
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.demasiadoRápidas(CDbl(tbMuyBueno.Text))
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.demasiadoRápidas(CDbl(tbMuyBueno.Text))
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.vueltasRápidas()
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.vueltasRápidas()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.noContadas(CDbl(tbMuyLento.Text))
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.noContadas(CDbl(tbMuyLento.Text))
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.tiemposSinPit()
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.tiemposSinPit()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.tiemposConPit()
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.tiemposConPit()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.fuel()
-                salida.WriteLine(HtmlGráfico(carpetaRelativa, comando))
+                nombreArchivo = frm.fuel()
+                salida.WriteLine(HtmlGráfico(carpetaRelativa, nombreArchivo))
                 ' This returns the base name of the XML file. The grid's div id and its XML path are
                 ' both built from it.
                 frm.dbgDetalles.CurrentCell = Nothing
-                comando = frm.datosCarreraXml(CDbl(tbImposible.Text))
-                salida.WriteLine(HtmlDatos(carpetaRelativa, comando))
+                nombreArchivo = frm.datosCarreraXml(CDbl(tbImposible.Text))
+                salida.WriteLine(HtmlDatos(carpetaRelativa, nombreArchivo))
             Finally
                 frm.Close()
             End Try
@@ -324,7 +324,7 @@ Public Class fGenWeb
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbGenerador.TextChanged
+    Private Sub tbGenerador_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbGenerador.TextChanged
         ' Only exact "1", "2" or "3" are accepted. Otherwise tipoGenerador keeps its last valid
         ' value while the error is shown.
         If tbGenerador.Text = "1" Or tbGenerador.Text = "2" Or tbGenerador.Text = "3" Then

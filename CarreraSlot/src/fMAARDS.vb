@@ -43,7 +43,7 @@ Public Class fMAARDS
             Dim fecha As Date
             Dim idRace As Integer = 0
 
-            Dim vueltas As Double
+            Dim tiempoVRC As Double
             Dim piloto As String
             Dim vueltasCompletadas As Integer
             Using reader As New IO.StreamReader(rutaMAARDS)
@@ -55,7 +55,7 @@ Public Class fMAARDS
                     piloto = registro(2)
                     vueltasCompletadas = CInt(registro(6))
                     ' Hundredths to units, so 12345 becomes 123.45.
-                    vueltas = CDbl(registro(8)) / 100.0
+                    tiempoVRC = CDbl(registro(8)) / 100.0
 
                     ' A new race starts whenever date and time differ from the previous line. The
                     ' empty starting value makes the first line race 1, and a repeat that is not
@@ -71,7 +71,7 @@ Public Class fMAARDS
                         dvCarreras.Rows.InsertAt(row, 0)
                     End If
                     ' Completed laps go into Vueltas and the scaled value into VRC.
-                    dvDetalles.Rows.Add(idRace, piloto, vueltasCompletadas, vueltas)
+                    dvDetalles.Rows.Add(idRace, piloto, vueltasCompletadas, tiempoVRC)
                     line = reader.ReadLine()
                 End While
             End Using

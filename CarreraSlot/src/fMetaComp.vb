@@ -262,7 +262,7 @@ Public Class fMetaComp
         borrarCompetición()
     End Sub
 
-    Private Sub bBajarPiloto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bBajarCompetición.Click
+    Private Sub bBajarCompetición_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bBajarCompetición.Click
         bajarCompetición()
     End Sub
 
@@ -283,7 +283,7 @@ Public Class fMetaComp
         End If
     End Sub
 
-    Private Sub bSubirPiloto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bSubirCompetición.Click
+    Private Sub bSubirCompetición_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bSubirCompetición.Click
         subirCompetición()
     End Sub
 

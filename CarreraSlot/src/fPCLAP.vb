@@ -1,8 +1,6 @@
 Imports System.Data.OleDb
 Imports clCarreraSlot.logica
 Imports clCarreraSlot
-Imports clCarreraSlot.io
-Imports clCarreraSlot.gui
 
 
 Public Partial Class fPCLAP
@@ -120,7 +118,7 @@ Public Partial Class fPCLAP
     Private Function ImportarLosDatos(ByVal deshacer As Boolean) As Boolean
         Dim promedio As Double
         Dim penalizacion, cantidad As Integer
-        Dim tmpPil, tmpRace As String
+        Dim tmpPil, líderEnBD As String
         Dim importado As Boolean
 		
         promedio = 0.0
@@ -162,8 +160,8 @@ Public Partial Class fPCLAP
                 ' Once a leader is recorded, later rows skip the lookup. The database is asked by
                 ' the driver's name there; the race records the (possibly renamed) tmpPil.
                 If Me.carreraAImportar.lideroTodasLasVueltas = "" Then
-                    tmpRace = Me.pilotoQueLideroTodasLasVueltas(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value))
-                    Me.carreraAImportar.lideroTodasLasVueltas = IIf(tmpRace = "", "", tmpPil)
+                    líderEnBD = Me.pilotoQueLideroTodasLasVueltas(renglon.Cells(0).Value(), CStr(renglon.Cells(1).Value))
+                    Me.carreraAImportar.lideroTodasLasVueltas = IIf(líderEnBD = "", "", tmpPil)
                 End If
                 cantidad += 1
             Next
@@ -189,9 +187,9 @@ Public Partial Class fPCLAP
     ''' </summary>
     Private Function obtenerGasolinaDe(ByVal Race As String, ByVal piloto As String, ByVal vueltas As Integer) As Double
         Dim gasolina As Double
-        Dim renglon As String
-        renglon = "SELECT FuelLeft FROM RaceHistoryLap WHERE RaceID = ? AND DriverID = ? AND Lap = ? ;"
-        comando.CommandText = renglon
+        Dim consulta As String
+        consulta = "SELECT FuelLeft FROM RaceHistoryLap WHERE RaceID = ? AND DriverID = ? AND Lap = ? ;"
+        comando.CommandText = consulta
         comando.Parameters.Clear()
         ' OLE DB binds ? parameters by position, so the AddWithValue order must match the order in
         ' the query.
@@ -207,10 +205,10 @@ Public Partial Class fPCLAP
     ''' Returns the driver only if no lap places them below first. With no such lap, pos becomes 0.
     ''' </summary>
     Private Function pilotoQueLideroTodasLasVueltas(ByVal Race As String, ByVal piloto As String) As String
-        Dim renglon As String
+        Dim consulta As String
         Dim pos As Integer
-        renglon = "SELECT [Position] FROM RaceHistoryLap WHERE RaceID = ? AND DriverID = ? AND [Position] > 1 ;"
-        comando.CommandText = renglon
+        consulta = "SELECT [Position] FROM RaceHistoryLap WHERE RaceID = ? AND DriverID = ? AND [Position] > 1 ;"
+        comando.CommandText = consulta
         comando.Parameters.Clear()
         comando.Parameters.AddWithValue("@Race", CLng(Race))
         comando.Parameters.AddWithValue("@piloto", piloto)
@@ -227,9 +225,9 @@ Public Partial Class fPCLAP
     ''' </summary>
     Private Function obtenerInstanteVRCDe(ByVal Race As String, ByVal piloto As String, ByVal tiempoVRC As Double) As Double
         Dim instante As Double
-        Dim renglon As String
-        renglon = "SELECT DriverRaceTime FROM RaceHistoryLap WHERE RaceID = ? AND DriverID = ? AND LapTime = ? ;"
-        comando.CommandText = renglon
+        Dim consulta As String
+        consulta = "SELECT DriverRaceTime FROM RaceHistoryLap WHERE RaceID = ? AND DriverID = ? AND LapTime = ? ;"
+        comando.CommandText = consulta
         comando.Parameters.Clear()
         comando.Parameters.AddWithValue("@Race", CLng(Race))
         comando.Parameters.AddWithValue("@piloto", piloto)

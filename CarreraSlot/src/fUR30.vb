@@ -5,28 +5,28 @@ Public Class fUR30
     Private conexión As SQLiteConnection
     Private comando As SQLiteCommand
     Private adaptador As SQLiteDataAdapter
-    Private rutaPCLC As String
+    Private rutaUR30 As String
     Private ds As DataSet
     Private carreraAImportar As Carrera
 
 
-    Public Sub New(ByVal rutaAccess As String, ByVal c As carrera)
+    Public Sub New(ByVal rutaUR30BD As String, ByVal c As Carrera)
 
         ' Llamada necesaria para el diseñador.
         InitializeComponent()
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
-        rutaPCLC = rutaAccess
+        rutaUR30 = rutaUR30BD
         carreraAImportar = c
 
     End Sub
 
 
-    Private Sub fPCLAP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fUR30_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim cadena As String = "FailIfMissing=false;Data Source="
         Try
             conexión = New SQLiteConnection
-            cadena &= rutaPCLC
+            cadena &= rutaUR30
             conexión.ConnectionString = cadena
 
 
@@ -81,7 +81,7 @@ Public Class fUR30
     End Sub
 
     Private Sub bPasarDatos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bPasarDatos.Click
-        Dim pv As Double
+        Dim promedio As Double
         Dim fila As DataGridViewRow
 
         ' Only the rows of the selected race are copied. Cell 1 is the nickname, 2 the lap count,
@@ -92,11 +92,11 @@ Public Class fUR30
             ' With zero laps the total is used as is, which avoids a division by zero. For
             ' example, 52000 over 4 laps gives 13000, passed on as 13 seconds.
             If fila.Cells(2).Value = 0 Then
-                pv = fila.Cells(4).Value
+                promedio = fila.Cells(4).Value
             Else
-                pv = fila.Cells(4).Value / fila.Cells(2).Value
+                promedio = fila.Cells(4).Value / fila.Cells(2).Value
             End If
-            carreraAImportar.cambiaPromedioEnCarrera(fila.Cells(1).Value, pv / 1000)
+            carreraAImportar.cambiaPromedioEnCarrera(fila.Cells(1).Value, promedio / 1000)
         Next
 
     End Sub

@@ -32,8 +32,8 @@ Public Class frmSobre
             Me.bModoBomilcar.Visible = False
             Me.bResistDiscont.Visible = False
         Else
-            ' The designer makes bCampeonato the cancel button, so Esc, pressed to close the box,
-            ' switched championship mode. Esc now closes it as OK does.
+            ' The designer makes bCampeonato the cancel button; Esc closes the box as OK does,
+            ' without switching championship mode.
             Me.CancelButton = Me.btnOk
             If (campeonato) Then
                 Me.bCampeonato.Text = "Modo competición"
