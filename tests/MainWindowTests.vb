@@ -334,6 +334,23 @@ Public Class MainWindowTests
         Assert.Empty(c.dias(0).semis)
     End Sub
 
+    ''' <summary>A day with drivers and no poles: the wizard opens, prepares the poles and undoes
+    ''' them.</summary>
+    <Fact>
+    Public Sub SimpleIGUSinPolesLasPreparaYLasDeshace()
+        Dim c As Competicion = Competición()
+        Dim s As New SimpleIGU(Ventana(c), 0)
+        Dim siguiente = CType(GetType(SimpleIGU).GetProperty("bSiguiente", Flags).GetValue(s, Nothing), Button)
+        Dim anterior = CType(GetType(SimpleIGU).GetProperty("bAnterior", Flags).GetValue(s, Nothing), Button)
+
+        Assert.Equal({"Preparar Poles"}, Respondiendo(Sub() GetType(SimpleIGU).GetMethod("bSiguiente_Click", Flags).Invoke(s, New Object() {siguiente, EventArgs.Empty}), DialogResult.Yes))
+        Assert.Equal(2, c.dias(0).poles.Count)
+        Assert.Equal("Preparar Poles", anterior.Text)
+        GetType(SimpleIGU).GetMethod("bAnterior_Click", Flags).Invoke(s, New Object() {anterior, EventArgs.Empty})
+        Assert.Empty(c.dias(0).poles)
+        Assert.Equal("Preparar Poles", siguiente.Text)
+    End Sub
+
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the
     ''' program, where the server's name does not resolve (this machine has no entry for it).</summary>
     <Fact>

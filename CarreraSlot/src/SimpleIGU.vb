@@ -337,15 +337,13 @@ Public Class SimpleIGU
     ''' </summary>
     Private Sub queAnteriorTocaAhora()
         Dim etiqueta As String
-        Dim ultima As Integer
         etiqueta = bSiguiente.Text
-        ultima = listaDeCarreras.Count - 1
         If etiqueta = "Preparar Poles" Then
             antAccion = ""
         ElseIf etiqueta = "Exportar al PCLAP" Then
             ' At the last heat index of the phase shown undo removes the prepared phase; otherwise
             ' it returns to heat carreraQueToca + 1, which ran before this one.
-            If carreraQueToca = ultima Then
+            If carreraQueToca = listaDeCarreras.Count - 1 Then
                 If quetipoDeCarreraToca = 0 Then
                     antAccion = "Preparar Poles"
                 ElseIf quetipoDeCarreraToca = 1 Then
