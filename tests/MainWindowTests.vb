@@ -18,12 +18,12 @@ Public Class MainWindowTests
         Return f
     End Function
 
-    Private Shared Function Control(Of T)(ByVal f As fCarreraSlot, ByVal nombre As String) As T
-        Return CType(GetType(fCarreraSlot).GetProperty(nombre, Flags).GetValue(f, Nothing), T)
+    Private Shared Function Control(Of T)(ByVal f As Form, ByVal nombre As String) As T
+        Return CType(f.GetType().GetProperty(nombre, Flags).GetValue(f, Nothing), T)
     End Function
 
-    Private Shared Sub Pulsar(ByVal f As fCarreraSlot, ByVal manejador As String, ByVal args As EventArgs, Optional ByVal origen As Object = Nothing)
-        GetType(fCarreraSlot).GetMethod(manejador, Flags).Invoke(f, New Object() {origen, args})
+    Private Shared Sub Pulsar(ByVal f As Form, ByVal manejador As String, ByVal args As EventArgs, Optional ByVal origen As Object = Nothing)
+        f.GetType().GetMethod(manejador, Flags).Invoke(f, New Object() {origen, args})
     End Sub
 
     ''' <summary>A competition with one day of six drivers.</summary>
@@ -327,10 +327,9 @@ Public Class MainWindowTests
         c.dias(0).preparaSemis(2, False, True, False)
         Assert.Equal(3, c.dias(0).semis.Count)
         Dim s As New SimpleIGU(Ventana(c), 0)
-        Dim anterior = CType(GetType(SimpleIGU).GetProperty("bAnterior", Flags).GetValue(s, Nothing), Button)
 
-        Assert.Equal("Preparar Semifinales", anterior.Text)
-        GetType(SimpleIGU).GetMethod("bAnterior_Click", Flags).Invoke(s, New Object() {anterior, EventArgs.Empty})
+        Assert.Equal("Preparar Semifinales", Control(Of Button)(s, "bAnterior").Text)
+        Pulsar(s, "bAnterior_Click", EventArgs.Empty)
         Assert.Empty(c.dias(0).semis)
     End Sub
 
@@ -340,15 +339,13 @@ Public Class MainWindowTests
     Public Sub SimpleIGUSinPolesLasPreparaYLasDeshace()
         Dim c As Competicion = Competición()
         Dim s As New SimpleIGU(Ventana(c), 0)
-        Dim siguiente = CType(GetType(SimpleIGU).GetProperty("bSiguiente", Flags).GetValue(s, Nothing), Button)
-        Dim anterior = CType(GetType(SimpleIGU).GetProperty("bAnterior", Flags).GetValue(s, Nothing), Button)
 
-        Assert.Equal({"Preparar Poles"}, Respondiendo(Sub() GetType(SimpleIGU).GetMethod("bSiguiente_Click", Flags).Invoke(s, New Object() {siguiente, EventArgs.Empty}), DialogResult.Yes))
+        Assert.Equal({"Preparar Poles"}, Respondiendo(Sub() Pulsar(s, "bSiguiente_Click", EventArgs.Empty), DialogResult.Yes))
         Assert.Equal(2, c.dias(0).poles.Count)
-        Assert.Equal("Preparar Poles", anterior.Text)
-        GetType(SimpleIGU).GetMethod("bAnterior_Click", Flags).Invoke(s, New Object() {anterior, EventArgs.Empty})
+        Assert.Equal("Preparar Poles", Control(Of Button)(s, "bAnterior").Text)
+        Pulsar(s, "bAnterior_Click", EventArgs.Empty)
         Assert.Empty(c.dias(0).poles)
-        Assert.Equal("Preparar Poles", siguiente.Text)
+        Assert.Equal("Preparar Poles", Control(Of Button)(s, "bSiguiente").Text)
     End Sub
 
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the
