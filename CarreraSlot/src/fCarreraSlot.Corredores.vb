@@ -542,7 +542,6 @@ Partial Public Class fCarreraSlot
                             sr.Close()
                         End Using
                         flujo.Close()
-                        respuesta.Close()
                     Catch ex As Exception
                         ' no pasa nada
                     Finally
