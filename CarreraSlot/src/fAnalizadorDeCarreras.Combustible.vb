@@ -7,12 +7,7 @@ Partial Public Class fAnalizadorDeCarreras
         Dim daDatos As New System.Data.OleDb.OleDbDataAdapter
         comando.Connection = conexión
         Dim RaceID As Integer = 0
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' When no race is current, the first row is used, as in bFuel_Click.
-            RaceID = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            RaceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        RaceID = carreraActual()
         Dim driverID As String = ""
         Dim pilotos As New List(Of String)
         Dim laVuelta As DataRow = Nothing
@@ -63,7 +58,7 @@ Partial Public Class fAnalizadorDeCarreras
         If Not ds.Tables("Datos") Is Nothing Then ds.Tables.Remove("Datos")
         daDatos.Fill(ds, "Datos")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotos.Count = 0 Then pilotos = pilotosDeLasFilas(ds.Tables("Datos"))
 
 
         Dim pilotoActual As String = ""
@@ -247,13 +242,7 @@ Partial Public Class fAnalizadorDeCarreras
         ' Only a call with both arguments Nothing, as from fuel(), runs in batch mode. A real
         ' click always passes the button as sender.
         Dim modoBatch As Boolean = IsNothing(sender) And IsNothing(e)
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' When no race is current, the first row is used, so there must be at least one race
-            ' row.
-            RaceID = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            RaceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        RaceID = carreraActual()
 
         Dim driverID As String = ""
         Dim pilotos As New List(Of String)
@@ -305,7 +294,7 @@ Partial Public Class fAnalizadorDeCarreras
         If Not ds.Tables("Datos") Is Nothing Then ds.Tables.Remove("Datos")
         daDatos.Fill(ds, "Datos")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotos.Count = 0 Then pilotos = pilotosDeLasFilas(ds.Tables("Datos"))
 
         ' Creamos una tabla con los datos que se van a mostrar en el datagrid
         Dim dtpr As New DataTable

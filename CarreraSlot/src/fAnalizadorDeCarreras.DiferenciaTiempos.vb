@@ -26,13 +26,7 @@ Partial Public Class fAnalizadorDeCarreras
         'Las carreras son las seleccionadas en el grid y si no hay niguna todas están en el dataset
 
 
-        If (dbgCarreras.CurrentRow Is Nothing) Then
-            ' With no current row, the first race listed in the grid is used.
-            raceID = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
-
-        End If
+        raceID = carreraActual()
 
 
         comandoVía.CommandText = "SELECT *  FROM RaceHistoryLap "
@@ -94,13 +88,7 @@ Partial Public Class fAnalizadorDeCarreras
         'Traer todos los detalles
         'Las carreras son las seleccionadas en el grid y si no hay niguna todas están en el dataset
 
-        If (dbgCarreras.CurrentRow Is Nothing) Then
-            ' With no current row, the first race listed in the grid is used.
-            raceID = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
-
-        End If
+        raceID = carreraActual()
 
 
         'Comprobar primero que hay algún piloto seleccionado
@@ -197,7 +185,7 @@ Partial Public Class fAnalizadorDeCarreras
         daVueltas.Fill(ds, "Datos")
         Dim dtDatos As DataTable = ds.Tables("Datos")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotos.Count = 0 Then pilotos = (From fila In dtDatos.Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotos.Count = 0 Then pilotos = pilotosDeLasFilas(dtDatos)
 
         ' Select() with no filter returns every row of the table.
         Me.segundaDiferenciaTiempos(dtDatos.Select(), pilotos, False)

@@ -23,12 +23,7 @@ Partial Public Class fAnalizadorDeCarreras
             guardarNombreDelFichero = False
         End If
 
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' With no current row the first row is used, so dbgCarreras needs at least one row.
-            raceID = Me.dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceID = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        raceID = carreraActual()
         ' Zero means no threshold has been chosen yet, so the question is asked once per form. The
         ' default is the mean minus one standard deviation, rounded to 3 decimals: 8.4 and 0.6
         ' give 7.8. Cancelling, or text that is not a number, puts it back to zero, so a later
@@ -465,11 +460,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         If lsCarreras.Count < 1 Then Exit Sub
 
-        If dbgCarreras.CurrentRow Is Nothing Then
-            raceID = Me.dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceID = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        raceID = carreraActual()
         ' Same threshold rules as in bTodo_Click.
         If Me.tiempoDemasiadoRápido = 0 Then
             CalculaLaMediaYLADesvEstDeUnaCarrera(raceID)
@@ -558,11 +549,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         If lsCarreras.Count < 1 Then Exit Sub
 
-        If dbgCarreras.CurrentRow Is Nothing Then
-            raceID = Me.dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceID = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        raceID = carreraActual()
 
         Dim totalTiempo As Integer = 0
         Dim carreraAJuntar As String = lsCarreras(0)

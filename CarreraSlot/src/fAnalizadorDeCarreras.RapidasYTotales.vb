@@ -18,13 +18,7 @@ Partial Public Class fAnalizadorDeCarreras
         Dim pilotos As New List(Of String)
 
         'Nos aseguramos de que se ha seleccionado una carrera. 
-        If dbgCarreras.CurrentRow Is Nothing Then
-
-            ' With no current race row, the first listed race is used.
-            raceId = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceId = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        raceId = carreraActual()
 
         If Not dbgDetalles.CurrentRow Is Nothing Then
             pilotoActual = dbgDetalles.CurrentRow.Cells("Piloto").Value
@@ -113,7 +107,7 @@ Partial Public Class fAnalizadorDeCarreras
         da.Fill(ds, "Rápidas")
         ' With no driver listed the query returned the fast laps of every driver of the race, and
         ' those drivers are charted.
-        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Rápidas").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotos.Count = 0 Then pilotos = pilotosDeLasFilas(ds.Tables("Rápidas"))
 
         Dim dtVueltas As New DataTable
         dtVueltas.Columns.Add("Vuelta", System.Type.GetType("System.Int32"))
@@ -269,12 +263,7 @@ Partial Public Class fAnalizadorDeCarreras
         Dim raceId As Integer = 0
         Dim pilotos As New List(Of String)
 
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' With no current race row, the first listed race is used.
-            raceId = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceId = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        raceId = carreraActual()
 
         If Not dbgDetalles.CurrentRow Is Nothing Then
             pilotoActual = dbgDetalles.CurrentRow.Cells("Piloto").Value
@@ -328,7 +317,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         da.Fill(ds, "Datos")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotos.Count = 0 Then pilotos = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotos.Count = 0 Then pilotos = pilotosDeLasFilas(ds.Tables("Datos"))
 
         ' Select with no filter returns every row of "Datos" as an array. Passing False means the
         ' chart is shown.

@@ -23,13 +23,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         ' preparar el comando para pedir datos
         comando.Connection = conexión
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' With no current race row the first row is used, so dbgCarreras must hold at least
-            ' one race.
-            raceID = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            raceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        raceID = carreraActual()
 
         ' generar una lista de pilotos que quiero analizar.
         If dbgDetalles.CurrentRow Is Nothing = False Then
@@ -89,7 +83,7 @@ Partial Public Class fAnalizadorDeCarreras
         End If
         adaptador.Fill(ds, "Datos")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If lista.Count = 0 Then lista = (From fila In ds.Tables("Datos").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If lista.Count = 0 Then lista = pilotosDeLasFilas(ds.Tables("Datos"))
 
         ' tengo todos los datos en la tabla 'Datos'
         ' tengo que calcular los tiempos sin repostaje => quitar a cada vuelta del piloto los tiempos en pitlane..
@@ -289,11 +283,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         Try
 
-            If dbgCarreras.CurrentRow Is Nothing Then
-                raceID = dbgCarreras.Rows(0).Cells("RaceID").Value
-            Else
-                raceID = dbgCarreras.CurrentRow.Cells("RaceID").Value
-            End If
+            raceID = carreraActual()
 
             ' generar una lista de pilotos que quiero analizar.
             If dbgDetalles.CurrentRow Is Nothing = False Then
@@ -357,7 +347,7 @@ Partial Public Class fAnalizadorDeCarreras
             End If
             adaptador.Fill(ds, "DatosPosiciones")
             ' With no driver listed the query returned every driver of the race, and they are charted.
-            If lista.Count = 0 Then lista = (From fila In ds.Tables("DatosPosiciones").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+            If lista.Count = 0 Then lista = pilotosDeLasFilas(ds.Tables("DatosPosiciones"))
 
             segundaParteGraficoPosiciones(ds.Tables("DatosPosiciones").Select(), lista, _
                                           sinNada, mostrarPitlane)

@@ -26,12 +26,7 @@ Partial Public Class fAnalizadorDeCarreras
         pilotos = New List(Of String)
 
         'obtenemos la carrera actual.
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' Without a current row the first race is used, as the charts do.
-            unaCarrera = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            unaCarrera = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        unaCarrera = carreraActual()
 
         If dbgDetalles.CurrentRow IsNot Nothing Then
             piloto = dbgDetalles.CurrentRow.Cells("Piloto").Value
@@ -147,12 +142,7 @@ Partial Public Class fAnalizadorDeCarreras
         pilotos = New List(Of String)
 
         'obtenemos la carrera actual.
-        If dbgCarreras.CurrentRow Is Nothing Then
-            ' Without a current row the first race is used, so dbgCarreras must not be empty.
-            unaCarrera = dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            unaCarrera = dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        unaCarrera = carreraActual()
 
         ' Drivers are the selected rows, else the current row, else every row of dbgDetalles.
         If dbgDetalles.CurrentRow IsNot Nothing Then
@@ -240,7 +230,7 @@ Partial Public Class fAnalizadorDeCarreras
 
         da.Fill(ds, "Rápidas")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotos.Count = 0 Then pilotos = (From r In ds.Tables("Rápidas").Rows Select CStr(r("Piloto")) Distinct).ToList()
+        If pilotos.Count = 0 Then pilotos = pilotosDeLasFilas(ds.Tables("Rápidas"))
 
         '''''''Le restamos a TiempoSinPit el tiempo en Pits. ''''''
         For Each piloto In pilotos

@@ -35,12 +35,7 @@ Partial Public Class fAnalizadorDeCarreras
         Dim pilotosAMostrar As New List(Of String)
         Dim derivedTable As DataTable
 
-        ' With no current race row the first race in the grid is used, as the other charts do.
-        If Me.dbgCarreras.CurrentRow Is Nothing Then
-            númeroCarreraAMostrar = Me.dbgCarreras.Rows(0).Cells("RaceID").Value
-        Else
-            númeroCarreraAMostrar = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value
-        End If
+        númeroCarreraAMostrar = carreraActual()
 
         'Aquí se supone que un piloto SOLO ha competido una vez por carrera
         'En caso contrario se produce un error!!
@@ -101,7 +96,7 @@ Partial Public Class fAnalizadorDeCarreras
         If Not ds.Tables.Item("Sospechosas") Is Nothing Then ds.Tables.Item("Sospechosas").Rows.Clear()
         cmdAdaptador.Fill(ds, "Sospechosas")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotosAMostrar.Count = 0 Then pilotosAMostrar = (From fila In ds.Tables("Sospechosas").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotosAMostrar.Count = 0 Then pilotosAMostrar = pilotosDeLasFilas(ds.Tables("Sospechosas"))
 
         derivedTable = New DataTable()
         derivedTable.Columns.Add("Vuelta", Type.GetType("System.Int32"))
@@ -296,6 +291,23 @@ Partial Public Class fAnalizadorDeCarreras
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The race of the current row of dbgCarreras or, with no current row (a batch call, a
+    ''' cleared selection), the first race listed, so the grid must hold at least one race.
+    ''' </summary>
+    Private Function carreraActual() As Integer
+        If dbgCarreras.CurrentRow Is Nothing Then Return dbgCarreras.Rows(0).Cells("RaceID").Value
+        Return dbgCarreras.CurrentRow.Cells("RaceID").Value
+    End Function
+
+    ''' <summary>
+    ''' Each driver of the lap rows a query returned, once: the drivers charted when the details
+    ''' grid lists none and the query took every driver of the race.
+    ''' </summary>
+    Private Shared Function pilotosDeLasFilas(ByVal tabla As DataTable) As List(Of String)
+        Return (From fila In tabla.Rows Select CStr(fila("Piloto")) Distinct).ToList()
+    End Function
+
     '************************************************************************************************
     '************************************************************************************************
     '* FUNCIONES PÚBLICAS para que fRalystWeb invoque automáticamente al
@@ -342,11 +354,7 @@ Partial Public Class fAnalizadorDeCarreras
         pilotosAMostrar = New List(Of String)()
         ' During automatic saving there may be no current row, so the first race in the grid is
         ' used. The grid must then hold at least one race.
-        If Me.dbgCarreras.CurrentRow Is Nothing Then
-            númeroCarreraAMostrar = Me.dbgCarreras.Rows(0).Cells("RaceID").Value 'obtener la primera carrera
-        Else
-            númeroCarreraAMostrar = Me.dbgCarreras.CurrentRow.Cells("RaceID").Value 'obtener la carrera en la fila actual
-        End If
+        númeroCarreraAMostrar = carreraActual()
         'Aquí se supone que un piloto SOLO ha competido una vez por carrera
         'En caso contrario se produce un error!!
 
@@ -399,7 +407,7 @@ Partial Public Class fAnalizadorDeCarreras
         If Not ds.Tables.Item("Rápidas") Is Nothing Then ds.Tables.Item("Rápidas").Rows.Clear()
         cmdAdaptador.Fill(ds, "Rápidas")
         ' With no driver listed the query returned every driver of the race, and they are charted.
-        If pilotosAMostrar.Count = 0 Then pilotosAMostrar = (From fila In ds.Tables("Rápidas").Rows Select CStr(fila("Piloto")) Distinct).ToList()
+        If pilotosAMostrar.Count = 0 Then pilotosAMostrar = pilotosDeLasFilas(ds.Tables("Rápidas"))
 
         derivedTable = New DataTable()
         derivedTable.Columns.Add("Vuelta", Type.GetType("System.Int32"))
