@@ -348,6 +348,20 @@ Public Class MainWindowTests
         Assert.Equal("Preparar Poles", Control(Of Button)(s, "bSiguiente").Text)
     End Sub
 
+    ''' <summary>Poles prepared: a penalty typed in the wizard's grid, which the grid holds as an
+    ''' Integer after the edit (the column was filled with one), is taken for that driver.</summary>
+    <Fact>
+    Public Sub SimpleIGUTomaLaPenalizaciónEscritaEnLaTabla()
+        Dim c As Competicion = Competición()
+        c.dias(0).preparaPoles(3, True, False)
+        Dim s As New SimpleIGU(Ventana(c), 0)
+        Dim tabla As DataGridView = Control(Of DataGridView)(s, "gCarrera")
+        tabla.Rows(0).Cells(4).Value = -1001
+
+        Assert.Empty(Respondiendo(Sub() Pulsar(s, "gCarrera_CellEndEdit", New DataGridViewCellEventArgs(4, 0))))
+        Assert.Equal(-1001, c.dias(0).poles(1).detalles(0).penalizacion)
+    End Sub
+
     ''' <summary>Started as the user starts it: the window's update check must give up, not end the
     ''' program, where the server's name does not resolve (this machine has no entry for it).</summary>
     <Fact>

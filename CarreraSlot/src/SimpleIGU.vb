@@ -259,7 +259,7 @@ Public Class SimpleIGU
                     p.cambiaPromedioEnCarrera(piloto, nuevoPromedio)
                     gCarrera.Rows(e.RowIndex).Cells(3).Value = Format(nuevoPromedio, "00.000")
                 Case 4
-                    nuevaPenalización = gCarrera.Rows(e.RowIndex).Cells(4).Value.Replace(".", ",")
+                    nuevaPenalización = CStr(gCarrera.Rows(e.RowIndex).Cells(4).Value).Replace(".", ",")
                     ' CInt rounds halves to even, so 2.5 becomes 2.
                     p.cambiaPenalizaciónEnCarrera(piloto, CInt(nuevaPenalización))
                 Case 3
